@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 Imports Microsoft.VisualBasic
 
 Partial Public Class relatorios_rptObras

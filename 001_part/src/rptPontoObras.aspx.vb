@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 Imports Microsoft.VisualBasic
 
 Partial Public Class relatorios_rptPontoObras
@@ -60,13 +60,13 @@ Partial Public Class relatorios_rptPontoObras
 
         ' Like '%Emissor' matches any field name ending in Emissor. CBool turns any nonzero result
         ' into True.
-        blnOcultarEmissor = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Emissor'", -1))
-        blnOcultarOficina = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Oficina'", -1))
-        blnOcultarFase = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Fase'", -1))
-        blnOcultarQuantidade = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Quantidade'", -1))
-        blnOcultarValor = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Valor'", -1))
+        blnOcultarEmissor = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Emissor'", -1))
+        blnOcultarOficina = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Oficina'", -1))
+        blnOcultarFase = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Fase'", -1))
+        blnOcultarQuantidade = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Quantidade'", -1))
+        blnOcultarValor = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Valor'", -1))
         ' No wildcard here, so only a field named exactly SaidaMaterial matches.
-        blnOcultarMateriais = CBool(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like 'SaidaMaterial'", -1))
+        blnOcultarMateriais = CBool(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like 'SaidaMaterial'", -1))
 
         ' Every index after a hidden column drops by one, while the hidden column's own index and
         ' those before it stay. Example: with Emissor and Valor hidden, IndexCodigoExtra goes from

@@ -8,11 +8,9 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using Microsoft.VisualBasic;
-using RVirtual.BLL;
-using RVirtual.DAL;
-using RVirtual.DAL.OLEDB;
-using RVirtual;
-using ComponentArt.Web.UI;
+using LordaVex.DAL;
+using LordaVex.DAL.OLEDB;
+using LordaVex;
 using System.Data.SqlClient;
 using System.Drawing;
 
@@ -273,7 +271,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
 
         try
         {
-            intNumColunas = Convert.ToInt32(Math.Round(Conversion.Val(RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select JustificacaoExtras.MesesPeriodicidade From JustificacaoExtras Where JustificacaoExtras.JustificacaoExtra=" + Convert.ToInt64(cboJustificacaoExtra.SelectedValue)) + "")));
+            intNumColunas = Convert.ToInt32(Math.Round(Conversion.Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select JustificacaoExtras.MesesPeriodicidade From JustificacaoExtras Where JustificacaoExtras.JustificacaoExtra=" + Convert.ToInt64(cboJustificacaoExtra.SelectedValue)) + "")));
             if (intNumColunas == 0) { intNumColunas = 12; }
 
             intIndexTotH = intNumColunas * 2 + 7;
@@ -390,7 +388,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
                 {
                     strLink = "<a href='ControloExtrasAnual.aspx?acc=e&Filtro=" + txtFiltro.Text + "&EmpregadoEdicao=" + ((System.Data.DataRowView)e.Row.DataItem)["Núm"] +
                         "&AnoEdicao=" + ((System.Data.DataRowView)e.Row.DataItem)["Ano"] +
-                        "&SaldoInicialEdicao=" + Strings.Format((DateTime)((System.Data.DataRowView)e.Row.DataItem)["Inicial"], "HH:mm") +
+                        "&SaldoInicialEdicao=" + Strings.Format(((System.Data.DataRowView)e.Row.DataItem)["Inicial"] as DateTime?, "HH:mm") +
                         "' style='text-decoration: none'>"; 
                     e.Row.Cells[4].Text = strLink + "<font color=''>___</font></a>";
                 }
@@ -399,7 +397,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
                     e.Row.Cells[intIndexCompHTrabSaldoNeg].Text = Strings.Format(Conversion.Val(e.Row.Cells[intIndexCompHTrabSaldoNeg].Text), "#.00");
                 }
             }
-            if (intIndexCompHTrabSaldoNeg <= e.Row.Cells.Count)
+            if (intIndexCompHTrabSaldoNeg < e.Row.Cells.Count)
             {
                 e.Row.Cells[intIndexCompHTrabSaldoNeg].Visible = ColunaValorVisivel;
             }
@@ -475,7 +473,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
 
     protected void btnOpenOffice_Click(object sender, ImageClickEventArgs e)
     {
-        string csvSql = RVirtual.Relatorios.LerSQLExportacao();
+        string csvSql = LordaVex.Relatorios.LerSQLExportacao();
         if (!string.IsNullOrEmpty(csvSql))
         {
             string strHeader = Relatorios.LerSQLExportacaoHeader();
@@ -485,7 +483,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
 
     protected void btnExcel_Click(object sender, ImageClickEventArgs e)
     {
-        string csvSql = RVirtual.Relatorios.LerSQLExportacao();
+        string csvSql = LordaVex.Relatorios.LerSQLExportacao();
         if (!string.IsNullOrEmpty(csvSql))
         {
             Exportacao.ExportarParaExcel(csvSql, "", "Banco Horas");
@@ -494,7 +492,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
 
     protected void btnWord_Click(object sender, ImageClickEventArgs e)
     {
-        string csvSql = RVirtual.Relatorios.LerSQLExportacao();
+        string csvSql = LordaVex.Relatorios.LerSQLExportacao();
         if (!string.IsNullOrEmpty(csvSql))
         {
             Exportacao.ExportarParaWord(csvSql, "", "Banco Horas");

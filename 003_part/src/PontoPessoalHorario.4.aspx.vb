@@ -66,6 +66,7 @@ Partial Public Class PontoPessoalHorario
         Dim strSql As String
         Dim curDatah As String
         Dim strValor(6) As String
+        Dim y As String = "#"
 
         Try
 
@@ -84,14 +85,15 @@ Partial Public Class PontoPessoalHorario
                 If strSqlFiltro <> "" Then
                     If InStr(LerWebConfig("ConnStr"), "sqloledb") <> Nothing Then
                         strSqlFiltro = funcoesWeb.StrTran(strSqlFiltro, "#", "'", 0, 0)
+                        y = "'"
                     End If
                 End If
 
             End If
 
-            If InStr(strSqlFiltro, "<= (#") <> Nothing Then
-                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (#") + 4)
-                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, "#)") - 2)
+            If InStr(strSqlFiltro, "<= (" & y) <> Nothing Then
+                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (" & y) + 4)
+                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, y & ")") - 2)
             Else
                 dtDataFimFiltro = Now
             End If

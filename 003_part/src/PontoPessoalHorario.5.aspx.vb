@@ -13,8 +13,8 @@ Partial Public Class PontoPessoalHorario
         Dim i As Integer = 1
         Dim intConta As Integer = 0
 
-        strSQL = RVirtual.FuncoesWeb.CriaSqlFiltro(Filtro)
-        dtFiltro = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+        strSQL = LordaVex.FuncoesWeb.CriaSqlFiltro(Filtro)
+        dtFiltro = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
         Dim strResult As String = ""
         ' With an empty filter only the message changes, and the field visibility from a previous
         ' render is left as it was.
@@ -69,7 +69,7 @@ Partial Public Class PontoPessoalHorario
                         Else
                             ' The word "Semelhante" is removed from the operator text before it
                             ' goes into the label.
-                            strDescricaoOperador = RVirtual.FuncoesWeb.StrTran(CType(dtFiltro.Rows(i - 1).Item("DescricaoOperador"), String), "Semelhante", "", 0, 0)
+                            strDescricaoOperador = LordaVex.FuncoesWeb.StrTran(CType(dtFiltro.Rows(i - 1).Item("DescricaoOperador"), String), "Semelhante", "", 0, 0)
                         End If
                         Dim strValorFiltro As String
                         If IsDBNull(dtFiltro.Rows(i - 1).Item("ValorFiltro")) Then
@@ -195,14 +195,14 @@ ProcError:
     Protected Sub btnGravarOpoes_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnGravarOpoes.Click
         If txtLinhasPagina.Text <> "" Then
             ' Val reads leading digits only, so "25 linhas" is stored as 25.
-            RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.LinhasPagina = " & Val(txtLinhasPagina.Text) & _
+            LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.LinhasPagina = " & Val(txtLinhasPagina.Text) & _
                          " Where OpcoesFiltrosLinhasValores.Filtro = " & Val(txtFiltro.Text) & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & System.Web.HttpContext.Current.Session("NumeroEmpregado"))
             grdDados.PageSize = CInt(Val(txtLinhasPagina.Text))
-            RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.PaginacaoPosicao = " & Val(cboPaginacaoPosicao.SelectedValue) & _
+            LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.PaginacaoPosicao = " & Val(cboPaginacaoPosicao.SelectedValue) & _
              " Where OpcoesFiltrosLinhasValores.Filtro = " & Val(txtFiltro.Text) & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & System.Web.HttpContext.Current.Session("NumeroEmpregado"))
-            RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.PaginacaoTipo = " & Val(cboPaginacaoTipo.SelectedValue) & _
+            LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.PaginacaoTipo = " & Val(cboPaginacaoTipo.SelectedValue) & _
              " Where OpcoesFiltrosLinhasValores.Filtro = " & Val(txtFiltro.Text) & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & System.Web.HttpContext.Current.Session("NumeroEmpregado"))
-            RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Grelha = " & Val(cboGrelha.SelectedValue) & _
+            LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Grelha = " & Val(cboGrelha.SelectedValue) & _
              " Where OpcoesFiltrosLinhasValores.Filtro = " & Val(txtFiltro.Text) & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & System.Web.HttpContext.Current.Session("NumeroEmpregado"))
             ' The grid is reloaded so the new page size and layout show at once.
             CarregaGrelha(0, Date.MinValue, False, False)
@@ -210,7 +210,8 @@ ProcError:
     End Sub
 
     Protected Sub grdDados_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDados.SelectedIndexChanged
-
+        CarregaEdit(False)
+        CarregaEdicao2(True)
     End Sub
 
     ''' <summary>
@@ -250,7 +251,7 @@ ProcError:
 
             ' Date literals are delimited with ' for the SQL Server OLE DB provider and with #
             ' (the Access/Jet date literal form) for any other connection string.
-            If InStr(RVirtual.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then ' Ver provider da LigaCao
+            If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then ' Ver provider da LigaCao
                 strStr = "'"
             Else
                 strStr = "#"
@@ -259,10 +260,10 @@ ProcError:
             ' Only the first 10 characters are used, which drops anything after the date part of
             ' the text.
             strData = Mid(txtDataVigor.Text, 1, 10)
-            strData = RVirtual.FuncoesWeb.FormataStrData(strData, "#")
+            strData = LordaVex.FuncoesWeb.FormataStrData(strData, "#")
 
             dtInicio = CType(strData, Date)
-            dtFim = RVirtual.FuncoesWeb.UltimoDiaMes(dtInicio)
+            dtFim = LordaVex.FuncoesWeb.UltimoDiaMes(dtInicio)
 
             ' Year and month are read before the loop because dtInicio is reassigned to each
             ' checked day inside it.
@@ -282,23 +283,23 @@ ProcError:
                     strDia = CType(intDia, String)
 
                     dtInicio = CType(strAno & "-" & strMes & "-" & strDia, Date)
-                    Dim strData2 As String = RVirtual.FuncoesWeb.FormataStrData(CStr(dtInicio), strStr)
+                    Dim strData2 As String = LordaVex.FuncoesWeb.FormataStrData(CStr(dtInicio), strStr)
 
                     If intFalta >= 1 Then
                         ' Both marks start at the day itself and are later used as DataInicio and
                         ' DataFim of the inserted row.
                         dtMarca6 = dtInicio
                         dtMarca7 = dtInicio
-                        totalH = RVirtual.FuncoesWeb.CalcHorasTrabalho2(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, dtMarca6, dtMarca7)
+                        totalH = LordaVex.FuncoesWeb.CalcHorasTrabalho2(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, dtMarca6, dtMarca7)
 
                         ' A zero total from the hours calculation falls back to a fixed 8:00
                         ' value.
                         If totalH = #12:00:00 AM# Then
                             strHora = "8:00:00 AM"
                         Else
-                            strHora = Format(dtInicio, "HH:mm")
+                            strHora = Format(totalH, "HH:mm")
                         End If
-                        If InStr(RVirtual.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then
+                        If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then
                             ' 1899-12-30 is the zero date of OLE Automation and Access time
                             ' values, so a time-only value written through SQL Server carries the
                             ' same date part as one written through Jet.
@@ -310,36 +311,36 @@ ProcError:
                         " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio = " & strData2
                         ' Only rows with Validado=2 or with no CodigoFalta are removed, so other
                         ' absence rows on the day stay and stop the insert below.
-                        RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
+                        LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
                         sql = "Delete From HorasEmpregado Where TipoHora=1 And (Validado=2 Or CodigoFalta Is Null)" & _
-                        " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio = " & RVirtual.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr)
+                        " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio = " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr)
                         ' This second delete targets the start time as it stands after
                         ' CalcHorasTrabalho2, which can differ from the day itself. When they
                         ' match, it repeats the first delete.
-                        RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
+                        LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
 
                         sql = "INSERT INTO HorasEmpregado (NumeroEmpregado, TipoHora, Data, DataInicio, DataFim, Horas, CodigoFalta, RegistadoPor, RegistadoEm, Validado) " & _
-                        " VALUES (" & CLng(cboNumeroEmpregado2.SelectedValue) & ", 1, " & strData2 & ", " & RVirtual.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr) & ", " & _
-                        RVirtual.FuncoesWeb.FormataStrData(CStr(dtMarca7), strStr) & ", " & strStr & strHora & strStr & ", " & intFalta & ", " & login.NumeroEmpregado & ", '" & _
-                        RVirtual.FuncoesWeb.DataInglesaString(Now) & "', 2)"
+                        " VALUES (" & CLng(cboNumeroEmpregado2.SelectedValue) & ", 1, " & strData2 & ", " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr) & ", " & _
+                        LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca7), strStr) & ", " & strStr & strHora & strStr & ", " & intFalta & ", " & login.NumeroEmpregado & ", '" & _
+                        LordaVex.FuncoesWeb.DataInglesaString(Now) & "', 2)"
                         ' The row is inserted only when the lookup for the same start time yields
                         ' 0, so an absence row kept by the deletes above is not duplicated. New
                         ' rows carry Validado=2, so a later run on the same day deletes and
                         ' replaces them.
-                        If CDbl(RVirtual.FuncoesWeb.LerCampoTabela("HorasEmpregado", "CodigoFalta", "TipoHora=1 And NumeroEmpregado=" & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio=" & RVirtual.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr), "0")) = 0 Then
+                        If CDbl(LordaVex.FuncoesWeb.LerCampoTabela("HorasEmpregado", "CodigoFalta", "TipoHora=1 And NumeroEmpregado=" & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio=" & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr), "0")) = 0 Then
 
-                            RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
+                            LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
                         End If
                     ElseIf intHorario >= 1 Then
                         ' The schedule path clears by Data, while the absence path clears by
                         ' DataInicio.
                         Dim sql As String = "Delete From HorasEmpregado Where TipoHora=1 And (Validado=2 Or CodigoFalta Is Null)" & _
                         " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And Data = " & strData2
-                        RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
+                        LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
 
                         intHorario = CInt(Val(cboHorario2.SelectedValue))
 
-                        RVirtual.FuncoesWeb.InserirHorarioEmpregado(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, CLng(intHorario), 0, False)
+                        LordaVex.FuncoesWeb.InserirHorarioEmpregado(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, CLng(intHorario), 0, False)
                     End If
                 End If
                 intDia += 1
@@ -356,7 +357,7 @@ ProcError:
         Catch ex As Exception
             ' Any conversion or database error ends the loop at that day. It is logged, and no
             ' message is shown to the user.
-            RVirtual.FuncoesWeb.RegistaErro(0, "cboHorario_TextChanged ", ex.Message)
+            LordaVex.FuncoesWeb.RegistaErro(0, "cboHorario_TextChanged ", ex.Message)
         End Try
     End Sub
 

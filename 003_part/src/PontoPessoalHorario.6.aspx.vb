@@ -194,6 +194,10 @@ Partial Class PontoPessoalHorario
 
 #Region "TabelasAuxiliares"
 
+    Protected Sub btnTotais_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnTotais.Click
+        CarregaEdicaoTabelaAuxiliares(False)
+    End Sub
+
     Private Sub CarregaEdicaoTabelaAuxiliares(ByVal refrescar As Boolean)
         If refrescar Then
             CarregaGrelhaTabelaAuxiliar()

@@ -54,8 +54,10 @@ Partial Public Class PontoPessoalHorario
                 Else
 
                     strSQL = "Insert Into " & strTabela & "(" & strCampo & ", Descricao"
+                    If strTabela = "Horarios" Then strSQL = strSQL & ", Abreviatura, CorTexto"
                     strSQL = strSQL & ")"
                     strSQL = strSQL & " Values('" & txtCodigoTabelaAuxiliar.Text.Replace("'", "''") & "', '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "'"
+                    If strTabela = "Horarios" Then strSQL = strSQL & ", '" & txtcpo3.Text.Replace("'", "''") & "', " & Val(txtcpo4.Text)
                     strSQL = strSQL & ")"
                 End If
 

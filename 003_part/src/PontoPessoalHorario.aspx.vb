@@ -1,4 +1,4 @@
-Imports RVirtual.FuncoesWeb
+Imports LordaVex.FuncoesWeb
 
 Partial Public Class PontoPessoalHorario
     Inherits System.Web.UI.Page
@@ -307,7 +307,7 @@ Partial Public Class PontoPessoalHorario
     ''' <summary>
     ''' This object is built on every request, even on one that never exports.
     ''' </summary>
-    Public Exportacao As New RVirtual.FuncoesWeb.StringWriter
+    Public Exportacao As New LordaVex.FuncoesWeb.StringWriter
     ''' <summary>
     ''' This field is declared with Dim, so it is private to this class, unlike the Public fields
     ''' around it. It starts False.
@@ -316,8 +316,8 @@ Partial Public Class PontoPessoalHorario
 #End Region
 
 #Region "Variaveis de Instancia"
-    Private login As New RVirtual.Classes.login
-    Private permissoes As New RVirtual.Classes.Permissoes
+    Private login As New LordaVex.Classes.login
+    Private permissoes As New LordaVex.Classes.Permissoes
     ''' <summary>
     ''' These four are private and hold zero on every request until code in this class sets them.
     ''' </summary>

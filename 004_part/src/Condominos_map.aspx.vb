@@ -1,6 +1,6 @@
 Imports System.Web.UI.WebControls
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
-Imports RVirtual.FuncoesWeb
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.FuncoesWeb
 
 Partial Public Class RelatorioAnual
     Inherits System.Web.UI.Page

@@ -5,19 +5,18 @@ Imports System.Web.UI.WebControls
 Imports System.Data
 
 
-Imports RVirtual
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.Painel
-Imports RVirtual.DAL.OLEDB
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
-Imports RVirtual.Dicionario
+Imports LordaVex
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.Painel
+Imports LordaVex.DAL.OLEDB
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.Dicionario
 
 Partial Class Movimentos
     Inherits System.Web.UI.Page
 
 #Region "Declarações de Variaveis"
 
-    Dim permissoesTabelasAuxiliares As RVirtual.Classes.Permissoes
 
 #End Region
 
@@ -175,9 +174,9 @@ ErrHandler:
                 lblAccao.Text = intContador
                 txtContador.Text = intContador
 
-                txtParenteses1.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses1", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
-                txtValorOpcoesFiltros.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Valor", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
-                txtParenteses2.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses2", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
+                txtParenteses1.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses1", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
+                txtValorOpcoesFiltros.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Valor", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
+                txtParenteses2.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses2", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & strCampo & "' And Contador=" & intContador, "")
                 OpcoesFiltrosCamposEdicao(False, True, 0)
             End If
         Else
@@ -265,7 +264,7 @@ ErrHandler:
             End If
 
             Dim row As GridViewRow = sender.parent.parent
-            Dim strIdioma As String = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("SELECT Idioma From logUtilizadores Where Contador = (SELECT Max(Contador) As Num FROM logUtilizadores WHERE logUtilizadores.NumeroEmpregado=" & HttpContext.Current.Session("NumeroEmpregado") & ")") & ""
+            Dim strIdioma As String = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("SELECT Idioma From logUtilizadores Where Contador = (SELECT Max(Contador) As Num FROM logUtilizadores WHERE logUtilizadores.NumeroEmpregado=" & HttpContext.Current.Session("NumeroEmpregado") & ")") & ""
             Dim strSQLCase As String
             strSQLCase = "Case When OpcoesCampos.Descricao" & strIdioma & " Is Null Then OpcoesCampos.Descricao Else OpcoesCampos.Descricao" & strIdioma & " End"
 
@@ -273,7 +272,7 @@ ErrHandler:
             strSQL = strSQL & " FROM OpcoesCampos"
             strSQL = strSQL & " Where OpcoesCampos.Opcao = " & intEsta_Opcao
             strSQL = strSQL & " Order By Campo"
-            dt = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+            dt = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
             Dim i As Integer
             For i = 0 To dt.Rows.Count - 1 Step 1
@@ -311,13 +310,13 @@ ErrHandler:
                 & " And OpcoesFiltrosLinhas.Campo='" & strCampoNome & "'" _
                 & " And OpcoesFiltrosLinhas.Contador=" & intLinha
 
-                Dim rowsAffected As Long = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+                Dim rowsAffected As Long = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
                 strSQL = "Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Campo='" & strNewCampoNome & "'" _
                 & " Where OpcoesFiltrosLinhasValores.Filtro=" & intFiltro _
                 & " And OpcoesFiltrosLinhasValores.Campo='" & strCampoNome & "'" _
                 & " And OpcoesFiltrosLinhasValores.Contador=" & intLinha
-                rowsAffected = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+                rowsAffected = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
                 CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
             Else
@@ -345,7 +344,7 @@ ErrHandler:
             Dim row As GridViewRow = sender.parent.parent
 
             Dim strSQL As String = "SELECT FixaFiltrosOperadores.Codigo, FixaFiltrosOperadores.Descricao FROM FixaFiltrosOperadores Order By Codigo"
-            dt = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+            dt = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
             For intIndex = 0 To dt.Rows.Count - 1 Step 1
                 If (dt.Rows(intIndex)("Descricao") = "") Then
@@ -379,7 +378,7 @@ ErrHandler:
                 & " And OpcoesFiltrosLinhas.Contador=" & intLinha _
                 & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
 
-                Dim rowsAffected As Long = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+                Dim rowsAffected As Long = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
                 txtContador.Text = FuncoesWeb.ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
                 CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
@@ -408,7 +407,7 @@ ErrHandler:
             Dim row As GridViewRow = sender.parent.parent
 
             Dim strSQL As String = "Select Null As Codigo, '' As Descricao From FixaFiltrosCondicoes Union SELECT FixaFiltrosCondicoes.Codigo, FixaFiltrosCondicoes.Descricao FROM FixaFiltrosCondicoes Order By Codigo"
-            dt = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+            dt = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
             For intIndex = 0 To dt.Rows.Count - 1 Step 1
                 If (dt.Rows(intIndex)("Descricao") = "") Then

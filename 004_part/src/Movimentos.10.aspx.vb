@@ -13,8 +13,6 @@ Partial Public Class Movimentos
 
     Inherits System.Web.UI.Page
 
-    Dim login As LordaVex.Classes.login
-    Dim permissoes As LordaVex.Classes.Permissoes
 
 
     Protected Sub btnVerPdf_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)

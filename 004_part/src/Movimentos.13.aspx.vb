@@ -2,15 +2,13 @@ Imports System.Data
 Imports System.Data.OleDb
 Imports System.Drawing
 Imports System.Web.UI.WebControls
-Imports RVirtual
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.DAL.OLEDB
 
 Partial Public Class Movimentos
     Inherits System.Web.UI.Page
 
-    Private permissoes As RVirtual.Classes.Permissoes
-    Private permissoesTabelasAuxiliares As RVirtual.Classes.Permissoes
 
     Protected Sub grdDadosImportacaoTabelas_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDadosImportacaoTabelas.SelectedIndexChanged
         If grdDadosImportacaoTabelas.SelectedIndex > -1 Then

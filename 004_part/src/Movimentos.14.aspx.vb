@@ -1,11 +1,10 @@
 Imports System.Web.UI.WebControls
-Imports RVirtual
-Imports RVirtual.FuncoesWeb
+Imports LordaVex
+Imports LordaVex.FuncoesWeb
 
 Partial Public Class Movimentos
     Inherits System.Web.UI.Page
 
-    Private permissoes, permissoesTabelasAuxiliares As Classes.Permissoes
 
     Private m_URLProcessados As Long
 
@@ -145,7 +144,7 @@ Partial Public Class Movimentos
             rowPai = sender.parent.parent
 
             Dim codigo As String
-            codigo = Val(rowPai.Cells(2).Text)
+            codigo = rowPai.Cells(2).Text
 
             Dim teste As Integer
             teste = CType(rowPai.Cells(0).FindControl("dropCodigoTipo"), DropDownList).SelectedValue
@@ -230,7 +229,7 @@ Partial Public Class Movimentos
             rowPai = sender.parent.parent
 
             Dim codigo As String
-            codigo = Val(rowPai.Cells(2).Text)
+            codigo = rowPai.Cells(2).Text
 
             Dim teste As Integer
             teste = CType(rowPai.Cells(0).FindControl("dropUnidades"), DropDownList).SelectedValue

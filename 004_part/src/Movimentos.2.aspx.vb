@@ -1,7 +1,7 @@
 Imports System
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual.Utils.Utils
+Imports LordaVex.Utils.Utils
 Imports System.Web
 Imports System.Data.Common
 Imports System.Data.SqlClient
@@ -23,14 +23,14 @@ Partial Public Class Movimentos
     ''' ASP.NET creates a new Page instance for every request, so these objects and the fields below
     ''' start fresh on each postback and keep nothing between requests.
     ''' </summary>
-    Dim Exportacao As New RVirtual.FuncoesWeb.StringWriter
-    Dim login = New RVirtual.Classes.login
-    Dim permissoes = New RVirtual.Classes.Permissoes
+    Dim Exportacao As New LordaVex.FuncoesWeb.StringWriter
+    Dim login As New LordaVex.Classes.login
+    Dim permissoes As New LordaVex.Classes.Permissoes
     ''' <summary>
     ''' This is a separate instance from permissoes, so the two permission sets can be loaded and
     ''' checked independently.
     ''' </summary>
-    Dim permissoesTabelasAuxiliares = New RVirtual.Classes.Permissoes
+    Dim permissoesTabelasAuxiliares As New LordaVex.Classes.Permissoes
 
     'FiltroCampos
     Dim FiltroValores(6) As String

@@ -14,10 +14,7 @@ Partial Public Class Movimentos
 
 #Region "Declarações Globais"
 
-    Dim login As LordaVex.Classes.login
 
-    Dim permissoes As LordaVex.Classes.Permissoes
-    Dim permissoesTabelasAuxiliares As LordaVex.Classes.Permissoes
 
 #End Region 'Declarações Globais
 

@@ -1,5 +1,5 @@
-Imports RVirtual
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex
+Imports LordaVex.DAL.OLEDB
 
 Partial Public Class Movimentos
     Inherits System.Web.UI.Page
@@ -51,7 +51,7 @@ Partial Public Class Movimentos
             End If
 
             ' Verificar a estrutura inicial
-            If LigacaoFastOLEDB.FastExecScalar("Select Codigo From MeiosMateriaisEstrutura Where Codigo='1' And Descricao='Saldo do ano anterior'") & "" = "" Then
+            If LigacaoFastOLEDB.FastExecScalar("Select Codigo From MeiosMateriaisEstrutura Where Codigo='01' And Descricao='Saldo do ano anterior'") & "" = "" Then
 
                 ' Apaga estrutura
                 Registo = "Delete From MeiosMateriaisEstrutura"
@@ -292,6 +292,7 @@ Partial Public Class Movimentos
                     & SQLMovimentosDespesas _
                     & ") As ReceitasDespesas" _
                     & IIf(CriteriosUtilizador <> "", " Where " & CriteriosUtilizador, "")
+            lblSqlFiltro.Text = "Saida In (Select Movimento From (" & SQL & ") As Filtrados Where Tipo=2)"
             SQLTotais = " SELECT 2 As Ordem, 3 As Tipo, Null As Movimento, Null As ano, Null As Data, Null As IdObjecto, Null As Descricao, Null As Contador, Null As CodigoMaterial, Null As UnidadeMovimentacao, " _
                     & "Null As QuantidadeEntrada, " _
                     & "Null As QuantidadeSaida, " _

@@ -1,8 +1,8 @@
 Imports System.Data
 Imports System.Web.UI.WebControls
-Imports RVirtual.Strings
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.Strings
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
 
 Imports System.Data.OleDb
 Imports System.IO
@@ -10,7 +10,6 @@ Imports System.IO
 Partial Public Class Movimentos
     Inherits System.Web.UI.Page
 
-    Private login As RVirtual.Classes.login
 
     ''' <summary>
     ''' These fields live only for one request because each request gets a new Page. The running
@@ -124,7 +123,7 @@ Partial Public Class Movimentos
                     '
                     CodMat = cboArmazensContas.SelectedValue
                     ' dblSaldoAcumulado is a local, so it enters this call as 0 on every row.
-                    dblSaldoAcumulado = RVirtual.FuncoesWeb.SaldoAcumuladoPreco(CodMat, lngBIAcumulado, lngBSAcumulado, dataAnterior, dtPrevDataAnterior, intTipo, dblSaldoAcumulado)
+                    dblSaldoAcumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(CodMat, lngBIAcumulado, lngBSAcumulado, dataAnterior, dtPrevDataAnterior, intTipo, dblSaldoAcumulado)
                     e.Row.Cells(5).Text = dblSaldoAcumulado
                     ' The cell was just set from a Double, so it is never empty and the formatting
                     ' always applies.
@@ -161,21 +160,21 @@ Partial Public Class Movimentos
 
     Protected Sub btnOpenOffice_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnOpenOffice.Click
         Dim strSQL, strSQLHeader As String
-        strSQL = RVirtual.Relatorios.LerSQLExportacao()
+        strSQL = LordaVex.Relatorios.LerSQLExportacao()
         ' Comparing a String with Nothing by <> treats Nothing as "", so an empty query also skips
         ' the export.
         If strSQL <> Nothing Then
-            strSQLHeader = RVirtual.Relatorios.LerSQLExportacaoHeader()
+            strSQLHeader = LordaVex.Relatorios.LerSQLExportacaoHeader()
             ' Slashes are removed from the title so it can serve as a file name, for example "A/B"
             ' becomes "AB.csv".
-            Exportacao.ExportarParaCsv(strSQL, strSQLHeader, RVirtual.Relatorios.LerTitulo().Replace("/", "") + ".csv")
+            Exportacao.ExportarParaCsv(strSQL, strSQLHeader, LordaVex.Relatorios.LerTitulo().Replace("/", "") + ".csv")
         End If
     End Sub
 
 
     Protected Sub btnExcel_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnExcel.Click
         Dim strSQL As String
-        strSQL = RVirtual.Relatorios.LerSQLExportacao()
+        strSQL = LordaVex.Relatorios.LerSQLExportacao()
         If strSQL <> Nothing Then
             Exportacao.ExportarParaExcel(strSQL, , "Movimentos")
         End If
@@ -183,7 +182,7 @@ Partial Public Class Movimentos
 
     Protected Sub btnWord_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnWord.Click
         Dim strSQL As String
-        strSQL = RVirtual.Relatorios.LerSQLExportacao()
+        strSQL = LordaVex.Relatorios.LerSQLExportacao()
         If strSQL <> Nothing Then
             Exportacao.ExportarParaWord(strSQL, , "Movimentos Receitas / Despesas")
         End If

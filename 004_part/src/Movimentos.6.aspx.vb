@@ -9,8 +9,6 @@ Partial Public Class Movimentos
     '
     'SE O NÚMERO DO ÍNDICE FOR ALTERADO TEM DE SER ALTERADO TAMBÉM OS VALORES INTEIROS CORRESPONDENTES NO SELECCIONAR REGISTO
     '
-    Private login As login
-    Private permissoes As Permissoes
 
     Protected Sub btnGravarOpoes_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnGravarOpoes.Click
         '
@@ -396,8 +394,8 @@ Partial Public Class Movimentos
                 cboCodigoMaterialDescricao.SelectedValue = grdDados.SelectedRow.Cells(9).Text.Replace("&nbsp;", "") & ""
                 ActualizacboNumeroEmpregado(Val(grdDados.SelectedRow.Cells(indexNumeroEmpregado).Text.Replace("&nbsp;", "")))
 
-                txtReceita.Text = grdDados.SelectedRow.Cells(4).Text.Replace("&nbsp;", "") & ""
-                txtDespesa.Text = grdDados.SelectedRow.Cells(3).Text.Replace("&nbsp;", "") & ""
+                txtReceita.Text = grdDados.SelectedRow.Cells(4).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
+                txtDespesa.Text = grdDados.SelectedRow.Cells(3).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
             End If
 
         End If

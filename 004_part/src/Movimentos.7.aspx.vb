@@ -272,8 +272,8 @@ TrataErro:
             If permissoes.Apagar = True Then
                 Dim strCodigo As String = e.Values(0)
                 Dim strTabela As String = cboTabela.SelectedValue
-                Dim strCampoCodigo As String = "CentroCusto"
-                Dim strCondicao As String = "CentroCusto='" & Replace(strCodigo, "'", "''") & "'"
+                Dim strCampoCodigo As String = IIf(strTabela = "Moedas", "Moeda", IIf(strTabela = "Localizacoes", "Localizacao", "Codigo"))
+                Dim strCondicao As String = strCampoCodigo & "='" & Replace(strCodigo, "'", "''") & "'"
                 ' A blank code deletes nothing. The table name must also pass NomeTabelaValido
                 ' before it is put into the statement.
                 If strCodigo <> "" AndAlso NomeTabelaValido(strTabela) Then
@@ -301,10 +301,10 @@ TrataErro:
                 ' "".
                 txtCodigoTabelaAuxiliar.Text = grdDadosTabelasAuxiliares.SelectedRow.Cells(1).Text.Replace("&nbsp;", "")
                 Dim strTabela As String = cboTabela.SelectedValue
-                Dim strCampoCodigo As String = "CentroCusto"
-                Dim strCondicao As String = "CentroCusto='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
+                Dim strCampoCodigo As String = "Codigo"
+                Dim strCondicao As String = "Codigo='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                 ' The key column depends on the table: Moeda for Moedas, Localizacao for
-                ' Localizacoes, and CentroCusto for the rest.
+                ' Localizacoes, and Codigo for the rest.
                 If strTabela = "Moedas" Then
                     strCampoCodigo = "Moeda"
                     strCondicao = "Moeda='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"

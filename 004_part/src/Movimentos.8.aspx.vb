@@ -12,7 +12,6 @@ Partial Public Class Movimentos
     Implements System.Web.SessionState.IRequiresSessionState
 
 
-    Private permissoesTabelasAuxiliares As LordaVex.Classes.Permissoes
 
     Protected Sub dropConjuncao_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim intFiltro As Integer

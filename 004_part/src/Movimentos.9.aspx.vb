@@ -2,7 +2,7 @@ Option Strict Off
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Web.UI
-Imports RVirtual
+Imports LordaVex
 Partial Class Movimentos
     Inherits System.Web.UI.Page
 

@@ -129,14 +129,6 @@ Partial Public Class Movimentos
     Public Const OBJ_ENTRADAS As Integer = 37
 
     '---------------------Objetos Globais---------------------------------
-    Dim login As LordaVex.Classes.login
-    ''' <summary>
-    ''' A new page object serves each request, so class-level fields last for one request only.
-    ''' login, the two permission objects and maxPontosDia must be set again on every postback, or
-    ''' they start as Nothing or 0.
-    ''' </summary>
-    Dim permissoes As LordaVex.Classes.Permissoes
-    Dim permissoesTabelasAuxiliares As LordaVex.Classes.Permissoes
     Dim maxPontosDia As Integer
 
     '----------------------------------------------------------------------

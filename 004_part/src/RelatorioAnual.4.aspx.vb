@@ -1,4 +1,4 @@
-Imports RVirtual.Constantes_Funcoes
+Imports LordaVex.Constantes_Funcoes
 Imports System.Data
 Imports System.Web.UI.WebControls
 
@@ -13,12 +13,12 @@ Partial Public Class RelatorioAnual
         On Error GoTo ErroCarregagrdOpcoesFiltrosCampos
 
         Dim strSQL As String
-        Dim objLigacao As New RVirtual.DAL.OLEDB.LigacaoOLEDB
+        Dim objLigacao As New LordaVex.DAL.OLEDB.LigacaoOLEDB
         Dim dtDados As New DataTable
         Dim dtCampos As New DataTable
 
         'Actualiza a ordem, para que esteja sempre sequencial
-        RVirtual.FuncoesWeb.actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intFiltro, 0, 0)
+        LordaVex.FuncoesWeb.actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intFiltro, 0, 0)
 
         strSQL = "SELECT * " _
             & "FROM ( " _
@@ -65,9 +65,9 @@ ErroCarregagrdOpcoesFiltrosCampos:
                         & " And OpcoesFiltrosLinhas.Campo='" & Replace(strCampo, "'", "''") _
                         & "' And OpcoesFiltrosLinhas.Contador=" & intContador
 
-                    RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+                    LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
-                    txtContador.Text = RVirtual.FuncoesWeb.ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
+                    txtContador.Text = LordaVex.FuncoesWeb.ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
 
                     CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
                 End If
@@ -98,9 +98,9 @@ ErroCarregagrdOpcoesFiltrosCampos:
                 lblAccao.Text = intContador
                 txtContador.Text = intContador
 
-                txtParenteses1.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses1", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
-                txtValorOpcoesFiltros.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Valor", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
-                txtParenteses2.Text = RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses2", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
+                txtParenteses1.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses1", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
+                txtValorOpcoesFiltros.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Valor", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
+                txtParenteses2.Text = LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhas", "Parenteses2", "Opcao=" & intEsta_Opcao & " And Filtro=" & intFiltro & " And Campo='" & Replace(strCampo, "'", "''") & "' And Contador=" & intContador, "")
 
                 OpcoesFiltrosCamposEdicao(False, True, 0)
             End If
@@ -182,7 +182,7 @@ ErroCarregagrdOpcoesFiltrosCampos:
 
                 objLinha = sender.parent.parent
 
-                strIdioma = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("" _
+                strIdioma = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("" _
                     & "SELECT Idioma From logUtilizadores " _
                     & "Where Contador = (SELECT Max(Contador) As Num FROM logUtilizadores WHERE logUtilizadores.NumeroEmpregado=" & System.Web.HttpContext.Current.Session("NumeroEmpregado") & ")") & ""
 
@@ -194,7 +194,7 @@ ErroCarregagrdOpcoesFiltrosCampos:
                 strSQL = strSQL & " Where OpcoesCampos.Opcao = " & intEsta_Opcao
                 strSQL = strSQL & " Order By Campo"
 
-                dtDadosCampos = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+                dtDadosCampos = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
                 For intCont = 0 To dtDadosCampos.Rows.Count - 1
                     If dtDadosCampos.Rows(intCont).Item("Descricao") = "" Then
@@ -251,14 +251,14 @@ ErroCarregagrdOpcoesFiltrosCampos:
                 & " And OpcoesFiltrosLinhas.Campo='" & Replace(strCampo, "'", "''") _
                 & "' And OpcoesFiltrosLinhas.Contador=" & intContador
 
-            lngResultado = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+            lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
             strSQL = "Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Campo='" & Replace(strAux, "'", "''") _
                 & "' Where OpcoesFiltrosLinhasValores.Filtro=" & intFiltro _
                 & " And OpcoesFiltrosLinhasValores.Campo='" & Replace(strCampo, "'", "''") _
                 & "' And OpcoesFiltrosLinhasValores.Contador=" & intContador
 
-            lngResultado = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+            lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
             CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
 
@@ -283,7 +283,7 @@ ErroCarregagrdOpcoesFiltrosCampos:
                 & " FROM FixaFiltrosOperadores" _
                 & " Order By Codigo"
 
-                dtDados = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+                dtDados = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
                 For intCont = 0 To dtDados.Rows.Count - 1
                     If dtDados.Rows(intCont).Item("Descricao") = "" Then
@@ -326,9 +326,9 @@ ErroCarregagrdOpcoesFiltrosCampos:
                     & "' And OpcoesFiltrosLinhas.Contador=" & intContador _
                     & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
 
-                RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
+                LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
-                txtContador.Text = RVirtual.FuncoesWeb.ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
+                txtContador.Text = LordaVex.FuncoesWeb.ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
                 CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
 
             Else
@@ -360,7 +360,7 @@ ErroCarregagrdOpcoesFiltrosCampos:
                 & " FROM FixaFiltrosCondicoes" _
                 & " Order By Codigo"
 
-                dtDados = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
+                dtDados = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strSQL)
 
                 For intCont = 0 To dtDados.Rows.Count - 1
                     If dtDados.Rows(intCont).Item("Descricao") = "" Then

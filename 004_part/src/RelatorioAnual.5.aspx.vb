@@ -1,7 +1,7 @@
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 
 Partial Public Class RelatorioAnual
     Inherits System.Web.UI.Page
@@ -344,7 +344,7 @@ Partial Public Class RelatorioAnual
                         ", OpcoesFiltrosLinhas.Valor='" & txtValorOpcoesFiltros.Text.Replace("&nbsp;", "").Replace("'", "''") & "'" & _
                         ", OpcoesFiltrosLinhas.Parenteses2=" & _
                         IIf(txtParenteses2.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses2.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
-                        " Where OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Campo='" & strCampoDB.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intNovoContador & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao & ""
+                        " Where OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Campo='" & strCampoDB.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intLinhaContador & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao & ""
             DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSQL)
             '*********************************************************************************
             'Ordena linhas de filtros

@@ -2,8 +2,8 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Data
 Imports Participacao
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.DAL.OLEDB
 
 Partial Public Class RelatorioAnual
 Inherits System.Web.UI.Page

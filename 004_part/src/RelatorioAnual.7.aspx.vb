@@ -60,19 +60,20 @@ Partial Public Class RelatorioAnual
         Dim sSQL As String = ""
         Dim TipoExec As Integer
         Dim sErro As String
+        Dim rowGrid As GridViewRow = sender.parent.parent
 
         Try
-            If grdDadosRelatorio.SelectedRow.Cells(1).Text.Replace("&nbsp;", "") <> "" Then
+            If rowGrid.Cells(1).Text.Replace("&nbsp;", "") <> "" Then
                 If permissoes.Apagar Then
-                    nNaturezaMovimento = grdDadosRelatorio.SelectedRow.Cells(5).Text.Replace("&nbsp;", "")
-                    nTipoMovimento = grdDadosRelatorio.SelectedRow.Cells(6).Text.Replace("&nbsp;", "")
-                    sCodigoMaterial = grdDadosRelatorio.SelectedRow.Cells(7).Text.Replace("&nbsp;", "")
+                    nNaturezaMovimento = rowGrid.Cells(6).Text.Replace("&nbsp;", "")
+                    nTipoMovimento = rowGrid.Cells(5).Text.Replace("&nbsp;", "")
+                    sCodigoMaterial = rowGrid.Cells(7).Text.Replace("&nbsp;", "")
                     If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") <> 0 Then
                         strLimp = "'"
                     Else
                         strLimp = "#"
                     End If
-                    dtData = grdDadosRelatorio.SelectedRow.Cells(0).Text.Replace("&nbsp;", "")
+                    dtData = rowGrid.Cells(8).Text.Replace("&nbsp;", "")
                     TipoExec = ValidaMesAberto(dtData, dtData, sErro)
                     If TipoExec = 2 Then
                         lblMsg.Text = sErro
@@ -89,7 +90,6 @@ Partial Public Class RelatorioAnual
                         lblAccao.Text = ""
                     End If
 
-                    nTipoMovimento = grdDadosRelatorio.SelectedRow.Cells(9).Text.Replace("&nbsp;", "")
                     If nTipoMovimento = 0 Then
                         sSQL = "Select Top 1 MeiosMateriaisEntradas.Entrada From MeiosMateriaisEntradas " &
                         " WHERE MeiosMateriaisEntradas.TipoEntrada=" & nNaturezaMovimento &
@@ -215,7 +215,12 @@ Partial Public Class RelatorioAnual
     End Sub
 
     Protected Sub btnAlterarRegisto_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnAlterarRegisto.Click
-
+        ' Saves the amount of the movement CarregaEdicao loaded: lines of its rubric and date, of type lblTipoMovimento, entry or exit (lblTipo 1).
+        Dim strMovimento As String = IIf(Val(lblTipo.Text) = 1, "Saida", "Entrada")
+        Dim txtValor As TextBox = IIf(txtPagamentosAnual.Visible, txtPagamentosAnual, IIf(strMovimento = "Saida", txtDespesa, txtReceita))
+        If txtData.Text = "" Then Exit Sub
+        Dim sSQL As String = "Update MeiosMateriais#sLinhas Set Preco=? Where CodigoMaterial=? And Data=? And Armazem='1' And # In (Select # From MeiosMateriais#s Where Tipo#=? And Armazem='1')"
+        If LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sSQL.Replace("#", strMovimento), Val(txtValor.Text.Replace(",", ".")), cboCodigoMaterialDescricao.SelectedValue, CDate(txtData.Text), CInt(Val(lblTipoMovimento.Text))) > 0 Then CarregaGrelha()
     End Sub
 
 End Class

@@ -1,8 +1,8 @@
 Imports Microsoft.VisualBasic
 Imports System.Data.OleDb
 Imports System.Web.UI.WebControls
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.DAL.OLEDB
 
 Partial Public Class RelatorioAnual
     Inherits System.Web.UI.Page
@@ -20,7 +20,7 @@ Partial Public Class RelatorioAnual
 
     'Reamostrar a grelha após um comando "command" do utilizador
     Private Sub CarregaGrelhaEdit()
-        Dim objConn As RVirtual.DAL.OLEDB.LigacaoOLEDB
+        Dim objConn As LordaVex.DAL.OLEDB.LigacaoOLEDB
         Dim dtDados As DataTable
         Dim dtDados2 As DataTable
 
@@ -34,7 +34,7 @@ Partial Public Class RelatorioAnual
         Dim dataInicio As Date
 
         'Instancia a Classe 
-        objConn = New RVirtual.DAL.OLEDB.LigacaoOLEDB
+        objConn = New LordaVex.DAL.OLEDB.LigacaoOLEDB
 
         dtDados = New DataTable
         dtDados2 = New DataTable
@@ -62,7 +62,7 @@ Partial Public Class RelatorioAnual
                 ValoresFiltro(6, 0) = txtFiltroValor6.Text
                 ValoresFiltro(6, 1) = txtFiltroData6.Text
                 'Constroi a "pedaço" do SQL para cada filtro
-                strFiltro = RVirtual.FuncoesWeb.CriaFiltro2(txtFiltro.SelectedValue, ValoresFiltro, "", "")
+                strFiltro = LordaVex.FuncoesWeb.CriaFiltro2(txtFiltro.SelectedValue, ValoresFiltro, "", "")
                 If strFiltro <> "" Then
                     If InStr(LerWebConfig("ConnStr"), "sqloledb") <> 0 Then
                         'Corrige o facto de alguns SQLs de acesso guardados na BD, usarem o caracter "#" em vez de ' para datas, o que é incompativel com o SQLServer
@@ -72,7 +72,7 @@ Partial Public Class RelatorioAnual
             End If
 
             If strFiltro <> "" Then
-                strResultado = RVirtual.FuncoesWeb.lerfiltroSeleccionado(txtFiltro.Text, txtFiltroValor1.Text, txtFiltroData1.Text, txtFiltroValor2.Text, txtFiltroData2.Text, txtFiltroValor3.Text, txtFiltroData3.Text, txtFiltroValor4.Text, txtFiltroData4.Text, txtFiltroValor5.Text, txtFiltroData5.Text, txtFiltroValor6.Text, txtFiltroData6.Text, "")
+                strResultado = LordaVex.FuncoesWeb.lerfiltroSeleccionado(txtFiltro.Text, txtFiltroValor1.Text, txtFiltroData1.Text, txtFiltroValor2.Text, txtFiltroData2.Text, txtFiltroValor3.Text, txtFiltroData3.Text, txtFiltroValor4.Text, txtFiltroData4.Text, txtFiltroValor5.Text, txtFiltroData5.Text, txtFiltroValor6.Text, txtFiltroData6.Text, "")
                 If strResultado.Split(";")(2) <> "" Then
                     dataInicio = strResultado.Split(";")(2)
                 End If
@@ -181,7 +181,7 @@ Partial Public Class RelatorioAnual
                 If lblDataInicioAno.Text <> "" Then
                     DataInicio = CDate(lblDataInicioAno.Text)
                 Else
-                    DataInicio = RVirtual.FuncoesWeb.FormataStrData("01-01-" & Year(CDate(e.Row.DataItem("Data"))), "#")
+                    DataInicio = LordaVex.FuncoesWeb.FormataStrData("01-01-" & Year(CDate(e.Row.DataItem("Data"))), "#")
                 End If
 
                 If Val(e.Row.Cells(e.Row.Cells.Count - 3).Text.Replace("&nbsp;", "")) = 1 Then
@@ -191,7 +191,7 @@ Partial Public Class RelatorioAnual
                 End If
 
                 strTextoBotao = "1"
-                Acumulado = RVirtual.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, bData2, bData1, DataInicio, CDate(e.Row.DataItem("Data")), Tipo, Acumulado)
+                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, bData2, bData1, DataInicio, CDate(e.Row.DataItem("Data")), Tipo, Acumulado)
 
                 e.Row.Cells(5).Text = Acumulado
                 If e.Row.Cells(5).Text.Replace("&nbsp;", "") <> "" Then

@@ -40,20 +40,20 @@ Partial Public Class RelatorioAnual
       End If
       ' Type 10 marks forecasts and type 11 annual-report movements. The queries below filter on
       ' these codes, so the rows are seeded if missing.
-      If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisMovimentosTipos.TipoEntrada=10", 0) = 0 Then
+      If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisEntradasTipos.TipoEntrada=10", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisEntradasTipos(TipoEntrada, Descricao) Values(10, 'Previsões')"
         r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
-      If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisMovimentosTipos.TipoEntrada=11", 0) = 0 Then
+      If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisEntradasTipos.TipoEntrada=11", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisEntradasTipos(TipoEntrada, Descricao) Values(11, 'Relatório anual')"
         r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       If LerCampoTabela("FixaMeiosMateriaisSaidasTipos", "TipoSaida", "FixaMeiosMateriaisSaidasTipos.TipoSaida=10", 0) = 0 Then
-        strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaidas, Descricao, Activo) Values(10, 'Previsões', -1)"
+        strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaida, Descricao, Activo) Values(10, 'Previsões', -1)"
         r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       If LerCampoTabela("FixaMeiosMateriaisSaidasTipos", "TipoSaida", "FixaMeiosMateriaisSaidasTipos.TipoSaida=11", 0) = 0 Then
-        strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaidas, Descricao, Activo) Values(11, 'Relatório anual', -1)"
+        strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaida, Descricao, Activo) Values(11, 'Relatório anual', -1)"
         r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       strSqlFiltro = ""

@@ -133,7 +133,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                     intDiaSemana = Weekday(dtAux)
                 End If
 
-                If InStr(strDiasCalendarios, CStr(intDiaSemana)) = 0 Then
+                If InStr(", " & strDiasCalendarios & ",", ", " & intDiaSemana & ",") = 0 Then
                     strDiasCalendarios = strDiasCalendarios & IIf(strDiasCalendarios = "", "", ", ") & intDiaSemana
                 End If
 

@@ -83,7 +83,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 If StrFiltroCriterios.Split(";")(2) <> "" Then
                     StrWhereExtras = "qryPontoRefCruzadaExtras.DataE >= " & StrTipoCampoData & Format(CDate(StrFiltroCriterios.Split(";")(2)), "yyyy-MM-dd") & StrTipoCampoData
                 Else
-                    StrFiltroCriterios = ""
+                    StrWhereExtras = ""
                 End If
 
                 If StrFiltroCriterios.Split(";")(3) <> "" Then

@@ -1,10 +1,10 @@
 Imports Microsoft.VisualBasic
 Imports System.Drawing
 Imports System.Web.UI.WebControls
-Imports RVirtual
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex
+Imports LordaVex.DAL.OLEDB
 Imports ClsPrincipal
-Imports RVirtual.DAL
+Imports LordaVex.DAL
 
 Partial Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page
@@ -52,7 +52,7 @@ Partial Class Controlo1CentroCustoCategoria
 
             DataFim = lblDataFim.Text
 
-            z1 = diasUteisPrimeiraSemana(DataFim)
+            z1 = diasUteisPrimeiraSemana(CDate(lblDataInicio.Text))
 
             ' Only a partial first week can be changed. A result of 6 or 0 stops here with a blue
             ' message, before any database write.

@@ -1,6 +1,6 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 
 Partial Public Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page
@@ -85,6 +85,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 If e.Row.Cells(1).Text.Replace("&nbsp;", "") = "" Then
                     Exit Sub
                 End If
+                intNumEmpregado = e.Row.DataItem("Núm")
 
                 e.Row.Cells(intBase - 2).Text = Format(CDate(e.Row.DataItem("Data")), "ddd")
                 '            // Linha das Datas
@@ -215,7 +216,7 @@ Partial Public Class Controlo1CentroCustoCategoria
     End Sub
 
     ''' <summary>
-    ''' This loads only codes -30 to -35. Other codes at or below -21 are ignored, and any code
+    ''' This loads codes -30 to -35 and the punch colours 0 to -7 (lngCor0 to lngCor7). Any code
     ''' absent from the table keeps colour 0. It always returns True.
     ''' </summary>
     Function InicializarCoresValidacao() As Boolean
@@ -240,6 +241,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 lngCor35 = CLng(dataTableAuxiliar.Rows(intTemp - 1)(1))
             End If
         Next
+        For Each r As DataRow In DAL.OLEDB.LigacaoFastOLEDB.FastExecReader("Select Codigo, Cor From CoresGrelha Where Codigo Between ? And ?", -7, 0).Rows : CallByName(Me, "lngCor" & -r(0), CallType.Let, CLng(r(1))) : Next
         Return True
     End Function
 
@@ -254,7 +256,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         Try
             '    // ------------------------------------------------------------
             '    // Escolhe opção de filtros fixos (65535) ou do utilizador (login)
-            If RVirtual.FuncoesWeb.LerCampoTabela("OpcoesFiltros", "Opcao", "Opcao=" & intEsta_Opcao & " And OpcoesFiltros.Web<>-1 And Descricao='Centro Custo'", "") = "" Then
+            If LordaVex.FuncoesWeb.LerCampoTabela("OpcoesFiltros", "Opcao", "Opcao=" & intEsta_Opcao & " And OpcoesFiltros.Web<>-1 And Descricao='Centro Custo'", "") = "" Then
                 lngNum = FuncoesWeb.ProximoNumero("Filtro", "OpcoesFiltros", 1, "", 0, 1)
                 DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into OpcoesFiltros(Filtro, Opcao, Descricao, FiltroDefault, Web) " & " values(" & lngNum & " , " & intEsta_Opcao & ", 'Centro Custo', 0, -1)")
                 DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into OpcoesFiltrosLinhas(Filtro, Contador, Opcao, Condicao, Campo, Valor, Conjuncao) " & " values(" & lngNum & ", 1 , " & intEsta_Opcao & ", 6, 'CentroCusto', '?', 0)")

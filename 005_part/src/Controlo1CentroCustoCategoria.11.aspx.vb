@@ -2,9 +2,9 @@ Imports System.Data.OleDb
 Imports System.Web.UI.WebControls
 Imports System.Web.HttpContext
 Imports System.Web.UI
-Imports RVirtual
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
 
 Partial Public Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page

@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 
 Partial Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page

@@ -2,8 +2,8 @@ Imports System.Data
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
-Imports RVirtual.FuncoesWeb
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.FuncoesWeb
 
 Partial Public Class Controlo1CentroCustoCategoria
 	Inherits System.Web.UI.Page

@@ -5,8 +5,8 @@ Imports System.Data
 Imports System.Drawing
 Imports System.Web
 Imports System.Web.UI.WebControls
-Imports RVirtual
-Imports RVirtual.Classes
+Imports LordaVex
+Imports LordaVex.Classes
 
 Partial Public Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page

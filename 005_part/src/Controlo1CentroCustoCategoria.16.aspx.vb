@@ -1,9 +1,9 @@
 Imports System.Data
 Imports System.Data.OleDb
 
-Imports RVirtual.DAL.OLEDB
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
-Imports RVirtual.FuncoesWeb
+Imports LordaVex.DAL.OLEDB
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.FuncoesWeb
 
 Partial Public Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page
@@ -89,6 +89,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         Dim strCharInicio As String
 
         Try
+            For Each k As Object In New ArrayList(e.Values.Keys) : e.Values(k) = IIf(e.Values(k) & "" = "&nbsp;", Nothing, e.Values(k)) : Next ' empty cells as Nothing, as .NET gives them
             'Verificar se está bloqueado
             If e.Values(0) = Nothing Then Exit Sub
 

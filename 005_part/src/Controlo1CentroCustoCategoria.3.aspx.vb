@@ -35,6 +35,10 @@ Partial Public Class Controlo1CentroCustoCategoria
         'Configurar Cores Grelha de Créditos
         '############################################################
         InicializarCoresValidacao()
+        dtDataInicioProcessamento = Variaveis.LerDataInicioProcessamento
+        For Each r As DataRow In LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader("Select CodigoFalta From Faltas Where TipoFalta=?", 4).Rows : strCodigosFaltaCompensacao &= IIf(strCodigosFaltaCompensacao = "", "(", ",") & r(0) : Next
+        If strCodigosFaltaCompensacao <> "" Then strCodigosFaltaCompensacao &= ")"
+        If FuncoesWeb.TemCampo("FixaTiposHora", "Meses") Then lblPeriodicidadeCompensacao.Text = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select FixaTiposHora.Meses From FixaTiposHora Where FixaTiposHora.TipoHora=?", 6) & "")
         '############################################################
 
         blnOcultarHoras = FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" & intEsta_Opcao & " And OpcoesCampos.Campo Like '%Horas'", -1)

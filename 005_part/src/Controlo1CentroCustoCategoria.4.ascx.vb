@@ -1,15 +1,14 @@
 Imports System.Data
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports RVirtual.Classes
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
-Imports RVirtual.FuncoesWeb
+Imports LordaVex.Classes
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.FuncoesWeb
 
 Partial Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page
 
 #Region "Variaveis Globais"
-    Public Const indexFaltasExtrasPontogrdIdObjecto As Int32 = 24
 #End Region
 
 #Region "Propriedades"
@@ -281,6 +280,7 @@ Partial Class Controlo1CentroCustoCategoria
 
         Try
 
+            For Each k As Object In New ArrayList(e.Values.Keys) : e.Values(k) = IIf(e.Values(k) & "" = "&nbsp;", Nothing, e.Values(k)) : Next ' empty cells as Nothing, as .NET gives them
             'Verifica se é evento gerado aquando da importação do ficheiro de justificação de faltas ou extras
             If e.Values.Item(6) = Nothing Then
                 Exit Sub

@@ -84,73 +84,6 @@ Partial Public Class Controlo1CentroCustoCategoria
             strSqlFiltro = FuncoesWeb.StrTran(strSqlFiltro, " CentroCusto ", " qryHorasNormaisMinutosTotalDia.CentroCusto ", 0, 0)
             strSqlFiltro = FuncoesWeb.StrTran(strSqlFiltro, " Categoria ", " qryHorasNormaisMinutosTotalDia.Categoria ", 0, 0)
             strSqlFiltro = FuncoesWeb.StrTran(strSqlFiltro, " NumeroEmpregado ", " qryHorasNormaisMinutosTotalDia.NumeroEmpregado ", 0, 0)
-            ' Str pads the number to ten characters, right-aligned, so 42 becomes eight spaces,
-            ' "42", " - " and the name.
-            Dim strSql As String = "Select Null As CentroCusto, Null As Categoria, Str(qryHorasNormaisMinutosTotalDia.NumeroEmpregado) + ' - ' + qryHorasNormaisMinutosTotalDia.Nome AS Empregado,"
-            intModoControlo = Val(LigacaoFastOLEDB.FastExecScalar("Select Max(qryHorasNormaisMinutosTotalDia.UnidadeTempo) From (" & strSqlHorasMinutosNormaisExtrasTotalDia & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.Categoria='" & Replace(lblCategoria.Text, "'", "''") & "'") & "")
-            ' Every CampoN is emitted either as an expression or as Null, so the result always has
-            ' Campo1 to Campo6 in the same order. A txtCampoN title is set only when its column is
-            ' computed.
-            If dblTemCampo1 Then
-                ' Balance in whole shifts, using integer division: extras 960 minus faltas 480
-                ' over a 480-minute shift gives 1, and 900 minus 480 gives 0.
-                strSql &= " ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno)) As Campo1,"
-                txtCampo1 = txtTituloLinha0
-            Else
-                strSql &= " Null As Campo1,"
-            End If
-            If dblTemCampo2 Then
-                ' Expected shifts for the month minus the bank balance, floored at 0, then minus
-                ' one shift for each sick/holiday day's minutes. With 22 expected, a balance of 2
-                ' and two 480-minute days on 480-minute shifts, the result is 18.
-                strSql &= " (Case When ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno)) > IsNull(Max(qryHorasNormaisMinutosTotalDia.HorasTurnosMes),0) Then 0 Else (IsNull(Max(qryHorasNormaisMinutosTotalDia.HorasTurnosMes),0) - ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno))) End) -Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End) As Campo2,"
-                txtCampo2 = txtTituloLinha2
-            Else
-                strSql &= " Null As Campo2,"
-            End If
-            If dblTemCampo3 Then
-                ' Value 2 produces shift counts; any other value produces H:MM text.
-                If intModoControlo = 2 Then
-                    strSql &= " Sum(qryHorasNormaisMinutosTotalDia.NumeroHorarios-(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End)) As Campo3,"
-                Else
-                    ' H:MM text. 605 minutes gives a no-break space plus "10:05". Right(...,4)
-                    ' keeps at most four characters before the colon, and the minutes part is
-                    ' always two digits.
-                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)%60 As Char)),2)) As Campo3,"
-
-                End If
-                txtCampo3 = txtTituloLinha3
-            Else
-                strSql &= " Null As Campo3,"
-            End If
-            If dblTemCampo4 Then
-                If intModoControlo = 2 Then
-                    ' Shift-count mode adds the day tolerance and divides each day on its own
-                    ' before summing. For example, 450+30 over 480 counts 1 for that day. The H:MM
-                    ' branch below leaves the tolerance out.
-                    strSql &= " Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno) As Campo4,"
-                Else
-                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))%60 As Char)),2)) As Campo4,"
-
-                End If
-                txtCampo4 = txtTituloLinha4
-            Else
-                strSql &= " Null As Campo4,"
-            End If
-            If dblTemCampo5 Then
-                If intModoControlo = 2 Then
-                    strSql &= " Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno) As Campo5,"
-                Else
-                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))%60 As Char)),2)) As Campo5,"
-
-                End If
-                txtCampo5 = txtTituloEfectuadasComputadasBH
-            Else
-                strSql &= " Null As Campo5,"
-            End If
-            ' Campo6 is always Null, which keeps the column list fixed.
-            strSql &= " Null As Campo6,"
-
 
             If Not lblDataInicio.Text = "" Then
                 datProcessamento = CDate(lblDataInicio.Text)
@@ -219,6 +152,73 @@ Partial Public Class Controlo1CentroCustoCategoria
                 " Max(qryHorasNormaisMinutos.FolgaPrimeiraSemana) As FolgaPrimeiraSemana, Max(qryHorasNormaisMinutos.FolgaUltimaSemana) As FolgaUltimaSemana" &
                 " FROM (" & strSqlHorasMinutosNormais & ") As qryHorasNormaisMinutos" &
                 " Group By qryHorasNormaisMinutos.CentroCusto, qryHorasNormaisMinutos.Categoria, qryHorasNormaisMinutos.NumeroEmpregado, qryHorasNormaisMinutos.Nome, qryHorasNormaisMinutos.Data, qryHorasNormaisMinutos.UnidadeTempo, qryHorasNormaisMinutos.NumeroHorarios, qryHorasNormaisMinutos.MinutosToleranciaDia"
+            ' Str pads the number to ten characters, right-aligned, so 42 becomes eight spaces,
+            ' "42", " - " and the name.
+            Dim strSql As String = "Select Null As CentroCusto, Null As Categoria, Str(qryHorasNormaisMinutosTotalDia.NumeroEmpregado) + ' - ' + qryHorasNormaisMinutosTotalDia.Nome AS Empregado,"
+            intModoControlo = Val(LigacaoFastOLEDB.FastExecScalar("Select Max(qryHorasNormaisMinutosTotalDia.UnidadeTempo) From (" & strSqlHorasMinutosNormaisExtrasTotalDia & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.Categoria='" & Replace(lblCategoria.Text, "'", "''") & "'") & "")
+            ' Every CampoN is emitted either as an expression or as Null, so the result always has
+            ' Campo1 to Campo6 in the same order. A txtCampoN title is set only when its column is
+            ' computed.
+            If dblTemCampo1 Then
+                ' Balance in whole shifts, using integer division: extras 960 minus faltas 480
+                ' over a 480-minute shift gives 1, and 900 minus 480 gives 0.
+                strSql &= " ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno)) As Campo1,"
+                txtCampo1 = txtTituloLinha0
+            Else
+                strSql &= " Null As Campo1,"
+            End If
+            If dblTemCampo2 Then
+                ' Expected shifts for the month minus the bank balance, floored at 0, then minus
+                ' one shift for each sick/holiday day's minutes. With 22 expected, a balance of 2
+                ' and two 480-minute days on 480-minute shifts, the result is 18.
+                strSql &= " (Case When ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno)) > IsNull(Max(qryHorasNormaisMinutosTotalDia.HorasTurnosMes),0) Then 0 Else (IsNull(Max(qryHorasNormaisMinutosTotalDia.HorasTurnosMes),0) - ((Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosExtras As Int))-Max(Cast(qryHorasNormaisMinutosTotalDia.BHMinutosFaltas As Int)))/Max(qryHorasNormaisMinutosTotalDia.MinutosTurno))) End) -Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End) As Campo2,"
+                txtCampo2 = txtTituloLinha2
+            Else
+                strSql &= " Null As Campo2,"
+            End If
+            If dblTemCampo3 Then
+                ' Value 2 produces shift counts; any other value produces H:MM text.
+                If intModoControlo = 2 Then
+                    strSql &= " Sum(qryHorasNormaisMinutosTotalDia.NumeroHorarios-(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End)) As Campo3,"
+                Else
+                    ' H:MM text. 605 minutes gives a no-break space plus "10:05". Right(...,4)
+                    ' keeps at most four characters before the colon, and the minutes part is
+                    ' always two digits.
+                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)%60 As Char)),2)) As Campo3,"
+
+                End If
+                txtCampo3 = txtTituloLinha3
+            Else
+                strSql &= " Null As Campo3,"
+            End If
+            If dblTemCampo4 Then
+                If intModoControlo = 2 Then
+                    ' Shift-count mode adds the day tolerance and divides each day on its own
+                    ' before summing. For example, 450+30 over 480 counts 1 for that day. The H:MM
+                    ' branch below leaves the tolerance out.
+                    strSql &= " Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno) As Campo4,"
+                Else
+                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))%60 As Char)),2)) As Campo4,"
+
+                End If
+                txtCampo4 = txtTituloLinha4
+            Else
+                strSql &= " Null As Campo4,"
+            End If
+            If dblTemCampo5 Then
+                If intModoControlo = 2 Then
+                    strSql &= " Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno) As Campo5,"
+                Else
+                    strSql &= " (Right('" & ChrW(160) & "' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(Sum(IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))%60 As Char)),2)) As Campo5,"
+
+                End If
+                txtCampo5 = txtTituloEfectuadasComputadasBH
+            Else
+                strSql &= " Null As Campo5,"
+            End If
+            ' Campo6 is always Null, which keeps the column list fixed.
+            strSql &= " Null As Campo6,"
+
             'Calculo Turnos teóricos
 
             strSql &= " Max(qryHorasNormaisMinutosTotalDia.Validado) As Validado, 2 As Tipo, qryHorasNormaisMinutosTotalDia.CentroCusto As CentroCusto1, qryHorasNormaisMinutosTotalDia.Categoria As Categoria1, qryHorasNormaisMinutosTotalDia.NumeroEmpregado As NumeroEmpregado1," &

@@ -1,9 +1,9 @@
-Imports RVirtual.FuncoesWeb
-Imports RVirtual.Classes
+Imports LordaVex.FuncoesWeb
+Imports LordaVex.Classes
 
 Imports System.Web.UI.WebControls
 Imports System.Data
-Imports RVirtual.DAL.OLEDB.LigacaoFastOLEDB
+Imports LordaVex.DAL.OLEDB.LigacaoFastOLEDB
 
 
 
@@ -115,7 +115,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             " And Mes=" & IIf(intMes = 1, 12, intMes - 1)
                 Dim FeriaisTrabUltSemanaMesAnterior As Integer
                 Dim FeriaisTrabPrimSemanaMesAnterior As Integer
-                Dim FeriaisTrabUltSemanaMes As Integer
+                Dim FeriaisTrabUltSemanaMes As Integer = 0
                 ' A returned employee number above 0 means the row exists. This relies on employee
                 ' numbers being positive.
                 If Val("" & FastExecScalar(strsqlAux)) > 0 Then
@@ -262,7 +262,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                     If Not IsDBNull(dtpessoal.Rows(i)("MinutosTurno")) Then
                         ' Builds a clock time from the shift minutes. For example, 480 becomes
                         ' 08:00, the duration stored in Horas.
-                        dtHoraTurno = dtpessoal.Rows(i)("MinutosTurno") / 60 & ":" & dtpessoal.Rows(i)("MinutosTurno") Mod 60
+                        dtHoraTurno = dtpessoal.Rows(i)("MinutosTurno") \ 60 & ":" & dtpessoal.Rows(i)("MinutosTurno") Mod 60
                         vData = Format(dtHoraTurno, "HH:mm")
                         If InStr(LerWebConfig("ConnStr"), "sqloledb") <> 0 Then
                             ' For SQL Server, the time is stored as a datetime on the 1899-12-30

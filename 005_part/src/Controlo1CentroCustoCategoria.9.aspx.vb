@@ -1,5 +1,5 @@
-Imports RVirtual
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex
+Imports LordaVex.DAL.OLEDB
 Imports System.Data.OleDb
 Imports System.Web.UI.WebControls
 

@@ -1,5 +1,5 @@
-Imports RVirtual
-Imports RVirtual.DAL.OLEDB
+Imports LordaVex
+Imports LordaVex.DAL.OLEDB
 Imports System.Web.UI.WebControls
 
 Partial Public Class Controlo1CentroCustoCategoria

@@ -320,11 +320,7 @@ Partial Public Class Controlo1CentroCustoCategoria
     ''' </summary>
     Private RefrescarGrelha As Boolean
 
-    ''' <summary>
-    ''' This is Nothing until assigned. Comparing it with = treats Nothing like an empty string, but
-    ''' calling a method on it throws.
-    ''' </summary>
-    Private strHoraVazia As String
+    Private strHoraVazia As String = "____"
     ''' <summary>
     ''' Before assignment this holds DateTime.MinValue, not Nothing, because DateTime is a value
     ''' type. Checks for an unset value have to compare against MinValue.

@@ -339,13 +339,13 @@ saida_leitura:
         pnlHorariosPeriodos.Visible = False
         grdDadosCentrosCusto.Visible = True
 
-        Me.CarregaGrelhaCentrosCusto(strCriterio)
+        Me.CarregaGrelhaCentrosCusto(strCriterio, False)
 
         If strFiltroWhere1 <> "" Then
             pnlCategorias.Visible = True
 
             strCriterio = strCriterio & IIf(strFiltroWhere1 <> "", " And ", "") & strFiltroWhere1
-            Me.CarregaGrelhaCategorias(strCriterio)
+            Me.CarregaGrelhaCategorias(strCriterio, False)
 
             If strFiltroWhere2 <> "" Then
                 pnlPessoal.Visible = True
@@ -355,7 +355,7 @@ saida_leitura:
                 lblCategoria.Text = strFiltroWhere2.Replace("Categoria = ", "")
                 lblCategoria.Text = lblCategoria.Text.Replace("'", "")
 
-                Me.CarregaGrelhaPessoal(strCriterio)
+                Me.CarregaGrelhaPessoal(strCriterio, False)
 
             End If
         End If
@@ -416,7 +416,7 @@ saida_leitura:
         grdDadosCentroCusto.Visible = True
 
 
-        Me.CarregaGrelhaCentroCusto(strCriterio)
+        Me.CarregaGrelhaCentroCusto(strCriterio, False)
 
     End Sub
 

@@ -160,7 +160,7 @@ Partial Class relatorios_rptHorariosPessoal
 
                         ' Holidays, Sundays (1) and Saturdays (7) get colour 255 for the text, and
                         ' 0 otherwise.
-                        If LordaVex.FuncoesWeb.DiaFeriado(FirstDayofMonth, "*", Feriados, intTotFeriados) Or Weekday(FirstDayofMonth, FirstDayOfWeek.Sunday) = 1 Or Weekday(FirstDayofMonth, FirstDayOfWeek.Sunday) = 7 Then
+                        If LordaVex.FuncoesWeb.DiaFeriado(FirstDayofMonth, "*", Feriados, intTotFeriados) Or Weekday(FirstDayofMonth, vbSunday) = 1 Or Weekday(FirstDayofMonth, vbSunday) = 7 Then
                             lngCor1 = 255
                         Else
                             lngCor1 = 0

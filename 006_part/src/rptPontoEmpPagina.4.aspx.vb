@@ -4,10 +4,14 @@ Imports System.Data.OleDb
 
 Imports System.Drawing
 Imports System.Web.UI.WebControls
-Imports RVirtual
+Imports LordaVex
 
 Partial Class relatorios_rptPontoEmpPagina
     Inherits System.Web.UI.Page
+
+    Private lngNumeroFuncionarioAnterior As Long
+    Private strNomeFuncionarioAnterior, strCentroCusto, strOficina, strHorarioAnterior, sacAux As String
+    Private dtDataFeriado As Date
 
     ''' <summary>
     ''' Formats each grid row as it binds. Page fields such as lngNumeroFuncionarioAnterior,
@@ -199,7 +203,7 @@ Partial Class relatorios_rptPontoEmpPagina
                                 strMaximoBHMes = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar(strExec) & ""
                                 If strMaximoBHMes <> "" Then dateHoraMaxima = CDate(strMaximoBHMes)
                                 dateInicioIntervalo = CDate(sacAux)
-                                If dateInicioIntervalo > dateHoraMaxima Then
+                                If strMaximoBHMes <> "" And dateInicioIntervalo > dateHoraMaxima Then
                                     sacAux = Format(dateHoraMaxima, "HH:mm")
                                 End If
                             End If

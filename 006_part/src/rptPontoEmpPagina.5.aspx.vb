@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports System.Data
 Imports System
 Imports Microsoft.VisualBasic
-Imports RVirtual
+Imports LordaVex
 
 Partial Class relatorios_rptPontoEmpPagina
     Inherits System.Web.UI.Page
@@ -23,6 +23,18 @@ Partial Class relatorios_rptPontoEmpPagina
     '************************************Botão Alternado
     '************************************Fim Botão Alternado
 
+
+    ' Sheets 1 to 96 have no routines of their own: Imprimir puts sheet N's controls in sheet 97's
+    ' fields (the grid takes grdDados97's RowDataBound handler along), runs Cabecalho97 and
+    ' CarregaGrelha97, then gives sheet 97 its own controls back with Folha(97).
+    Private Sub Folha(ByVal n As Integer)
+        pnlNumeroEmpregado97 = FindControl("pnlNumeroEmpregado" & n)
+        ImgCabecalho97 = FindControl("ImgCabecalho" & n)
+        lblNomeEmpresa97 = FindControl("lblNomeEmpresa" & n)
+        lblCronos97 = FindControl("lblCronos" & n)
+        lblTitulo97 = FindControl("lblTitulo" & n)
+        grdDados97 = FindControl("grdDados" & n)
+    End Sub
 
     '**************************************************************************************************
     '                                   Botão Alternado
@@ -82,9 +94,9 @@ Partial Class relatorios_rptPontoEmpPagina
 
     End Sub
 
-    '              grdDados50_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
+    '              grdDados97_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
     '***************************************************************************
-    Protected Sub grdDados97_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados50.RowDataBound
+    Protected Sub grdDados97_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados97.RowDataBound
         ' Row formatting is shared by all the grids. The sender tells grdDados_RowData which grid
         ' raised the event.
         Call grdDados_RowData(sender, e)
@@ -139,9 +151,9 @@ Partial Class relatorios_rptPontoEmpPagina
 
     End Sub
 
-    '              grdDados50_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
+    '              grdDados98_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
     '***************************************************************************
-    Protected Sub grdDados98_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados50.RowDataBound
+    Protected Sub grdDados98_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados98.RowDataBound
         Call grdDados_RowData(sender, e)
 
 
@@ -192,8 +204,8 @@ Partial Class relatorios_rptPontoEmpPagina
 
     End Sub
 
-    '              grdDados50_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
-    Protected Sub grdDados99_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados50.RowDataBound
+    '              grdDados99_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
+    Protected Sub grdDados99_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados99.RowDataBound
         Call grdDados_RowData(sender, e)
 
 
@@ -245,8 +257,8 @@ Partial Class relatorios_rptPontoEmpPagina
 
     End Sub
 
-    '              grdDados50_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
-    Protected Sub grdDados100_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados50.RowDataBound
+    '              grdDados100_RowDataBound    CABEÇALHO E RODAPÉ DA GRELHA
+    Protected Sub grdDados100_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDados100.RowDataBound
         Call grdDados_RowData(sender, e)
     End Sub
 

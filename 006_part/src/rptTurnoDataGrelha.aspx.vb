@@ -169,8 +169,8 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                             ' With Sunday as the first day, 1 is Sunday and 7 is Saturday. Holiday
                             ' and weekend links keep their underline, and other days drop it.
                             If (LordaVex.FuncoesWeb.DiaFeriado(datData, "*", Feriados, intTotFeriados)) Or _
-                                (Weekday(datData, FirstDayOfWeek.Sunday) = 1) Or _
-                                (Weekday(datData, FirstDayOfWeek.Sunday) = 7) Then
+                                (Weekday(datData, vbSunday) = 1) Or _
+                                (Weekday(datData, vbSunday) = 7) Then
                                 OpenLink = "<a href='TurnoDataGrelha.aspx?acc=e&Filtro=" & intTurno & "&DataEdicao=" & datData & "' >"
                             Else
                                 OpenLink = "<a href='TurnoDataGrelha.aspx?acc=e&Filtro=" & intTurno & "&DataEdicao=" & datData & "' style='text-decoration: none'>"

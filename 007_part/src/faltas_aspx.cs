@@ -10,9 +10,9 @@ using System.Data.OleDb;
 using System.Runtime.CompilerServices;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using RVirtual.Classes;
-using RVirtual.DAL.OLEDB;
-using RVirtual;
+using LordaVex.Classes;
+using LordaVex.DAL.OLEDB;
+using LordaVex;
 
 public partial class faltas : System.Web.UI.Page
 {
@@ -22,6 +22,13 @@ public partial class faltas : System.Web.UI.Page
         {
             if ((e.Row.RowType != System.Web.UI.WebControls.DataControlRowType.Pager))
             {
+                //--Colunas que não ficam à vista, desnecessario mostrar
+                e.Row.Cells[17].Visible = false;
+                e.Row.Cells[18].Visible = false;
+                e.Row.Cells[indexAtrasosCpoCodigoExtra].Visible = false;
+                e.Row.Cells[20].Visible = false;
+                e.Row.Cells[21].Visible = false;
+                e.Row.Cells[22].Visible = false;
             }
             //--
             if ((e.Row.RowType == System.Web.UI.WebControls.DataControlRowType.DataRow))
@@ -90,13 +97,6 @@ public partial class faltas : System.Web.UI.Page
                     e.Row.Cells[IndexLimiteSuperiorTempoFalta].Text = Strings.Format(Conversions.ToDate(e.Row.Cells[IndexLimiteSuperiorTempoFalta].Text), "HH:mm");
                 }
             }
-            //--Colunas que não ficam à vista, desnecessario mostrar
-            e.Row.Cells[17].Visible = false;
-            e.Row.Cells[18].Visible = false;
-            e.Row.Cells[indexAtrasosCpoCodigoExtra].Visible = false;
-            e.Row.Cells[20].Visible = false;
-            e.Row.Cells[21].Visible = false;
-            e.Row.Cells[22].Visible = false;
         }
         catch (Exception ex)
         {
@@ -137,7 +137,7 @@ public partial class faltas : System.Web.UI.Page
             if(permissoes.Apagar)
             {
                 string cFalta;
-                cFalta = Conversions.ToString(Conversion.Val(RuntimeHelpers.GetObjectValue(e.Values[8])));
+                cFalta = Conversions.ToString(Conversion.Val(grdDadosTabelaAtrasos.Rows[e.RowIndex].Cells[18].Text));
                 if (Conversions.ToDouble(cFalta) != 0.0)
                 {
                     lblAccao.Text = "";

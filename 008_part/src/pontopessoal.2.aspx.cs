@@ -9,12 +9,10 @@ using System.Data.OleDb;
 using System.Drawing;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using Util;
 
 using LordaVex.DAL.OLEDB;
 
 using System.Web.SessionState;
-using System.Web.UI.DataVisualization.Charting;
 
 
 

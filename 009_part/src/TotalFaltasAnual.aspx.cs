@@ -6,8 +6,8 @@ using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.Data;
 using System.Data.SqlClient;
-using RVirtual;
-using RVirtual.DAL.OLEDB;
+using LordaVex;
+using LordaVex.DAL.OLEDB;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
@@ -28,8 +28,8 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                                  0);
         btnWord.Visible = (permissoes.VerificaPermissao(102, "Ler") != 0);
         btnTotalMensal.Visible = false;
-        blnOcultarEmpregado = Conversions.ToBoolean(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" + Convert.ToString(intEsta_Opcao) + " And OpcoesCampos.Campo Like '%NumeroEmpregado'", Convert.ToString(-1)));
-        blnOcultarFaltas = Conversions.ToBoolean(RVirtual.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" + Convert.ToString(intEsta_Opcao) + " And OpcoesCampos.Campo Like '%CodigoFalta'", Convert.ToString(-1)));
+        blnOcultarEmpregado = Conversions.ToBoolean(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" + Convert.ToString(intEsta_Opcao) + " And OpcoesCampos.Campo Like '%NumeroEmpregado'", Convert.ToString(-1)));
+        blnOcultarFaltas = Conversions.ToBoolean(LordaVex.FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao=" + Convert.ToString(intEsta_Opcao) + " And OpcoesCampos.Campo Like '%CodigoFalta'", Convert.ToString(-1)));
         btnOpcoesCampos.Visible = (Strings.InStr(FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb", CompareMethod.Binary) != 0);
         if ((Conversion.Val(LigacaoFastOLEDB.FastExecScalar("Select sisConfiguracaoGeral.ImprimirLogo From sisConfiguracaoGeral Where sisConfiguracaoGeral.Codigo=1") + "") >= 3))
         {
@@ -115,7 +115,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                          : ((Conversions.ToDouble(cboGrelha.SelectedValue) == (double)1)
                                 ? GridLines.Horizontal
                                 : GridLines.Both));
-                CarregaGrelha(Convert.ToInt64(Math.Round(Conversion.Val(Request["EmpregadoEdicao"]))),0, Conversions.ToInteger(Request["MesEdicao"]), false);
+                CarregaGrelha(Convert.ToInt64(Math.Round(Conversion.Val(Request["NumeroEmpregadoEdicao"]))),0, Conversions.ToInteger(Request["MesEdicao"]), false);
                 if ((Request["acc"] == "e"))
                 {
                     pnlFaltas.Visible = true;
@@ -141,7 +141,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
         string strStyleIni = "<FONT style=\"BACKGROUND-COLOR: #330099\" color=\"#ffffff\">";
         string strStyleFim = "</FONT>";
         string[,] strArrayFiltro = new string[7, 3];
-        RVirtual.DAL.OLEDB.LigacaoOLEDB ligacao = new RVirtual.DAL.OLEDB.LigacaoOLEDB();
+        LordaVex.DAL.OLEDB.LigacaoOLEDB ligacao = new LordaVex.DAL.OLEDB.LigacaoOLEDB();
         string strSql = "";
         string strSqlHeader = "";
         string strSqlOcorrencias = "";
@@ -340,11 +340,11 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                 lblMsg.Visible = false;
             }
 
-            RVirtual.Relatorios.DefinirSQL(strQueryFinalShow);
-            RVirtual.Relatorios.DefinirTitulo("Total Anual Faltas / Ausências");
-            RVirtual.Relatorios.DefinirSQLExportacaoHeader(strSqlHeader);
-            RVirtual.Relatorios.DefinirSQLExportacao(strSqlOrderBy);
-            RVirtual.Variaveis.DefinirintFiltro(Convert.ToInt32(Math.Round(Conversion.Val(txtFiltro.Text))));
+            LordaVex.Relatorios.DefinirSQL(strQueryFinalShow);
+            LordaVex.Relatorios.DefinirTitulo("Total Anual Faltas / Ausências");
+            LordaVex.Relatorios.DefinirSQLExportacaoHeader(strSqlHeader);
+            LordaVex.Relatorios.DefinirSQLExportacao(strSqlOrderBy);
+            LordaVex.Variaveis.DefinirintFiltro(Convert.ToInt32(Math.Round(Conversion.Val(txtFiltro.Text))));
         }
         catch (Exception exc)
         {

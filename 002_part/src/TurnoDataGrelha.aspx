@@ -1,0 +1,19 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="TurnoDataGrelha" %>
+<html>
+<head runat="server"><title>Turnos: grelha de datas</title></head>
+<body>
+<form id="form1" runat="server">
+<h3>Turnos: grelha de datas</h3>
+Dia início:<br />
+  <asp:CheckBox ID="ChkDiaIni1" runat="server" Text="1" /><asp:CheckBox ID="ChkDiaIni2" runat="server" Text="2" /><asp:CheckBox ID="ChkDiaIni3" runat="server" Text="3" /><asp:CheckBox ID="ChkDiaIni4" runat="server" Text="4" /><asp:CheckBox ID="ChkDiaIni5" runat="server" Text="5" /><asp:CheckBox ID="ChkDiaIni6" runat="server" Text="6" /><asp:CheckBox ID="ChkDiaIni7" runat="server" Text="7" /><asp:CheckBox ID="ChkDiaIni8" runat="server" Text="8" />
+  <asp:CheckBox ID="ChkDiaIni9" runat="server" Text="9" /><asp:CheckBox ID="ChkDiaIni10" runat="server" Text="10" /><asp:CheckBox ID="ChkDiaIni11" runat="server" Text="11" /><asp:CheckBox ID="ChkDiaIni12" runat="server" Text="12" /><asp:CheckBox ID="ChkDiaIni13" runat="server" Text="13" /><asp:CheckBox ID="ChkDiaIni14" runat="server" Text="14" /><asp:CheckBox ID="ChkDiaIni15" runat="server" Text="15" /><asp:CheckBox ID="ChkDiaIni16" runat="server" Text="16" />
+  <asp:CheckBox ID="ChkDiaIni17" runat="server" Text="17" /><asp:CheckBox ID="ChkDiaIni18" runat="server" Text="18" /><asp:CheckBox ID="ChkDiaIni19" runat="server" Text="19" /><asp:CheckBox ID="ChkDiaIni20" runat="server" Text="20" /><asp:CheckBox ID="ChkDiaIni21" runat="server" Text="21" /><asp:CheckBox ID="ChkDiaIni22" runat="server" Text="22" /><asp:CheckBox ID="ChkDiaIni23" runat="server" Text="23" /><asp:CheckBox ID="ChkDiaIni24" runat="server" Text="24" />
+  <asp:CheckBox ID="ChkDiaIni25" runat="server" Text="25" /><asp:CheckBox ID="ChkDiaIni26" runat="server" Text="26" /><asp:CheckBox ID="ChkDiaIni27" runat="server" Text="27" /><asp:CheckBox ID="ChkDiaIni28" runat="server" Text="28" /><asp:CheckBox ID="ChkDiaIni29" runat="server" Text="29" /><asp:CheckBox ID="ChkDiaIni30" runat="server" Text="30" /><asp:CheckBox ID="ChkDiaIni31" runat="server" Text="31" /><br />
+Dia fim:<br />
+  <asp:CheckBox ID="ChkDiaFim1" runat="server" Text="1" /><asp:CheckBox ID="ChkDiaFim2" runat="server" Text="2" /><asp:CheckBox ID="ChkDiaFim3" runat="server" Text="3" /><asp:CheckBox ID="ChkDiaFim4" runat="server" Text="4" /><asp:CheckBox ID="ChkDiaFim5" runat="server" Text="5" /><asp:CheckBox ID="ChkDiaFim6" runat="server" Text="6" /><asp:CheckBox ID="ChkDiaFim7" runat="server" Text="7" /><asp:CheckBox ID="ChkDiaFim8" runat="server" Text="8" />
+  <asp:CheckBox ID="ChkDiaFim9" runat="server" Text="9" /><asp:CheckBox ID="ChkDiaFim10" runat="server" Text="10" /><asp:CheckBox ID="ChkDiaFim11" runat="server" Text="11" /><asp:CheckBox ID="ChkDiaFim12" runat="server" Text="12" /><asp:CheckBox ID="ChkDiaFim13" runat="server" Text="13" /><asp:CheckBox ID="ChkDiaFim14" runat="server" Text="14" /><asp:CheckBox ID="ChkDiaFim15" runat="server" Text="15" /><asp:CheckBox ID="ChkDiaFim16" runat="server" Text="16" />
+  <asp:CheckBox ID="ChkDiaFim17" runat="server" Text="17" /><asp:CheckBox ID="ChkDiaFim18" runat="server" Text="18" /><asp:CheckBox ID="ChkDiaFim19" runat="server" Text="19" /><asp:CheckBox ID="ChkDiaFim20" runat="server" Text="20" /><asp:CheckBox ID="ChkDiaFim21" runat="server" Text="21" /><asp:CheckBox ID="ChkDiaFim22" runat="server" Text="22" /><asp:CheckBox ID="ChkDiaFim23" runat="server" Text="23" /><asp:CheckBox ID="ChkDiaFim24" runat="server" Text="24" />
+  <asp:CheckBox ID="ChkDiaFim25" runat="server" Text="25" /><asp:CheckBox ID="ChkDiaFim26" runat="server" Text="26" /><asp:CheckBox ID="ChkDiaFim27" runat="server" Text="27" /><asp:CheckBox ID="ChkDiaFim28" runat="server" Text="28" /><asp:CheckBox ID="ChkDiaFim29" runat="server" Text="29" /><asp:CheckBox ID="ChkDiaFim30" runat="server" Text="30" /><asp:CheckBox ID="ChkDiaFim31" runat="server" Text="31" />
+</form>
+</body>
+</html>

@@ -1,0 +1,2 @@
+Namespace LordaVex
+End Namespace
