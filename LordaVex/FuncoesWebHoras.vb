@@ -48,7 +48,8 @@ Namespace LordaVex
             For Each strMovimento As String In {"Entrada", "Saida"}
                 Dim strSql As String = "Select Sum(L.Preco) From MeiosMateriais#sLinhas L Inner Join MeiosMateriais#s M On L.# = M.# And L.Armazem = M.Armazem " &
                     "Where M.Tipo# = 0 And M.Armazem = ? And M.Data >= ? And (M.Data < ? Or (M.Data < ? And M.# <= ?))"
-                Dim dblTotal As Double = Val(FastExecScalar(strSql.Replace("#", strMovimento), strCodigo, dtInicio, dtData.Date, dtData.Date.AddDays(1), If(strMovimento = "Entrada", dblEntradas, dblSaidas)) & "")
+                Dim objTotal As Object = FastExecScalar(strSql.Replace("#", strMovimento), strCodigo, dtInicio, dtData.Date, dtData.Date.AddDays(1), If(strMovimento = "Entrada", dblEntradas, dblSaidas))
+                Dim dblTotal As Double = If(objTotal Is Nothing OrElse IsDBNull(objTotal), 0, CDbl(objTotal))
                 dblAcumulado += If(strMovimento = "Entrada", dblTotal, -dblTotal)
             Next
             Return dblAcumulado

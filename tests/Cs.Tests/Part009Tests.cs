@@ -128,8 +128,7 @@ public class Part009Tests
     public void Filtro_guardado_pede_o_valor_e_filtra_a_grelha()
     {
         var b = Abrir(null);
-        Db.Exec("Insert Into FixaFiltrosOperadores (Codigo, Descricao) Values (1, 'Igual'), (3, 'Maior ou igual');" +
-            " Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (67, 'CentroCusto', 'Centro custo', 0);" +
+        Db.Exec("Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (67, 'CentroCusto', 'Centro custo', 0);" +
             " Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (5, 67, 'Todos', 0, -1), (6, 67, 'Por centro', 0, -1);" +
             " Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (5, 1, 67, 'NumeroEmpregado', 3, '1'), (6, 1, 67, 'CentroCusto', 1, '?')");
         b.Get("TotalFaltasAnual.aspx");

@@ -6,8 +6,7 @@ Public Class LibraryFiltrosTests
 
     Public Sub New()
         Db.Reset()
-        Db.Exec("INSERT INTO FixaFiltrosOperadores VALUES (1, 'Igual'), (3, 'Maior ou igual'), (4, 'Menor ou igual'), (6, 'Semelhante'), (7, 'Em');
-            INSERT INTO OpcoesCampos (Opcao, Campo, Descricao, Tipo) VALUES (38, 'Descricao', 'Descrição', 0), (38, 'Ano', 'Ano', 1);
+        Db.Exec("INSERT INTO OpcoesCampos (Opcao, Campo, Descricao, Tipo) VALUES (38, 'Descricao', 'Descrição', 0), (38, 'Ano', 'Ano', 1);
             INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, Web) VALUES (10, 38, 'Descrição', -1), (11, 62, 'Centro Custo', -1), (12, 38, 'Grupo', -1);
             INSERT INTO OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Parenteses1, Campo, Condicao, Valor, Parenteses2, Conjuncao) VALUES
               (10, 1, 38, NULL, 'Descricao', 6, '?', NULL, 0), (10, 2, 38, NULL, 'Data', 3, '?', NULL, 0), (10, 3, 38, NULL, 'Data', 4, '?', NULL, NULL),

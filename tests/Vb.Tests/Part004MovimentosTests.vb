@@ -296,9 +296,7 @@ Public Class Part004MovimentosTests
 
     <Fact>
     Sub Filtros_LinhasNovaCampoOperadorConjuncaoAlterarEApagar()
-        Dim b = Abrir("Insert Into FixaFiltrosOperadores (Codigo, Descricao) Values (1, 'Igual'), (6, 'Semelhante');
-            Insert Into FixaFiltrosCondicoes (Codigo, Descricao) Values (1, 'Ou'), (2, 'E');
-            Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Rubrica', 0, -1)")
+        Dim b = Abrir("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Rubrica', 0, -1)")
         Clicar(b, "btnTabelasAuxiliares")
         b.PostBack("grdDadosOpcoesFiltros", Nothing, "Select$1")
         Clicar(b, "btnNovoCampo", "cboCamposOpcoesFiltros", "Descricao", "cboOperadores", "6", "txtValorOpcoesFiltros", "?", "cboCondicao", "2")

@@ -8,8 +8,6 @@ Public Class Part004RelatorioAnualTests
     Private Shared Function Abrir(Optional ano As String = "2024", Optional extra As String = "") As Browser
         Db.Reset()
         Db.Exec("Insert Into Moedas (Moeda, Descricao, Simbolo, MoedaDefault) Values ('EUR', 'Euro', '€', -1);
-            Insert Into FixaFiltrosOperadores (Codigo, Descricao) Values (1, 'Igual'), (3, 'Maior ou igual');
-            Insert Into FixaFiltrosCondicoes (Codigo, Descricao) Values (1, 'Ou'), (2, 'E');
             Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (120, 'Ano', 'Ano', 1), (120, 'Nome', 'Nome', 0);
             Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (1, 120, 'Ano', -1);
             Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (1, 1, 120, 'Ano', 1, '?');
