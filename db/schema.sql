@@ -454,7 +454,7 @@ CREATE TABLE FixaCores (
     Cor       text,
     Descricao text,
     Codigo    integer,                         -- RGB long
-    Activa    integer
+    Activa    integer DEFAULT -1             -- the page seeds colours without it, then lists the active ones
 );
 
 CREATE TABLE FixaDiasSemana (

@@ -30,15 +30,15 @@
   <asp:ImageButton ID="btnIndex" runat="server" AlternateText="Ordenar" />
   <asp:DropDownList ID="cboNome" runat="server" AutoPostBack="true" />
   <asp:Label ID="RotuloDataVigor" runat="server" Text="Data:" /> <asp:TextBox ID="txtDataVigor" runat="server" />
-  <asp:Label ID="RotuloHorario" runat="server" Text="Horário:" /> <asp:DropDownList ID="cboHorario" runat="server" AutoPostBack="true" />
-  <asp:Label ID="Label2" runat="server" Text="Ausência:" /> <asp:DropDownList ID="cboFalta" runat="server" AutoPostBack="true" />
+  <asp:Label ID="RotuloHorario" runat="server" Text="Horário:" /> <asp:DropDownList ID="cboHorario" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboHorario_TextChanged" />
+  <asp:Label ID="Label2" runat="server" Text="Ausência:" /> <asp:DropDownList ID="cboFalta" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboFalta_TextChanged" />
   <asp:LinkButton ID="lnkSair" runat="server" Text="Sair" />
 </asp:Panel>
 <asp:Panel ID="pnlEdit2" runat="server" Visible="false">
   <asp:CheckBox ID="ChkHorarios" runat="server" Text="Horários" /> <asp:CheckBox ID="ChkAusencias" runat="server" Text="Ausências" />
   <asp:ImageButton ID="btnGravarOpoes2" runat="server" AlternateText="Aplicar" /><br />
-  <asp:Label ID="RotuloHorario2" runat="server" Text="Horário:" /> <asp:DropDownList ID="cboHorario2" runat="server" AutoPostBack="true" />
-  <asp:Label ID="RotuloFalta2" runat="server" Text="Ausência:" /> <asp:DropDownList ID="cboFalta2" runat="server" AutoPostBack="true" /><br />
+  <asp:Label ID="RotuloHorario2" runat="server" Text="Horário:" /> <asp:DropDownList ID="cboHorario2" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboHorario2_TextChanged" />
+  <asp:Label ID="RotuloFalta2" runat="server" Text="Ausência:" /> <asp:DropDownList ID="cboFalta2" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboFalta2_TextChanged" /><br />
   <asp:Label ID="Label3" runat="server" Text="Empregado:" /> <asp:DropDownList ID="cboNumeroEmpregado2" runat="server" />
   <asp:ImageButton ID="btnIndex2" runat="server" AlternateText="Ordenar" /> <asp:DropDownList ID="cboNome2" runat="server" />
   <asp:Label ID="RotuloMes" runat="server" Text="Mês:" /> <asp:TextBox ID="TxtMes" runat="server" /><br />
@@ -55,7 +55,7 @@
 </asp:Panel>
 <asp:Panel ID="pnlTabelasAuxiliares" runat="server" Visible="false">
   <asp:Label ID="lblMsg2" runat="server" /><br />
-  <asp:Label ID="RotuloTabela" runat="server" Text="Tabela:" /> <asp:DropDownList ID="cboTabela" runat="server" AutoPostBack="true" /><br />
+  <asp:Label ID="RotuloTabela" runat="server" Text="Tabela:" /> <asp:DropDownList ID="cboTabela" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboTabela_TextChanged" /><br />
   <asp:Label ID="RotuloCodigo" runat="server" Text="Código:" /> <asp:TextBox ID="txtCodigoTabelaAuxiliar" runat="server" />
   <asp:Label ID="RotuloDescricao" runat="server" Text="Descrição:" /> <asp:TextBox ID="txtDescricaoTabelaAuxiliar" runat="server" /><br />
   <asp:Label ID="RotuloCpo3" runat="server" Visible="false" /> <asp:TextBox ID="txtcpo3" runat="server" Visible="false" />
