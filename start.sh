@@ -1,8 +1,11 @@
 #!/bin/bash
 # Starts what a user needs on 127.0.0.1: the database stand-in (schema and first-run data), the site under
 # fastcgi-mono-server4, nginx in front with the sign-in stand-in; prints the URL. `./start.sh stop` ends them.
-# Needs (Debian): mono-complete mono-fastcgi-server4 nginx-light postgresql. Run ./build.sh first.
+# Installs what it needs where missing (Debian): mono-complete mono-fastcgi-server4 nginx-light postgresql. Run ./build.sh first.
 cd "$(dirname "$0")"
+for c in mono fastcgi-mono-server4 nginx curl /usr/lib/postgresql/15/bin/pg_ctl; do command -v $c >/dev/null || missing=1; done
+[ -z "$missing" ] || { apt-get update -qq &&
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete mono-fastcgi-server4 nginx-light postgresql curl >/dev/null; }
 . "${SETTINGS:-./settings.env}"
 RUN=$(realpath -m "$RUN_DIR"); SITE=$(realpath -m "$SITE_DIR")
 stop() {
