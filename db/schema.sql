@@ -307,7 +307,7 @@ CREATE TABLE OpcoesFiltros (
     Opcao           integer,
     Descricao       text,
     FiltroDefault   integer,
-    Web             integer,
+    Web             boolean,                   -- a bit on SQL Server: pages write -1/0, test <> -1, show "True"
     NumeroEmpregado integer,                   -- NULL or 0: shared
     Ordenacao       text
 );

@@ -53,3 +53,9 @@ CREATE OPERATOR ~~ (LEFTARG = text, RIGHTARG = text, FUNCTION = ci_like, NEGATOR
 CREATE OPERATOR !~~ (LEFTARG = text, RIGHTARG = text, FUNCTION = ci_nlike, NEGATOR = OPERATOR(tsql.~~));
 
 RESET search_path;
+
+-- bit columns (boolean here) compared with numbers as SQL Server does: the bit counts as 1 or 0.
+CREATE FUNCTION bit_eq(boolean, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1::integer = $2';
+CREATE FUNCTION bit_ne(boolean, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1::integer <> $2';
+CREATE OPERATOR = (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = bit_eq);
+CREATE OPERATOR <> (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = bit_ne);

@@ -187,29 +187,37 @@ namespace SqlStandIn
 
         // Where PostgreSQL refuses a conversion SQL Server makes by itself, mend the text at the position it reports:
         // '' against a number (SQL Server reads 0); a text branch of CASE/UNION beside a number (SQL Server converts it);
-        // a number branch of a UNION whose first branches came out as text (typeless NULLs) goes as text.
+        // a number branch of a UNION whose first branches came out as text (typeless NULLs) goes as text; a number written
+        // into a bit (boolean) column is stored as its truth, as SQL Server stores -1 as 1.
         public static bool Mend(ref string sql, PostgresException e)
         {
             int at = e.Position - 1;
             if (at < 0) return false;
             foreach (Match p in Regex.Matches(sql, @"@p\d+")) if (p.Index < at) at++;
+            if (e.SqlState == "42804" && Regex.IsMatch(e.MessageText, "is of type boolean but expression is of type (integer|numeric)"))
+                return Wrap(ref sql, at, "(", " <> 0)");
             var number = Regex.Match(e.MessageText, @"types? (integer|bigint|numeric|smallint|double precision|real)(?: and (?:text|character varying) cannot|: """"$)|types (?:text|character varying) and (?:integer|bigint|numeric|smallint|double precision|real) (cannot)");
             if (!number.Success || e.SqlState != "22P02" && e.SqlState != "42804") return false;
             if (e.SqlState == "22P02" && at + 2 <= sql.Length && sql.Substring(at, 2) == "''")
                 sql = sql.Remove(at, 2).Insert(at, "0");
-            else if (e.SqlState == "42804")
-            {
-                var t = Lex(sql);
-                var (_, close) = Nest(t);
-                int i = 0;
-                for (int length = 0; length < at && i < t.Count; i++) length += t[i].Length;
-                int last = i < t.Count ? Extent(t, close, i) : t.Count;
-                if (last >= t.Count) return false;
-                t[i] = "Cast(" + t[i];
-                t[last] += " As " + (number.Groups[2].Success ? "varchar" : number.Groups[1].Value) + ")";
-                sql = string.Concat(t);
-            }
+            else if (e.SqlState == "42804") return Wrap(ref sql, at, "Cast(", " As " + (number.Groups[2].Success ? "varchar" : number.Groups[1].Value) + ")");
             else return false;
+            return true;
+        }
+
+        // Puts the expression that starts at character position at between before and after.
+        static bool Wrap(ref string sql, int at, string before, string after)
+        {
+            var t = Lex(sql);
+            var (_, close) = Nest(t);
+            int i = 0;
+            for (int length = 0; length < at && i < t.Count; i++) length += t[i].Length;
+            int sign = i; while (At(t, sign) == "-") sign++;
+            int last = sign < t.Count ? Extent(t, close, sign) : t.Count;
+            if (last >= t.Count) return false;
+            t[i] = before + t[i];
+            t[last] += after;
+            sql = string.Concat(t);
             return true;
         }
 

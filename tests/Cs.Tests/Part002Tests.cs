@@ -26,7 +26,7 @@ public class Part002Tests
             " (6, 2, @p3, @p3, '1899-12-30 05:00', 2, Null, -1), (3, 3, @p4, @p4, '1899-12-30 01:00', 2, Null, Null)",
             new DateTime(Ano, 3, 5, 18, 0, 0), new DateTime(Ano, 4, 6, 18, 0, 0), new DateTime(Ano, 5, 7), new DateTime(Ano, 1, 2), new DateTime(Ano, 6, 8, 18, 0, 0));
         Db.Exec("Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (51, 'CentroCusto', 'Centro custo', 0), (51, 'NumeroEmpregado', 'Número', 1)");
-        Db.Exec("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (6, 51, 'Todos', 0, -1), (7, 51, 'Por centro', 0, -1)");
+        Db.Exec("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (6, 51, 'Todos', 0, true), (7, 51, 'Por centro', 0, true)");
         Db.Exec("Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (6, 1, 51, 'NumeroEmpregado', 3, '1'), (7, 1, 51, 'CentroCusto', 1, '?')");
         var b = new Browser();
         if (url != null) b.Get(url);

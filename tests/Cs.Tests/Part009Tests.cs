@@ -129,7 +129,7 @@ public class Part009Tests
     {
         var b = Abrir(null);
         Db.Exec("Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (67, 'CentroCusto', 'Centro custo', 0);" +
-            " Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (5, 67, 'Todos', 0, -1), (6, 67, 'Por centro', 0, -1);" +
+            " Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (5, 67, 'Todos', 0, true), (6, 67, 'Por centro', 0, true);" +
             " Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (5, 1, 67, 'NumeroEmpregado', 3, '1'), (6, 1, 67, 'CentroCusto', 1, '?')");
         b.Get("TotalFaltasAnual.aspx");
         b.PostBack("txtFiltro", new { txtFiltro = "6" });

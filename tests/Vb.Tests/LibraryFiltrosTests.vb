@@ -7,7 +7,7 @@ Public Class LibraryFiltrosTests
     Public Sub New()
         Db.Reset()
         Db.Exec("INSERT INTO OpcoesCampos (Opcao, Campo, Descricao, Tipo) VALUES (38, 'Descricao', 'Descrição', 0), (38, 'Ano', 'Ano', 1);
-            INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, Web) VALUES (10, 38, 'Descrição', -1), (11, 62, 'Centro Custo', -1), (12, 38, 'Grupo', -1);
+            INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, Web) VALUES (10, 38, 'Descrição', true), (11, 62, 'Centro Custo', true), (12, 38, 'Grupo', true);
             INSERT INTO OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Parenteses1, Campo, Condicao, Valor, Parenteses2, Conjuncao) VALUES
               (10, 1, 38, NULL, 'Descricao', 6, '?', NULL, 0), (10, 2, 38, NULL, 'Data', 3, '?', NULL, 0), (10, 3, 38, NULL, 'Data', 4, '?', NULL, NULL),
               (11, 1, 62, NULL, 'CentroCusto', 6, '?', NULL, 0), (11, 2, 62, NULL, 'NumeroEmpregado', 7, '?', NULL, 0), (11, 3, 62, NULL, 'Data', 3, '?', NULL, NULL),

@@ -19,7 +19,7 @@ Public Class Part003Tests
         INSERT INTO HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, Horas, UnidadeTempo) VALUES
             (0, 2, '2024-01-15', '2024-01-15', '1899-12-30 07:30', '0'), (0, 2, '2024-01-16', '2024-01-16', '1899-12-30 08:00', '0'),
             (0, 3, '2024-01-15', '2024-01-15', '1899-12-30 00:00', '0');
-        INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, Web) VALUES (5, 15, 'Período', -1);
+        INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, Web) VALUES (5, 15, 'Período', true);
         INSERT INTO OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) VALUES (5, 1, 15, 'Data', 3, '?'), (5, 2, 15, 'Data', 4, '?');"
 
     ''' <summary>Loads the data (and extra rows), then opens url as the signed-in admin.</summary>

@@ -87,7 +87,7 @@ Public Class Part004MovimentosTests
 
     <Fact>
     Sub Filtro_EscolherPreencherEPesquisar()
-        Dim b = Abrir("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Período', 0, -1);
+        Dim b = Abrir("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Período', 0, true);
             Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Condicao, Campo, Valor, Conjuncao) Values (2, 1, 38, 3, 'Data', '?', 0), (2, 2, 38, 4, 'Data', '?', Null);
             Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (38, 'Data', 'Data', 2)")
         Enviar(b, "txtFiltro", "txtFiltro", "2")
@@ -283,12 +283,12 @@ Public Class Part004MovimentosTests
         Dim b = Abrir()
         Clicar(b, "btnTabelasAuxiliares")
         Clicar(b, "btnTabelaAuxiliarNovoFiltro", "txtDescricaoTabelaAuxiliar", "Rubrica")
-        Assert.Equal("38 Rubrica 1", Db.Scalar("Select Opcao || ' ' || Descricao || ' ' || Web From OpcoesFiltros Where Filtro=2"))
+        Assert.Equal("38 Rubrica true", Db.Scalar("Select Opcao || ' ' || Descricao || ' ' || Web From OpcoesFiltros Where Filtro=2"))
         b.PostBack("grdDadosOpcoesFiltros", Nothing, "Select$1")
         Clicar(b, "btnTabelaAuxiliarAlterarFiltro", "txtDescricaoTabelaAuxiliar", "Por rubrica", "cboCampo1Ordenacao", "CodigoMaterial", "cboCampo1OrdenacaoTipo", "1")
         Assert.Equal("Por rubrica CodigoMaterial Desc", Db.Scalar("Select Descricao || ' ' || Ordenacao From OpcoesFiltros Where Filtro=2"))
         Enviar(b, "grdDadosOpcoesFiltros$ctl03$chkFiltroActivo", "grdDadosOpcoesFiltros$ctl03$chkFiltroActivo", "on")
-        Assert.Equal(-1, Db.Scalar("Select Web From OpcoesFiltros Where Filtro=2"))
+        Assert.Equal(True, Db.Scalar("Select Web From OpcoesFiltros Where Filtro=2"))
         b.PostBack("grdDadosOpcoesFiltros", Nothing, "Delete$1")
         Assert.Equal(0L, Db.Scalar("Select Count(*) From OpcoesFiltros Where Filtro=2"))
         Assert.Equal({"Descrição"}, b.Rows("grdDadosOpcoesFiltros").Skip(1).Select(Function(r) r(1)))
@@ -296,7 +296,7 @@ Public Class Part004MovimentosTests
 
     <Fact>
     Sub Filtros_LinhasNovaCampoOperadorConjuncaoAlterarEApagar()
-        Dim b = Abrir("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Rubrica', 0, -1)")
+        Dim b = Abrir("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (2, 38, 'Rubrica', 0, true)")
         Clicar(b, "btnTabelasAuxiliares")
         b.PostBack("grdDadosOpcoesFiltros", Nothing, "Select$1")
         Clicar(b, "btnNovoCampo", "cboCamposOpcoesFiltros", "Descricao", "cboOperadores", "6", "txtValorOpcoesFiltros", "?", "cboCondicao", "2")

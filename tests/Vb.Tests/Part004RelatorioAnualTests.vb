@@ -9,7 +9,7 @@ Public Class Part004RelatorioAnualTests
         Db.Reset()
         Db.Exec("Insert Into Moedas (Moeda, Descricao, Simbolo, MoedaDefault) Values ('EUR', 'Euro', '€', -1);
             Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo) Values (120, 'Ano', 'Ano', 1), (120, 'Nome', 'Nome', 0);
-            Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (1, 120, 'Ano', -1);
+            Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (1, 120, 'Ano', true);
             Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (1, 1, 120, 'Ano', 1, '?');
             Insert Into MesesAberturaFecho (Ano, Mes, Situacao, DataInicio, DataFim) Values (2024, 1, 1, '2024-01-01', '2024-12-31');
             Insert Into MeiosMateriais (CodigoMaterial, Descricao, CodigoTipo, ImprimirEtiquetas) Values ('Q', 'Quotas', 1, 1), ('L', 'Limpeza', 1, 2), ('P', 'Prestações', 9, 3), ('C', 'Conta a prazo', 10, 4);
@@ -73,7 +73,7 @@ Public Class Part004RelatorioAnualTests
     <Fact>
     Sub Filtro_EscolherPromptsListaGuardadaPorUtilizador()
         Dim b = Abrir("", "Insert Into OpcoesCampos (Opcao, Campo, Descricao, Tipo, LookupSQL) Values (120, 'CodigoMaterial', 'Rubrica', 0, 'Select CodigoMaterial, Descricao From MeiosMateriais Order By CodigoMaterial');
-            Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Rubrica', -1);
+            Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Rubrica', true);
             Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (2, 1, 120, 'Ano', 1, '?'), (2, 2, 120, 'CodigoMaterial', 1, '?');")
         b.PostBack("txtFiltro", New Dictionary(Of String, String) From {{"txtFiltro", "2"}})
         Assert.Equal({"Ano Igual:", "Rubrica Igual:"}, {b.Text("LabelValor1"), b.Text("LabelValor2")})
@@ -193,7 +193,7 @@ Public Class Part004RelatorioAnualTests
 
     <Fact>
     Sub Filtros_NovoNomeOrdenacaoActivoEliminar()
-        Dim b = Abrir("", "Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Outro', 0);")
+        Dim b = Abrir("", "Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Outro', false);")
         Clicar(b, "btnTabelasAuxiliares")
         Clicar(b, "btnTabelaAuxiliarNovoFiltro", "txtDescricaoTabelaAuxiliar", "Novo")
         Assert.Equal("Novo", Db.Scalar("Select Descricao From OpcoesFiltros Where Filtro=3 And Opcao=120"))
@@ -201,7 +201,11 @@ Public Class Part004RelatorioAnualTests
         Clicar(b, "btnTabelaAuxiliarAlterarFiltro", "txtDescricaoTabelaAuxiliar", "Por nome", "cboCampo1Ordenacao", "Nome")
         Assert.Equal("Por nome|Nome", Db.Scalar("Select Descricao || '|' || Ordenacao From OpcoesFiltros Where Filtro=3"))
         b.PostBack("grdDadosOpcoesFiltros$ctl03$chkFiltroActivo", New Dictionary(Of String, String) From {{"grdDadosOpcoesFiltros$ctl03$chkFiltroActivo", "on"}})
-        Assert.Equal(-1, Db.Scalar("Select Web From OpcoesFiltros Where Filtro=2"))
+        Assert.Equal(True, Db.Scalar("Select Web From OpcoesFiltros Where Filtro=2"))
+        Dim c As New Browser()
+        c.Get("Condominios/RelatorioAnual.aspx")
+        Clicar(c, "btnTabelasAuxiliares")
+        Assert.Contains("grdDadosOpcoesFiltros$ctl03$chkFiltroActivo", c.FormFields().Keys)
         b.PostBack("grdDadosOpcoesFiltros", eventArgument:="Delete$2")
         Assert.Equal(2L, Db.Scalar("Select Count(*) From OpcoesFiltros"))
         Assert.Null(Db.Scalar("Select Filtro From OpcoesFiltros Where Filtro=3"))
@@ -209,7 +213,7 @@ Public Class Part004RelatorioAnualTests
 
     <Fact>
     Sub FiltroLinhas_InserirAlterarNaGrelhaEEliminar()
-        Dim b = Abrir("", "Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Outro', 0);
+        Dim b = Abrir("", "Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, Web) Values (2, 120, 'Outro', false);
             Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (2, 1, 120, 'Nome', 1, '?');")
         Clicar(b, "btnTabelasAuxiliares")
         b.PostBack("grdDadosOpcoesFiltros", eventArgument:="Select$1")

@@ -30,7 +30,7 @@ Public Class Part005Tests
             INSERT INTO HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, DataFim, Horas, CodigoFalta, CodigoExtra) VALUES
               (1, 2, '2024-03-05 09:00', '2024-03-05', '2024-03-05 17:00', '1899-12-30 08:00', 10, NULL), (2, 2, '2024-03-04 17:00', '2024-03-04', '2024-03-04 19:00', '1899-12-30 02:00', NULL, 1);
             INSERT INTO Ponto (NumeroEmpregado, Data, DataHora, Anulado) VALUES (2, '2024-03-04', '2024-03-04 09:00', 0), (2, '2024-03-04', '2024-03-04 17:00', 0), (2, '2024-03-05', '2024-03-05 09:00', 0);
-            INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) VALUES (1, 110, 'Centro Custo', 0, -1), (5, 110, 'Só CC2', 0, -1);
+            INSERT INTO OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) VALUES (1, 110, 'Centro Custo', 0, true), (5, 110, 'Só CC2', 0, true);
             INSERT INTO OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Condicao, Campo, Valor, Conjuncao) VALUES (1, 1, 110, 6, 'CentroCusto', '?', 0), (1, 2, 110, 6, 'Categoria', '?', 0),
               (1, 3, 110, 7, 'NumeroEmpregado', '?', 0), (1, 4, 110, 3, 'Data', '?', 0), (1, 5, 110, 4, 'Data', '?', NULL), (5, 1, 110, 1, 'CentroCusto', 'CC2', 0);
             INSERT INTO OpcoesFiltrosLinhasValores (Filtro, NumeroEmpregado, Contador, Campo, Valor, LinhasPagina, PaginacaoPosicao, PaginacaoTipo, Visualizacao, FiltroDefault)
@@ -98,6 +98,8 @@ Public Class Part005Tests
         Assert.Contains("Situação: A processar", b.Text("lblMsg"))
         Assert.Equal({"Select", "CC1 - Centro Um", "0", "40:00", "40:00", "0", "5", "5", ""}, b.Rows("grdDadosCentrosCusto")(1))
         Assert.Equal("20", b.FormFields()("txtLinhasPagina"))
+        Abrir()
+        Assert.Equal(1L, Db.Scalar("SELECT count(*) FROM OpcoesFiltros WHERE Descricao = 'Centro Custo'"))
     End Sub
 
     <Fact>
