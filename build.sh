@@ -22,6 +22,8 @@ page 004_part/src/RelatorioAnual.aspx Condominios/RelatorioAnual.aspx
 page 005_part/src/Controlo1CentroCustoCategoria.aspx Controlo1CentroCustoCategoria.aspx
 page 002_part/src/ControloExtrasAnual.aspx ControloExtrasAnual.aspx
 page 002_part/src/TurnoDataGrelha.aspx TurnoDataGrelha.aspx
+# rptTurnoDataGrelha's day links are relative: they open it beside the print page too.
+page 002_part/src/TurnoDataGrelha.aspx relatorios/TurnoDataGrelha.aspx
 page 007_part/src/faltas.aspx faltas.aspx
 page 009_part/src/TotalFaltasAnual.aspx TotalFaltasAnual.aspx
 page 008_part/src/pontopessoal.aspx pontopessoal.aspx

@@ -36,7 +36,8 @@ Namespace LordaVex.Classes
         Public Property strValor As String = ""
 
         ''' <summary>With strAccao "": loads the rights on intOpcao, and refuses the page (403) when the user may
-        ''' not run it. With an action ("Ler", "Inserir", "Alterar", "Apagar"): -1 when allowed, else 0.</summary>
+        ''' not run it and it is the page's own option (the first one checked in the request; a later one only leaves its
+        ''' functions off). With an action ("Ler", "Inserir", "Alterar", "Apagar"): -1 when allowed, else 0.</summary>
         Public Function VerificaPermissao(ByVal intOpcao As Integer, ByVal strAccao As String) As Integer
             Dim blnAdministrador As Boolean = Val(FastExecScalar("Select Administrador From Utilizadores Where NumeroEmpregado = ?", Login.NumeroEmpregado) & "") <> 0
             Dim tabela As DataTable = FastExecReader("Select Executar, Inserir, Alterar, Apagar, Pessoal, NotPessoal, Valor From PermissoesUtilizador Where NumeroEmpregado = ? And Opcao = ?", Login.NumeroEmpregado, intOpcao)
@@ -55,7 +56,9 @@ Namespace LordaVex.Classes
             Pessoal = Not blnAdministrador AndAlso Tem("Pessoal")
             NotPessoal = Not blnAdministrador AndAlso Tem("NotPessoal")
             strValor = If(blnAdministrador OrElse tabela.Rows.Count = 0, "", tabela.Rows(0)("Valor") & "")
-            If Not Executar Then
+            Dim blnPagina As Boolean = HttpContext.Current.Items("OpcaoPagina") Is Nothing
+            HttpContext.Current.Items("OpcaoPagina") = intOpcao
+            If Not Executar AndAlso blnPagina Then
                 Dim resposta As HttpResponse = HttpContext.Current.Response
                 resposta.Clear()
                 resposta.StatusCode = 403

@@ -42,13 +42,13 @@ Namespace LordaVex
         End Function
 
         ''' <summary>dblAcumulado plus the balance of account (Armazem) strCodigo from dtInicio up to this row: the receipts
-        ''' (TipoEntrada 0) before dtData and, on dtData, up to receipt number dblEntradas, less the expenses (TipoSaida 0) likewise
+        ''' of movement type intTipo before dtData and, on dtData, up to receipt number dblEntradas, less its expenses likewise
         ''' up to expense number dblSaidas (rows in date, type and number order).</summary>
         Public Function SaldoAcumuladoPreco(ByVal strCodigo As String, ByVal dblEntradas As Double, ByVal dblSaidas As Double, ByVal dtInicio As Date, ByVal dtData As Date, ByVal intTipo As Integer, ByVal dblAcumulado As Double) As Double
             For Each strMovimento As String In {"Entrada", "Saida"}
                 Dim strSql As String = "Select Sum(L.Preco) From MeiosMateriais#sLinhas L Inner Join MeiosMateriais#s M On L.# = M.# And L.Armazem = M.Armazem " &
-                    "Where M.Tipo# = 0 And M.Armazem = ? And M.Data >= ? And (M.Data < ? Or (M.Data < ? And M.# <= ?))"
-                Dim objTotal As Object = FastExecScalar(strSql.Replace("#", strMovimento), strCodigo, dtInicio, dtData.Date, dtData.Date.AddDays(1), If(strMovimento = "Entrada", dblEntradas, dblSaidas))
+                    "Where M.Tipo# = ? And M.Armazem = ? And M.Data >= ? And (M.Data < ? Or (M.Data < ? And M.# <= ?))"
+                Dim objTotal As Object = FastExecScalar(strSql.Replace("#", strMovimento), intTipo, strCodigo, dtInicio, dtData.Date, dtData.Date.AddDays(1), If(strMovimento = "Entrada", dblEntradas, dblSaidas))
                 Dim dblTotal As Double = If(objTotal Is Nothing OrElse IsDBNull(objTotal), 0, CDbl(objTotal))
                 dblAcumulado += If(strMovimento = "Entrada", dblTotal, -dblTotal)
             Next

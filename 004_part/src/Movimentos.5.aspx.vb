@@ -123,7 +123,7 @@ Partial Public Class Movimentos
                     '
                     CodMat = cboArmazensContas.SelectedValue
                     ' dblSaldoAcumulado is a local, so it enters this call as 0 on every row.
-                    dblSaldoAcumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(CodMat, lngBIAcumulado, lngBSAcumulado, dataAnterior, dtPrevDataAnterior, intTipo, dblSaldoAcumulado)
+                    dblSaldoAcumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(CodMat, lngBIAcumulado, lngBSAcumulado, dataAnterior, dtPrevDataAnterior, 0, dblSaldoAcumulado)
                     e.Row.Cells(5).Text = dblSaldoAcumulado
                     ' The cell was just set from a Double, so it is never empty and the formatting
                     ' always applies.

@@ -191,7 +191,7 @@ Partial Public Class RelatorioAnual
                 End If
 
                 strTextoBotao = "1"
-                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, bData2, bData1, DataInicio, CDate(e.Row.DataItem("Data")), Tipo, Acumulado)
+                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, bData2, bData1, DataInicio, CDate(e.Row.DataItem("Data")), Val(lblTipoMovimento.Text), Acumulado)
 
                 e.Row.Cells(5).Text = Acumulado
                 If e.Row.Cells(5).Text.Replace("&nbsp;", "") <> "" Then

@@ -76,7 +76,7 @@ Partial Class Controlo1CentroCustoCategoria
                             Else
 
                                 lowAprovacao = Val(CType(sender, System.Web.UI.WebControls.DropDownList).SelectedValue)
-                                If IIf(lowAprovacao = 0, InStr(permissoesFaltas.strValor, strValorAntigo) = 0, InStr(permissoesFaltas.strValor, lowAprovacao) = 0) Then
+                                If Not permissoesFaltas.utilizadorAdministrador AndAlso IIf(lowAprovacao = 0, InStr(permissoesFaltas.strValor, strValorAntigo) = 0, InStr(permissoesFaltas.strValor, lowAprovacao) = 0) Then
                                     lblMsg.ForeColor = Drawing.Color.Blue
                                     lblMsg.Text = "Confirmação não autorizada." & IIf(permissoesFaltas.strValor = "", "", " códigos autorizados: " & permissoesFaltas.strValor)
                                     lblMsg.Visible = True

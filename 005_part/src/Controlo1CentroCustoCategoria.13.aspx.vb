@@ -183,8 +183,8 @@ Partial Public Class Controlo1CentroCustoCategoria
 			Dim indexSelecionado As Integer = Val(CType(sender, DropDownList).SelectedValue)
 
 			' Clearing (0) checks permission against the code being removed. Any other choice
-			' checks the new code. Either way the user must hold that code in strValor.
-			If IIf(indexSelecionado = 0, InStr(permissoesFaltas.strValor, valorAnterior) = 0, InStr(permissoesFaltas.strValor, indexSelecionado) = 0) Then
+			' checks the new code. Either way a user who is not an administrator must hold that code in strValor.
+			If Not permissoesFaltas.utilizadorAdministrador AndAlso IIf(indexSelecionado = 0, InStr(permissoesFaltas.strValor, valorAnterior) = 0, InStr(permissoesFaltas.strValor, indexSelecionado) = 0) Then
 				lblMsg.ForeColor = Drawing.Color.Blue
 				lblMsg.Text = "Confirmação não autorizada." & IIf(permissoesFaltas.strValor = "", "", " códigos autorizados: " & permissoesFaltas.strValor)
 				lblMsg.Visible = True

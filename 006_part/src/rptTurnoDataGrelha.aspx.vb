@@ -114,6 +114,8 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                     ' must run before the month cell is overwritten with its short name.
                     datData = CDate(e.Row.Cells(IndexAno).Text & "-" & e.Row.Cells(IndexMes).Text & "-" & 1)
                     e.Row.Cells(IndexMes).Text = Format(datData, "MMM")
+                    ' The month's holidays are read once, on the first row of type 1.
+                    If intTotFeriados = 0 Then intTotFeriados = LordaVex.FuncoesWeb.LerFeriados(Feriados, datData, DateAdd(DateInterval.Month, 1, datData))
 
                     ' The default Date value means no end date is known.
                     datDataFim = CDate(Nothing)

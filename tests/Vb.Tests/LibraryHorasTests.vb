@@ -84,8 +84,8 @@ Public Class LibraryHorasTests
             INSERT INTO MeiosMateriaisEntradasLinhas (Entrada, Armazem, Contador, Preco) VALUES (1, '1', 1, 100), (2, '1', 1, 50);
             INSERT INTO MeiosMateriaisSaidas (Saida, Armazem, TipoSaida, Data) VALUES (1, '1', 0, '2013-01-10'), (2, '1', 0, '2013-01-05');
             INSERT INTO MeiosMateriaisSaidasLinhas (Saida, Armazem, Preco) VALUES (1, '1', 30), (2, '1', 10)")
-        Assert.Equal(90.0, FuncoesWeb.SaldoAcumuladoPreco("1", 1, 0, #1/1/2013#, #1/10/2013#, 1, 0))
-        Assert.Equal(110.0, FuncoesWeb.SaldoAcumuladoPreco("1", 2, 1, #1/1/2013#, #1/10/2013#, 2, 0))
+        Assert.Equal(90.0, FuncoesWeb.SaldoAcumuladoPreco("1", 1, 0, #1/1/2013#, #1/10/2013#, 0, 0))
+        Assert.Equal(110.0, FuncoesWeb.SaldoAcumuladoPreco("1", 2, 1, #1/1/2013#, #1/10/2013#, 0, 0))
     End Sub
 
     <Fact>

@@ -220,12 +220,12 @@ Public Class Part004MovimentosTests
     Sub Importar_FicheiroDeDespesas()
         Dim b = Abrir(FicheiroDespesas & "Insert Into ImportacaoTabelas (Opcao, CodigoTabela, NumeroFicheiro, DescricaoFicheiro, Ordem, Separador) Values (38, 5, 1, 'Banco', 1, ';');
             Insert Into ImportacaoCampos (Opcao, CodigoTabela, NumeroFicheiro, Campo, Ordem, Dados, Valor) Values (38, 5, 1, 'Saida', 1, '1', Null), (38, 5, 1, 'Armazem', 2, Null, 'C1'),
-                (38, 5, 1, 'Data', 3, '2', Null), (38, 5, 1, 'CodigoMaterial', 4, '3', Null), (38, 5, 1, 'Preco', 5, '4', Null)")
+                (38, 5, 1, 'Data', 3, '2', Null), (38, 5, 1, 'CodigoMaterial', 4, '3', Null), (38, 5, 1, 'Preco', 5, '4', Null), (38, 5, 1, 'NumeroEmpregado', 1, Null, Null)")
         Clicar(b, "btnImportacaoDados")
         Assert.Contains(">Despesas - Banco</option>", Opcoes(b, "cboFicheiroImportacao"))
-        EnviarFicheiro(b, "lnkConfirmarImportacaoFicheiro", "FileUploadFicheiroDados", "banco.csv", Text.Encoding.UTF8.GetBytes("1;06-02-2024;04001;45,5" & vbCrLf))
-        Assert.Equal("03001 200.5, 04001 45.5", Db.Scalar("Select string_agg(CodigoMaterial || ' ' || Preco, ', ' Order By CodigoMaterial) From MeiosMateriaisSaidasLinhas Where Saida=1"))
-        Assert.Contains("05-02-2024|Água|45,50 €||1 254,00 €", Linhas(b))
+        EnviarFicheiro(b, "lnkConfirmarImportacaoFicheiro", "FileUploadFicheiroDados", "banco.csv", Text.Encoding.UTF8.GetBytes("1;06-02-2024;04001;1.150,50" & vbCrLf))
+        Assert.Equal("03001 200.5, 04001 1150.5", Db.Scalar("Select string_agg(CodigoMaterial || ' ' || Preco, ', ' Order By CodigoMaterial) From MeiosMateriaisSaidasLinhas Where Saida=1"))
+        Assert.Contains("05-02-2024|Água|1 150,50 €||149,00 €", Linhas(b))
     End Sub
 
     <Fact>
@@ -273,6 +273,8 @@ Public Class Part004MovimentosTests
         Enviar(b, "cboTabela", "cboTabela", "MeiosMateriaisEstrutura")
         b.PostBack("grdDadosTabelasAuxiliares", Nothing, "Select$10")
         Assert.Equal({"11", "Saldo para próximo ano"}, {"txtCodigoTabelaAuxiliar", "txtDescricaoTabelaAuxiliar"}.Select(Function(c) b.FormFields()(c)))
+        Enviar(b, "lnkTabelaAuxiliarGravar", "txtDescricaoTabelaAuxiliar", "Saldo seguinte")
+        Assert.Equal("Saldo seguinte", Db.Scalar("Select Descricao From MeiosMateriaisEstrutura Where Codigo='11'"))
         b.PostBack("grdDadosTabelasAuxiliares", Nothing, "Delete$10")
         Assert.Equal(10L, Db.Scalar("Select Count(*) From MeiosMateriaisEstrutura Where Codigo<>'11'"))
         Assert.Equal(0L, Db.Scalar("Select Count(*) From MeiosMateriaisEstrutura Where Codigo='11'"))

@@ -62,7 +62,7 @@ Public Class Part004RelatorioAnualTests
         b.Get(Pagina)
         Assert.Equal(403, b.Status)
         Assert.Contains("Acesso negado", b.Html)
-        Db.Exec("Insert Into PermissoesUtilizador (NumeroEmpregado, Opcao, Executar, Inserir) Values (1, 96, -1, 0), (1, 63, -1, 0)")
+        Db.Exec("Insert Into PermissoesUtilizador (NumeroEmpregado, Opcao, Executar, Inserir) Values (1, 96, -1, 0)")
         b.Get(Pagina)
         Assert.Equal(200, b.Status)
         Assert.DoesNotContain("name=""lnkInserir""", b.Html)
@@ -138,9 +138,9 @@ Public Class Part004RelatorioAnualTests
         Dim b = Abrir()
         Clicar(b, "grdDadosRelatorio$ctl02$btnEditarMovimento")
         Assert.Equal({"05-03-2024", "1200", "Q"}, {b.FormFields()("txtData"), b.FormFields()("txtReceita"), b.FormFields()("cboCodigoMaterialDescricao")})
-        ' The annual-report movements, with the account balance (entries less exits of the account) up to each.
-        Assert.Equal({"", "05-03-2024", "Quotas", "", "1200,00 €", "80,00 €"}, b.Rows("grdDadosEdit")(1))
-        Assert.Equal({"", "01-06-2024", "Limpeza", "300,00 €", "", "80,00 €"}, b.Rows("grdDadosEdit")(2))
+        ' The annual-report movements, with their balance (its entries less its exits) up to each.
+        Assert.Equal({"", "05-03-2024", "Quotas", "", "1200,00 €", "1200,00 €"}, b.Rows("grdDadosEdit")(1))
+        Assert.Equal({"", "01-06-2024", "Limpeza", "300,00 €", "", "900,00 €"}, b.Rows("grdDadosEdit")(2))
         Clicar(b, "btnAlterarRegisto", "txtReceita", "1250,5")
         Assert.Equal(1250.5D, Valor("Select Preco From MeiosMateriaisEntradasLinhas Where Entrada=1"))
         Assert.Equal({"", "Quotas", "", "", "1330,50 €"}, b.Rows("grdDadosRelatorio")(1))

@@ -174,6 +174,8 @@ Public Class Part005Tests
 
     <Fact>
     Public Sub Confirma_ausencia_com_codigo_autorizado()
+        Mudar(Empregado(), "grdDadosFaltasExtras$ctl03$dropConfirmacao", "2")
+        Assert.Equal("2|-1", Valor("SELECT concat_ws('|', ConfirmacaoFalta, Validado) FROM HorasEmpregado WHERE TipoHora = 1"))
         SemAdministrador("1,2")
         Dim b = Empregado()
         Mudar(b, "grdDadosFaltasExtras$ctl03$dropConfirmacao", "1")
