@@ -6,3 +6,5 @@ INSERT INTO Utilizadores (Login, NumeroEmpregado, Administrador) VALUES ('admin'
 INSERT INTO FixaFiltrosOperadores (Codigo, Descricao) VALUES (1, 'Igual'), (2, 'Diferente'), (3, 'Maior ou igual'),
   (4, 'Menor ou igual'), (5, 'Maior'), (6, 'Semelhante'), (7, 'Em'), (8, 'Menor');
 INSERT INTO FixaFiltrosCondicoes (Codigo, Descricao) VALUES (1, 'Ou'), (2, 'E');
+-- The ordinary rubric type (condominium ledger); the page seeds types 6-9 itself.
+INSERT INTO MeiosMateriaisTipos (CodigoTipo, Descricao) VALUES (0, 'Normal');

@@ -106,9 +106,19 @@ Partial Public Class RelatorioAnual
 
     Protected Sub lnkInserir_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles lnkInserir.Click
 
+        lblTipoMovimento.Text = "10"
         CarregaComboDescricao()
         RotuloCondomino.Visible = False
         cboNumeroEmpregado.Visible = False
+        RotuloReceita.Visible = True
+        txtReceita.Visible = True
+        RotuloDespesa.Visible = True
+        txtDespesa.Visible = True
+        RotuloPagamentosAnual.Visible = False
+        txtPagamentosAnual.Visible = False
+        txtData.Text = ""
+        txtReceita.Text = ""
+        txtDespesa.Text = ""
 
         pnlEdit.Visible = True
     End Sub
@@ -226,6 +236,7 @@ Partial Public Class RelatorioAnual
     End Sub
 
     Protected Sub btnMovimentos_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnMovimentos.Click
+        AbrePagina("~/Condominios/Movimentos.aspx")
     End Sub
 
     Protected Sub grdDadosRelatorio_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDadosRelatorio.RowDataBound

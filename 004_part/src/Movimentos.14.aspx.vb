@@ -254,6 +254,7 @@ Partial Public Class Movimentos
 
     Protected Sub lnkTabelaAuxiliarMateriaisSair_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkTabelaAuxiliarMateriaisSair.Click
         CancelarEdicao(True)
+        grdDados.Visible = True
     End Sub
 
     Protected Sub cboTabela_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTabela.TextChanged

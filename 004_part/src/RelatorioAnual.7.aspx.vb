@@ -23,20 +23,22 @@ Partial Public Class RelatorioAnual
                 dtData = rowGrid.Cells(8).Text.Replace("&nbsp;", "")
                 Dim sCodigoArmazem As String = rowGrid.Cells(3).Text.Replace("&nbsp;", "")
                 Dim sPreco As String = rowGrid.Cells(4).Text.Replace("&nbsp;", "")
-                If sPreco <> "" Then
+                If sPreco <> "" Or sCodigoArmazem <> "" Then
                     sSQL = "Select MeiosMateriaisEntradas.Entrada, MeiosMateriaisEntradas.Data, MeiosMateriaisEntradas.NumeroEmpregado, MeiosMateriaisEntradasLinhas.Preco"
                     sSQL &= " FROM MeiosMateriaisEntradasLinhas INNER JOIN MeiosMateriaisEntradas "
                     sSQL &= " ON MeiosMateriaisEntradasLinhas.Armazem=MeiosMateriaisEntradas.Armazem And"
                     sSQL &= " MeiosMateriaisEntradasLinhas.Entrada=MeiosMateriaisEntradas.Entrada"
                     sSQL &= " Where MeiosMateriaisEntradas.TipoEntrada=" & lblTipoMovimento.Text & " And MeiosMateriaisEntradasLinhas.CodigoMaterial='" & sCodigoMaterial.Replace("'", "''") & "'"
-                    dtDados = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(sSQL)
+                    ' The row's first movement: its date is the rubric's first in the report's year. Exit rows (lblTipo 1) read the exits.
+                    sSQL &= " And MeiosMateriaisEntradasLinhas.Data>=? Order By MeiosMateriaisEntradasLinhas.Data, MeiosMateriaisEntradas.Entrada"
+                    dtDados = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(IIf(Val(lblTipo.Text) = 1, sSQL.Replace("Entrada", "Saida"), sSQL), dtData)
                     If dtDados.Rows.Count > 0 Then
-                        lEntrada = dtDados.Rows(0)("Entrada")
+                        lEntrada = dtDados.Rows(0)(0)
                         If Not IsDBNull(dtDados.Rows(0)("NumeroEmpregado")) Then
                             nNumeroEmpregado = dtDados.Rows(0)("NumeroEmpregado")
                         End If
                         dtData = dtDados.Rows(0)("Data")
-                        sPreco = dtDados.Rows(0)("Preco")
+                        If sPreco <> "" Then sPreco = dtDados.Rows(0)("Preco") Else sCodigoArmazem = dtDados.Rows(0)("Preco")
                     End If
                 End If
                 CarregaEdicao(sCodigoMaterial, dtData, sCodigoArmazem, sPreco, "Relatorio")

@@ -319,10 +319,11 @@ Public Class Part004MovimentosTests
         Dim b = Abrir("Insert Into UnidadesMovimentacao (Codigo, Descricao) Values (1, 'Litros')")
         Clicar(b, "btnTabelasAuxiliares")
         Enviar(b, "cboTabela", "cboTabela", "MeiosMateriais")
-        Clicar(b, "btnNovoMaterial", "cboEstrutura", "03", "txtCodigoMaterial", "03002", "txtDescricaoMaterial", "Iluminação", "cboCodigoTipo", "6")
+        ' The type list starts with the ordinary rubric (0), which asks for no condómino.
+        Clicar(b, "btnNovoMaterial", "cboEstrutura", "03", "txtCodigoMaterial", "03002", "txtDescricaoMaterial", "Iluminação")
         Dim i = Indice(b, "grdDadosMeiosMateriais", 2, "03002")
         b.PostBack("grdDadosMeiosMateriais", Nothing, "Select$" & i)
-        Assert.Equal({"03", "03002", "Iluminação", "6"}, {"cboEstrutura", "txtCodigoMaterial", "txtDescricaoMaterial", "cboCodigoTipo"}.Select(Function(c) b.FormFields()(c)))
+        Assert.Equal({"03", "03002", "Iluminação", "0"}, {"cboEstrutura", "txtCodigoMaterial", "txtDescricaoMaterial", "cboCodigoTipo"}.Select(Function(c) b.FormFields()(c)))
         Clicar(b, "btnAlterarMaterial", "txtDescricaoMaterial", "Iluminação comum")
         Dim linha = "grdDadosMeiosMateriais$ctl" & (i + 2).ToString("00") & "$"
         Enviar(b, linha & "dropCodigoTipo", linha & "dropCodigoTipo", "7")
@@ -332,5 +333,8 @@ Public Class Part004MovimentosTests
         Assert.Equal("Aviso: Não pode eliminar dados já associadas a movimentos.", b.Text("lblMsg"))
         b.PostBack("grdDadosMeiosMateriais", Nothing, "Delete$" & i)
         Assert.Equal("03001", Db.Scalar("Select string_agg(CodigoMaterial, ', ') From MeiosMateriais Where CodigoEstrutura='03'"))
+        ' Closing the panel shows the ledger again.
+        Enviar(b, "lnkTabelaAuxiliarMateriaisSair")
+        Assert.NotEmpty(Linhas(b))
     End Sub
 End Class

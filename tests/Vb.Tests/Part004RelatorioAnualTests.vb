@@ -52,6 +52,8 @@ Public Class Part004RelatorioAnualTests
         Assert.Equal(1L, Db.Scalar("Select Count(*) From Opcoes Where Opcao=120"))
         Assert.Equal(2L, Db.Scalar("Select Count(*) From FixaMeiosMateriaisEntradasTipos Where TipoEntrada In (10, 11)"))
         Assert.Equal(2L, Db.Scalar("Select Count(*) From FixaMeiosMateriaisSaidasTipos Where TipoSaida In (10, 11)"))
+        Clicar(b, "btnMovimentos")
+        Assert.EndsWith("/Condominios/Movimentos.aspx", b.Url)
     End Sub
 
     <Fact>
@@ -120,7 +122,10 @@ Public Class Part004RelatorioAnualTests
     <Fact>
     Sub Inserir_ReceitaDespesaEPagamentoPrevistos()
         Dim b = Abrir()
+        ' After an edit of a receipt, Inserir starts a new forecast with both amounts empty.
+        Clicar(b, "grdDadosRelatorio$ctl02$btnEditarMovimento")
         Clicar(b, "lnkInserir")
+        Assert.Equal({"", "", ""}, {b.FormFields()("txtData"), b.FormFields()("txtReceita"), b.FormFields()("txtDespesa")})
         Clicar(b, "btnNovoRegisto", "txtData", "15-05-2024", "cboCodigoMaterialDescricao", "Q", "txtReceita", "99")
         Clicar(b, "btnNovoRegisto", "txtData", "16-05-2024", "cboCodigoMaterialDescricao", "L", "txtReceita", "", "txtDespesa", "45,5")
         Assert.Equal(99D, Valor("Select L.Preco From MeiosMateriaisEntradasLinhas L Join MeiosMateriaisEntradas E Using (Entrada, Armazem) Where E.TipoEntrada=10 And L.CodigoMaterial='Q' And L.Data='2024-05-15'"))
@@ -135,7 +140,10 @@ Public Class Part004RelatorioAnualTests
 
     <Fact>
     Sub Alterar_CarregaMovimentosComSaldoEGravaOValor()
-        Dim b = Abrir()
+        Dim b = Abrir(extra:="Insert Into MeiosMateriaisSaidas (Saida, Armazem, TipoSaida, Data) Values (3, '1', 11, '2024-09-01');
+            Insert Into MeiosMateriaisSaidasLinhas (Saida, Armazem, CodigoMaterial, Data, Preco) Values (3, '1', 'L', '2024-09-01', 50.25);
+            Insert Into MeiosMateriaisEntradas (Entrada, Armazem, TipoEntrada, Data) Values (6, '1', 11, '2025-02-10');
+            Insert Into MeiosMateriaisEntradasLinhas (Entrada, Armazem, Contador, CodigoMaterial, Data, Preco) Values (6, '1', 1, 'Q', '2025-02-10', 500);")
         Clicar(b, "grdDadosRelatorio$ctl02$btnEditarMovimento")
         Assert.Equal({"05-03-2024", "1200", "Q"}, {b.FormFields()("txtData"), b.FormFields()("txtReceita"), b.FormFields()("cboCodigoMaterialDescricao")})
         ' The annual-report movements, with the account balance (entries less exits of the account) up to each.
@@ -149,6 +157,16 @@ Public Class Part004RelatorioAnualTests
         Assert.Equal("350,00 €", b.FormFields()("txtDespesa"))
         Clicar(b, "btnAlterarRegisto", "txtDespesa", "400")
         Assert.Equal({300D, 400D}, {Valor("Select Preco From MeiosMateriaisSaidasLinhas Where Saida=1"), Valor("Select Preco From MeiosMateriaisSaidasLinhas Where Saida=2")})
+        ' A report row over two lines (Limpeza 350,25) loads and saves its first line; a year's row, that year's line.
+        Clicar(b, "grdDadosRelatorio$ctl03$btnEditarMovimento")
+        Assert.Equal({"01-06-2024", "300"}, {b.FormFields()("txtData"), b.FormFields()("txtDespesa")})
+        Clicar(b, "btnAlterarRegisto", "txtDespesa", "310")
+        Assert.Equal({310D, 50.25D}, {Valor("Select Preco From MeiosMateriaisSaidasLinhas Where Saida=1"), Valor("Select Preco From MeiosMateriaisSaidasLinhas Where Saida=3")})
+        Clicar(b, "Pesquisar3", "txtFiltroValor1", "2025")
+        Clicar(b, "grdDadosRelatorio$ctl02$btnEditarMovimento")
+        Assert.Equal({"10-02-2025", "500"}, {b.FormFields()("txtData"), b.FormFields()("txtReceita")})
+        Clicar(b, "btnAlterarRegisto", "txtReceita", "510")
+        Assert.Equal({1250.5D, 510D}, {Valor("Select Preco From MeiosMateriaisEntradasLinhas Where Entrada=1"), Valor("Select Preco From MeiosMateriaisEntradasLinhas Where Entrada=6")})
     End Sub
 
     <Fact>
