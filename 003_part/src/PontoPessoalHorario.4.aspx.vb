@@ -65,7 +65,7 @@ Partial Public Class PontoPessoalHorario
         Dim dtbDados As New DataTable
         Dim strSql As String
         Dim curDatah As String
-        Dim strValor(6) As String
+        Dim strValor(6, 1) As String
         Dim y As String = "#"
 
         Try
@@ -74,13 +74,13 @@ Partial Public Class PontoPessoalHorario
 
 
             If txtFiltro.Text <> "" Then
-                strValor(1) = txtFiltroValor1.Text
-                strValor(2) = txtFiltroValor2.Text
-                strValor(3) = txtFiltroValor3.Text
-                strValor(4) = txtFiltroValor4.Text
-                strValor(5) = txtFiltroValor5.Text
-                strValor(6) = txtFiltroValor6.Text
-                strSqlFiltro = funcoesWeb.CriaFiltro(txtFiltro.Text, strValor, Nothing, strSql)
+                strValor(1, 0) = txtFiltroValor1.Text : strValor(1, 1) = txtFiltroData1.Text
+                strValor(2, 0) = txtFiltroValor2.Text : strValor(2, 1) = txtFiltroData2.Text
+                strValor(3, 0) = txtFiltroValor3.Text : strValor(3, 1) = txtFiltroData3.Text
+                strValor(4, 0) = txtFiltroValor4.Text : strValor(4, 1) = txtFiltroData4.Text
+                strValor(5, 0) = txtFiltroValor5.Text : strValor(5, 1) = txtFiltroData5.Text
+                strValor(6, 0) = txtFiltroValor6.Text : strValor(6, 1) = txtFiltroData6.Text
+                strSqlFiltro = funcoesWeb.CriaFiltro2(txtFiltro.Text, strValor, Nothing, strSql)
 
                 If strSqlFiltro <> "" Then
                     If InStr(LerWebConfig("ConnStr"), "sqloledb") <> Nothing Then
@@ -189,6 +189,7 @@ Partial Public Class PontoPessoalHorario
                     curDia = DateAdd(DateInterval.Day, 1, curDia)
                 Loop
 
+                ChkDia29.Visible = True : ChkDia30.Visible = True : ChkDia31.Visible = True
                 For intDia = DatePart(DateInterval.Day, datafim) + 1 To 31
                     If intDia = 29 Then
                         ChkDia29.Visible = False

@@ -210,7 +210,6 @@ ProcError:
     End Sub
 
     Protected Sub grdDados_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDados.SelectedIndexChanged
-        CarregaEdit(False)
         CarregaEdicao2(True)
     End Sub
 

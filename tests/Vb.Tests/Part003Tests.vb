@@ -155,7 +155,8 @@ Public Class Part003Tests
 
     <Fact>
     Public Sub Edita_o_horario_e_a_ausencia_de_um_dia_e_ao_sair_reprocessa_ate_ao_fim_do_filtro()
-        Dim b = Abrir("INSERT INTO OpcoesFiltrosLinhasValores (Filtro, NumeroEmpregado, Contador, Valor) VALUES (5, 1, 1, '01-01-2024'), (5, 1, 2, '31-01-2024')", Pagina & Edicao)
+        Dim b = Abrir("INSERT INTO OpcoesFiltrosLinhasValores (Filtro, NumeroEmpregado, Contador, Valor) VALUES (5, 1, 1, '01-01-2024'), (5, 1, 2, '31-01-2024');
+            INSERT INTO OpcoesCampos (Opcao, Campo, Tipo) VALUES (15, 'Data', 2)", Pagina & Edicao)     ' the filter's values in the date boxes
         Assert.Contains("id=""pnlEdit""", b.Html)
         Assert.Equal("2", Selecionado(b, "cboNumeroEmpregado"))
         b.PostBack("cboHorario", Campos("cboHorario", "2"))
@@ -183,8 +184,11 @@ Public Class Part003Tests
 
     <Fact>
     Public Sub Edicao_do_mes_marca_fins_de_semana_e_grava_a_ausencia_com_as_horas_do_horario_e_o_horario_em_todos_os_dias()
-        Dim b = Abrir()
-        b.PostBack("grdDados", Nothing, "Select$" & b.Rows("grdDados").Skip(1).ToList().FindIndex(Function(l) l(1) = "2" AndAlso l(6) = "Horário"))
+        Dim b = Abrir("INSERT INTO DiasProcEmpregado (NumeroEmpregado, Inicio, DiaDeSemana, Horario, HorarioDiaTrabalho) VALUES (2, '2023-11-15', 4, 1, 1);
+            INSERT INTO HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, Horas, UnidadeTempo) VALUES (0, 2, '2023-11-15', '2023-11-15', '1899-12-30 07:00', '0')")
+        b.PostBack("grdDados", Nothing, "Select$" & b.Rows("grdDados").Skip(1).ToList().FindIndex(Function(l) l(5) = "nov"))
+        Assert.DoesNotContain("id=""ChkDia31""", b.Html)                                 ' November first: 30 days
+        b.PostBack("grdDados", Nothing, "Select$" & b.Rows("grdDados").Skip(1).ToList().FindIndex(Function(l) l(1) = "2" AndAlso l(5) = "jan" AndAlso l(6) = "Horário"))
         Assert.Equal("jan", b.FormFields()("TxtMes"))
         Assert.Matches("<span style=""color:Red;""><input id=""ChkDia6""", b.Html)     ' Saturday
         Assert.Matches("<span style=""color:Black;""><input id=""ChkDia15""", b.Html)
