@@ -43,6 +43,12 @@ public partial class ControloExtrasAnual
         }
     }
 
+    // "Seleccionar" opens the row's employee and year for edition.
+    protected void grdDados_SelectedIndexChanged(object sender, EventArgs e)
+    {
+        CarregaEdicao(true);
+    }
+
     // Per employee and year of the chosen hour-bank type: initial balance (TipoHora 6), extras of that justification and
     // compensated absences in minutes per month ("1".."N", "100".."N00"), their totals, the year's movement, the
     // balance, its absolute value, value in hours, the signs of the balance and of the initial balance.
@@ -93,7 +99,7 @@ public partial class ControloExtrasAnual
             }
             if (strSqlFiltro != "")
             {
-                strSqlFiltro = FuncoesWeb.StrTran(FuncoesWeb.StrTran(strSqlFiltro, " CentroCusto ", " Pessoal.CentroCusto "), " NumeroEmpregado ", " HorasEmpregado.NumeroEmpregado ");
+                strSqlFiltro = FuncoesWeb.StrTran(FuncoesWeb.StrTran(FuncoesWeb.StrTran(strSqlFiltro, " CentroCusto ", " Pessoal.CentroCusto "), " NumeroEmpregado ", " HorasEmpregado.NumeroEmpregado "), " Ano ", " HorasEmpregado.Ano ");
                 strSql += " And " + strSqlFiltro;
             }
             strSql += " Group By HorasEmpregado.NumeroEmpregado, Pessoal.Nome, HorasEmpregado.Ano, I.Horas, I.Sinal, I.Minutos Order By HorasEmpregado.NumeroEmpregado, HorasEmpregado.Ano";

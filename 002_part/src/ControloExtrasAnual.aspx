@@ -24,7 +24,7 @@ Banco de horas: <asp:DropDownList ID="cboJustificacaoExtra" runat="server" AutoP
   Saldo inicial: <asp:TextBox ID="txtSaldoInicial" runat="server" AutoPostBack="true" OnTextChanged="txtSaldoInicial_TextChanged" />
   <asp:LinkButton ID="lnkSair" runat="server" Text="Sair" OnClick="lnkSair_Click" />
 </asp:Panel>
-<asp:GridView ID="grdDados" runat="server" AllowPaging="true" OnPageIndexChanging="grdDados_PageIndexChanging" OnRowDataBound="grdDados_RowDataBound">
+<asp:GridView ID="grdDados" runat="server" AllowPaging="true" OnPageIndexChanging="grdDados_PageIndexChanging" OnRowDataBound="grdDados_RowDataBound" OnSelectedIndexChanged="grdDados_SelectedIndexChanged">
   <Columns><asp:CommandField ShowSelectButton="true" SelectText="Seleccionar" /></Columns>
 </asp:GridView>
 </form>

@@ -394,7 +394,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
                 }
                 if (ColunaValorVisivel)
                 {
-                    e.Row.Cells[intIndexCompHTrabSaldoNeg].Text = Strings.Format(Conversion.Val(e.Row.Cells[intIndexCompHTrabSaldoNeg].Text), "#.00");
+                    e.Row.Cells[intIndexCompHTrabSaldoNeg].Text = Strings.Format(Convert.ToDouble(e.Row.Cells[intIndexCompHTrabSaldoNeg].Text), "#.00");
                 }
             }
             if (intIndexCompHTrabSaldoNeg < e.Row.Cells.Count)

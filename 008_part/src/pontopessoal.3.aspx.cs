@@ -110,9 +110,11 @@ public partial class pontopessoal
     }
 
     // Changes the clocking dtDataHoraOriginal of the employee to processing day dtDataProcesso and time strHora of day dtData
-    // (keeping strNotas as its note when given), or cancels it (blnAnular); the list grid is reloaded.
+    // (keeping strNotas as its note when given), or cancels it (blnAnular); the processing day(s) touched are queued for
+    // reprocessing and the list grid is reloaded.
     private void gravarRegisto(long lngNumeroEmpregado, DateTime dtDataHoraOriginal, DateTime dtDataProcesso, DateTime dtData, string strHora, string strNotas, bool blnAnular)
     {
+        DateTime dtDataAntes = Conversions.ToDate(LigacaoFastOLEDB.FastExecScalar("Select Data From Ponto Where NumeroEmpregado = ? And DataHora = ?", lngNumeroEmpregado, dtDataHoraOriginal));
         if (blnAnular)
         {
             LigacaoFastOLEDB.FastExecNonQuery("Update Ponto Set Anulado = -1 Where NumeroEmpregado = ? And DataHora = ?", lngNumeroEmpregado, dtDataHoraOriginal);
@@ -130,6 +132,9 @@ public partial class pontopessoal
             LigacaoFastOLEDB.FastExecNonQuery("Update Ponto Set Data = ?, DataHora = ? Where NumeroEmpregado = ? And DataHora = ?", dtDataProcesso, dtDataHora, lngNumeroEmpregado, dtDataHoraOriginal);
             if (strNotas != "") GravarNota(dtDataHora, strNotas);
         }
+        string strMensagem = "";
+        FuncoesWeb.InserirNovoEvento(33, FuncoesWeb.LerCampoTabela("SisConfiguracaoGeral", "Aplicacao", "Codigo=1", "Cronos") == "Obras" ? 13 : 12, login.NumeroEmpregado, DateAndTime.Now, "", "", lngNumeroEmpregado, lngNumeroEmpregado,
+            blnAnular || dtDataAntes < dtDataProcesso ? dtDataAntes : dtDataProcesso, dtDataAntes > dtDataProcesso ? dtDataAntes : dtDataProcesso, "", "", true, ref strMensagem);
         CarregaGrelha(lngNumeroEmpregado, DateTime.MinValue, DateTime.MinValue, false, false);
     }
 

@@ -150,6 +150,12 @@ public partial class TotalFaltasAnual
         CarregaGrelha(0, 0, 0, false);
     }
 
+    // A value typed in a filter prompt box searches with it.
+    protected void txtFiltroValor_TextChanged(object sender, EventArgs e)
+    {
+        CarregaGrelha(0, 0, 0, true);
+    }
+
     // Query type, rows per page, pager and grid lines: kept for the filter and user, applied, grid reloaded.
     protected void Opcoes_Changed(object sender, EventArgs e)
     {

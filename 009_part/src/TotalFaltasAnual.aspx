@@ -5,12 +5,12 @@
 <form id="form1" runat="server">
 <h3>Total Anual Faltas / Ausências</h3>
 Filtro: <asp:DropDownList ID="txtFiltro" runat="server" AutoPostBack="true" OnSelectedIndexChanged="txtFiltro_SelectedIndexChanged" /><br />
-<asp:Label ID="LabelValor1" runat="server" /> <asp:TextBox ID="txtFiltroValor1" runat="server" /><asp:TextBox ID="txtFiltroData1" runat="server" /><br />
-<asp:Label ID="LabelValor2" runat="server" /> <asp:TextBox ID="txtFiltroValor2" runat="server" /><asp:TextBox ID="txtFiltroData2" runat="server" /><br />
-<asp:Label ID="LabelValor3" runat="server" /> <asp:TextBox ID="txtFiltroValor3" runat="server" /><asp:TextBox ID="txtFiltroData3" runat="server" /><br />
-<asp:Label ID="LabelValor4" runat="server" /> <asp:TextBox ID="txtFiltroValor4" runat="server" /><asp:TextBox ID="txtFiltroData4" runat="server" /><br />
-<asp:Label ID="LabelValor5" runat="server" /> <asp:TextBox ID="txtFiltroValor5" runat="server" /><asp:TextBox ID="txtFiltroData5" runat="server" /><br />
-<asp:Label ID="LabelValor6" runat="server" /> <asp:TextBox ID="txtFiltroValor6" runat="server" /><asp:TextBox ID="txtFiltroData6" runat="server" /><br />
+<asp:Label ID="LabelValor1" runat="server" /> <asp:TextBox ID="txtFiltroValor1" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData1" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
+<asp:Label ID="LabelValor2" runat="server" /> <asp:TextBox ID="txtFiltroValor2" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData2" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
+<asp:Label ID="LabelValor3" runat="server" /> <asp:TextBox ID="txtFiltroValor3" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData3" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
+<asp:Label ID="LabelValor4" runat="server" /> <asp:TextBox ID="txtFiltroValor4" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData4" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
+<asp:Label ID="LabelValor5" runat="server" /> <asp:TextBox ID="txtFiltroValor5" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData5" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
+<asp:Label ID="LabelValor6" runat="server" /> <asp:TextBox ID="txtFiltroValor6" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><asp:TextBox ID="txtFiltroData6" runat="server" AutoPostBack="true" OnTextChanged="txtFiltroValor_TextChanged" /><br />
 Consulta: <asp:DropDownList ID="cboTipoConsulta" runat="server" AutoPostBack="true" OnSelectedIndexChanged="Opcoes_Changed">
   <asp:ListItem Value="0" Text="Dias / horas" /><asp:ListItem Value="1" Text="Ocorrências" /></asp:DropDownList>
 Linhas: <asp:TextBox ID="txtLinhasPagina" runat="server" AutoPostBack="true" OnTextChanged="Opcoes_Changed" />

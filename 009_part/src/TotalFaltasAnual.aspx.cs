@@ -269,6 +269,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
             strSqlHeader = strSqlGroupBy;
             strSql = "Select " + strSqlFalta + " From (" + strSql + ") As F";
             strSqlOrderBy = "Select " + strAuxiliar + " From (" + strSqlOrderBy + ") As F";
+            indexJaneiro = 5;
             if ((blnOcultarEmpregado && blnOcultarFaltas))
             {
                 if (intTipoConsulta == 0)

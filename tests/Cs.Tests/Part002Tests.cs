@@ -63,9 +63,11 @@ public class Part002Tests
     {
         var b = Abrir(null);
         Db.Exec("Insert Into OpcoesCampos (Opcao, Campo, Descricao, Ocultar) Values (41, 'Pessoal.CodigoVencimento', 'Vencimento', 0)");
+        Db.Exec("Update HorasEmpregado Set Horas = '1899-12-30 08:30' Where TipoHora = 6");
         b.Get("ControloExtrasAnual.aspx");
         Assert.Equal("Valor", b.Rows("grdDados")[0][34]);
         Assert.Equal(35, Linha(b, "2").Count);
+        Assert.Equal("-9,50", Linha(b, "2")[34]);
     }
 
     [Fact]
@@ -74,6 +76,9 @@ public class Part002Tests
         var b = Abrir(Edicao(2, "-5:00"));
         var campos = b.FormFields();
         Assert.Equal(new[] { "2", "2", Ano.ToString(), "-5:00" }, new[] { "cboNumeroEmpregado", "cboNome", "txtAno", "txtSaldoInicial" }.Select(c => campos[c]));
+        b.PostBack("grdDados", eventArgument: "Select$1");
+        Assert.Equal(new[] { "3", "3", Ano.ToString() }, new[] { "cboNumeroEmpregado", "cboNome", "txtAno" }.Select(c => b.FormFields()[c]));
+        Assert.Equal(3, Regex.Matches(b.Html, "<(select|input)[^>]*name=\"(cboNumeroEmpregado|cboNome|txtAno)\"[^>]*(disabled|aspNetDisabled)").Count);
     }
 
     [Fact]
@@ -91,12 +96,17 @@ public class Part002Tests
     [Fact]
     public void Filtro_escolhido_pede_o_valor_e_sair_da_edicao_aplica_o()
     {
-        var b = Abrir(Edicao(2, "-5:00"));
+        var b = Abrir(null);
+        Db.Exec("Insert Into OpcoesFiltros (Filtro, Opcao, Descricao, FiltroDefault, Web) Values (8, 51, 'Ano passado', 0, true); Insert Into OpcoesFiltrosLinhas (Filtro, Contador, Opcao, Campo, Condicao, Valor) Values (8, 1, 51, 'Ano', 1, @p0)", (Ano - 1).ToString());
+        b.Get(Edicao(2, "-5:00"));
         b.PostBack("txtFiltro", new { txtFiltro = "7" });
         Assert.Equal("Centro custo Igual:", b.Text("LabelValor1"));
         b.PostBack("lnkSair", new { txtFiltroValor1 = "C1" });
         Assert.Equal(new[] { "2" }, b.Rows("grdDados").Skip(1).Select(r => r[1]));
         Assert.DoesNotContain("id=\"pnlEdit\"", b.Html);
+        b.PostBack("txtFiltro", new { txtFiltro = "8" });
+        Assert.Null(b.Text("lblMsg"));
+        Assert.Empty(b.Rows("grdDados"));
     }
 
     [Fact]

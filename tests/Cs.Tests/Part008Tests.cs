@@ -41,6 +41,9 @@ public class Part008Tests
     // The employee's clockings not cancelled, as "processing day / clocking" (dd HH:mm).
     static string Registos() => (string)Db.Scalar("Select string_agg(to_char(Data, 'DD') || '/' || to_char(DataHora, 'DD HH24:MI'), ', ' Order By DataHora) From Ponto Where coalesce(Anulado, 0) <> -1");
 
+    // The reprocessing queued: option, event, employees and processing days.
+    static object Evento() => Db.Scalar("Select string_agg(Opcao || ' ' || TipoEvento || ' ' || EmpregadoInicial || '-' || EmpregadoFinal || ' ' || to_char(DataInicio, 'DD') || '-' || to_char(DataFim, 'DD'), ', ') From sisEventos");
+
     [Fact]
     public void Abre_com_as_marcacoes_do_dia_e_a_lista_dos_dias()
     {
@@ -57,6 +60,7 @@ public class Part008Tests
         var b = Abrir();
         Clicar(b, "btnDiaMaisDia4");
         Assert.Equal("05/05 08:00, 05/05 12:00, 05/05 13:00, 06/05 17:00", Registos());
+        Assert.Equal("33 12 2-2 05-06", Evento());
         Assert.Equal("06-03-2026", Campo(b, "txtDataProcDia4"));
         Clicar(b, "btnDiaMenosDia1");
         Clicar(b, "btnDiaMaisDia4");
@@ -113,6 +117,7 @@ public class Part008Tests
         var b = Abrir();
         Clicar(b, "btnEliminarDia3");
         Assert.Equal("05/05 08:00, 05/05 12:00, 05/05 17:00", Registos());
+        Assert.Equal("33 12 2-2 05-05", Evento());
         Assert.Equal(new[] { "08:00", "12:00", "17:00", null }, Enumerable.Range(1, 4).Select(n => Campo(b, "txtHoraDia" + n)));
     }
 

@@ -103,8 +103,9 @@ public class Part009Tests
         var b = Abrir(null);
         Db.Exec("Insert Into OpcoesFiltrosLinhasValores (Filtro, NumeroEmpregado, LinhasPagina) Values (0, 1, 20)");
         b.Get("TotalFaltasAnual.aspx");
-        b.PostBack("cboTipoConsulta", new { cboTipoConsulta = "1" });
+        b.PostBack("cboTipoConsulta", new { cboTipoConsulta = "1", cboGrelha = "1" });
         Assert.Equal("2", Linha(b, "grdDados", "2")[6]);
+        Assert.Equal(new[] { "Falta", "Janeiro", "Dezembro" }, new[] { 3, 4, 15 }.Select(i => b.Rows("grdDados")[0][i]));
         Assert.Equal(1, Db.Scalar("Select Visualizacao From OpcoesFiltrosLinhasValores Where Filtro = 0 And NumeroEmpregado = 1"));
     }
 
@@ -134,7 +135,7 @@ public class Part009Tests
         b.Get("TotalFaltasAnual.aspx");
         b.PostBack("txtFiltro", new { txtFiltro = "6" });
         Assert.Equal("Centro custo Igual:", b.Text("LabelValor1"));
-        b.PostBack("cboGrelha", new { cboGrelha = "1", txtFiltroValor1 = "C2" });
+        b.PostBack("txtFiltroValor1", new { txtFiltroValor1 = "C2" });
         Assert.Equal(new[] { "3" }, b.Rows("grdDados").Skip(1).Select(r => r[0]).Distinct());
     }
 
