@@ -327,8 +327,9 @@ Partial Public Class Controlo1CentroCustoCategoria
 
     Protected Sub btnCor_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnCor.Click
         grdDadosCores.Visible = Not grdDadosCores.Visible
+        ViewState("CorHorarios") = True
         CarregaGrelhaCores()
-        txtCorTabelaAuxiliar.ForeColor = ConverterCorName(Val(txtCorTabelaAuxiliar.Text))
+        txtHorariosCorTexto.ForeColor = ConverterCorName(Val(txtHorariosCorTexto.Text))
     End Sub
 
     Private Sub CarregaGrelhaCores()
@@ -400,8 +401,9 @@ erro:
 
     Protected Sub grdDadosCores_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDadosCores.SelectedIndexChanged
         If grdDadosCores.SelectedIndex > -1 Then
-            txtCorTabelaAuxiliar.Text = grdDadosCores.SelectedRow.Cells(3).Text.Replace("&nbsp;", "")
-            txtCorTabelaAuxiliar.ForeColor = ConverterCorName(Val(txtCorTabelaAuxiliar.Text))
+            Dim txtCor As TextBox = IIf(ViewState("CorHorarios"), txtHorariosCorTexto, txtCorTabelaAuxiliar)
+            txtCor.Text = grdDadosCores.SelectedRow.Cells(3).Text.Replace("&nbsp;", "")
+            txtCor.ForeColor = ConverterCorName(Val(txtCor.Text))
             grdDadosCores.Visible = False
         End If
     End Sub

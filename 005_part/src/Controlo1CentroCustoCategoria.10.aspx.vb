@@ -200,9 +200,9 @@ Partial Public Class Controlo1CentroCustoCategoria
                     Dim strSaldoBH As String
                     ' Val turns non-numeric label text into 0.
                     strSaldoBH = FuncoesWeb.SaldoAcumuladoBH(intNumEmpregado, dtDataInicioProcessamento, CDate(e.Row.DataItem("Data")), strCodigosFaltaCompensacao, CInt(Val(lblPeriodicidadeCompensacao.Text)))
-                    e.Row.Cells(e.Row.Cells.Count - 2).Text = strSaldoBH
-                    If InStr(e.Row.Cells(e.Row.Cells.Count - 2).Text, "-", CompareMethod.Binary) > 0 Then
-                        e.Row.Cells(intNumCol - 2).ForeColor = System.Drawing.Color.Red
+                    e.Row.Cells(e.Row.Cells.Count - 5).Text = strSaldoBH
+                    If InStr(e.Row.Cells(e.Row.Cells.Count - 5).Text, "-", CompareMethod.Binary) > 0 Then
+                        e.Row.Cells(intNumCol - 5).ForeColor = System.Drawing.Color.Red
                     End If
                 End If
 

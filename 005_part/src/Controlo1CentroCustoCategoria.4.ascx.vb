@@ -161,6 +161,7 @@ Partial Class Controlo1CentroCustoCategoria
                 ElseIf strTabela = "Categorias" Then
                     strWhere = "Categoria='" & Replace(Me.txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                     Me.txtTurnosMesTabelaAuxiliar.Text = LerCampoTabela(strTabela, "HorasTurnosMes", strWhere, "")
+                    Me.txtTurnosSemanaTabelaAuxiliar.Text = LerCampoTabela(strTabela, "HorasTurnosSemana", strWhere, "")
                 ElseIf strTabela = "CoresGrelha" Then
                     strWhere = "Codigo='" & Replace(Me.txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                     Me.txtCorTabelaAuxiliar.Text = LerCampoTabela(strTabela, "Cor", strWhere, "")
@@ -226,6 +227,7 @@ Partial Class Controlo1CentroCustoCategoria
     End Sub
     Protected Sub btnCorTabelaAuxiliar_Click(sender As Object, e As System.Web.UI.ImageClickEventArgs) Handles btnCorTabelaAuxiliar.Click
         grdDadosCores.Visible = Not grdDadosCores.Visible
+        ViewState("CorHorarios") = False
         Call CarregaGrelhaCores()
         txtCorTabelaAuxiliar.ForeColor = ConverterCorName(Val(txtCorTabelaAuxiliar.Text))
     End Sub

@@ -6,6 +6,11 @@ Partial Public Class Controlo1CentroCustoCategoria
     Inherits System.Web.UI.Page
 
 #Region "Notas"
+    ' No indent tabs in the page: Mono writes them into the notes textarea after its leading newline, and the browser keeps them in the note.
+    Protected Overrides Function CreateHtmlTextWriter(ByVal tw As System.IO.TextWriter) As HtmlTextWriter
+        Return New HtmlTextWriter(tw, "")
+    End Function
+
     Protected Sub btnNotas_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         Dim data As Date

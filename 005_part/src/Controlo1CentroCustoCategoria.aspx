@@ -26,7 +26,7 @@
 <asp:ImageButton ID="lnkTrabalhoPrevistoEfectuado" runat="server" />
 <asp:ImageButton ID="lnkHorarios" runat="server" AlternateText="Horários" />
 <asp:ImageButton ID="lnkTabelasAuxiliares" runat="server" AlternateText="Tabelas auxiliares" /><br />
-<asp:Label ID="lblMsg" runat="server" /> <asp:Label ID="lblMsg3" runat="server" />
+<asp:Label ID="lblMsg" runat="server" /> <asp:Label ID="lblMsg2" runat="server" /> <asp:Label ID="lblMsg3" runat="server" />
 <asp:Label ID="lblPeriodicidadeCompensacao" runat="server" Visible="false" />
 <asp:Label ID="lblDataInicio" runat="server" Visible="false" /><asp:Label ID="lblDataFim" runat="server" Visible="false" />
 <asp:Label ID="lblAccao" runat="server" Visible="false" /><asp:Label ID="lblSqlFiltro" runat="server" Visible="false" />
@@ -52,7 +52,7 @@
 
 <asp:Panel ID="pnlTabelaAuxiliar" runat="server" Visible="false">
   <asp:Label ID="Label2" runat="server" Text="Tabelas auxiliares" /><br />
-  <asp:Label ID="RotuloTabela" runat="server" Text="Tabela:" /> <asp:DropDownList ID="cboTabela" runat="server" AutoPostBack="true" /><br />
+  <asp:Label ID="RotuloTabela" runat="server" Text="Tabela:" /> <asp:DropDownList ID="cboTabela" runat="server" AutoPostBack="true" OnSelectedIndexChanged="cboTabela_TextChanged" /><br />
   <asp:Label ID="RotuloCodigoTabelaAuxiliar" runat="server" Text="Código:" /> <asp:TextBox ID="txtCodigoTabelaAuxiliar" runat="server" />
   <asp:Label ID="RotuloDescricaoTabelaAuxiliar" runat="server" Text="Descrição:" /> <asp:TextBox ID="txtDescricaoTabelaAuxiliar" runat="server" />
   <asp:Label ID="RotuloTurnosMes" runat="server" Text="Turnos mês:" /> <asp:TextBox ID="txtTurnosMesTabelaAuxiliar" runat="server" />
@@ -64,22 +64,22 @@
   <asp:Label ID="RotuloDataInicioTabelaAuxiliar" runat="server" Text="Data início:" Visible="false" /> <asp:TextBox ID="txtDataInicio" runat="server" Visible="false" />
   <asp:Label ID="RotuloDataFimTabelaAuxiliar" runat="server" Text="Data fim:" Visible="false" /> <asp:TextBox ID="txtDataFim" runat="server" Visible="false" /><br />
   <asp:LinkButton ID="lnkTabelaAuxiliarGravar" runat="server" Text="Gravar" /> <asp:LinkButton ID="lnkTabelaAuxiliarCancelar" runat="server" Text="Sair" />
-  <asp:GridView ID="grdDadosCores" runat="server" Visible="false" AutoGenerateColumns="false">
-    <Columns>
-      <asp:CommandField ShowSelectButton="true" />
-      <asp:BoundField DataField="ID" HeaderText="ID" /><asp:BoundField DataField="Cor" HeaderText="Cor" /><asp:BoundField DataField="Codigo" HeaderText="Código" />
-      <asp:TemplateField HeaderText="Activa"><ItemTemplate><asp:CheckBox ID="chkActiva" runat="server" AutoPostBack="true" OnCheckedChanged="chkActiva_Clicked" /></ItemTemplate></asp:TemplateField>
-      <asp:BoundField DataField="Activa" />
-    </Columns>
-  </asp:GridView>
   <asp:GridView ID="grdDadosTabelaAuxiliar" runat="server">
     <Columns><asp:CommandField ShowSelectButton="true" ShowDeleteButton="true" /></Columns>
   </asp:GridView>
 </asp:Panel>
+<asp:GridView ID="grdDadosCores" runat="server" Visible="false" AutoGenerateColumns="false">
+  <Columns>
+    <asp:CommandField ShowSelectButton="true" />
+    <asp:BoundField DataField="ID" HeaderText="ID" /><asp:BoundField DataField="Cor" HeaderText="Cor" /><asp:BoundField DataField="Codigo" HeaderText="Código" />
+    <asp:TemplateField HeaderText="Activa"><ItemTemplate><asp:CheckBox ID="chkActiva" runat="server" AutoPostBack="true" OnCheckedChanged="chkActiva_Clicked" /></ItemTemplate></asp:TemplateField>
+    <asp:BoundField DataField="Activa" />
+  </Columns>
+</asp:GridView>
 
 <asp:Panel ID="pnlHorarios" runat="server" Visible="false">
   <asp:Label ID="TituloHorarios" runat="server" Text="Horários" /> <asp:Label ID="lblFiltroHorario" runat="server" Visible="false" />
-  <asp:Label ID="lblMsg2" runat="server" /><br />
+  <br />
   <asp:Label ID="RotuloHorario" runat="server" Text="Horário:" /> <asp:TextBox ID="txtHorariosHorario" runat="server" />
   <asp:Label ID="RotuloDescricao" runat="server" Text="Descrição:" /> <asp:TextBox ID="txtHorariosHorarioDesc" runat="server" />
   <asp:Label ID="RotuloActualizarHorario" runat="server" Text="Actualizar horário:" /> <asp:TextBox ID="txtHorariosActualizarHorario" runat="server" />

@@ -95,7 +95,7 @@ namespace Harness
             foreach (Match m in Regex.Matches(Html, @"<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase | RegexOptions.Singleline))
             {
                 string name = Attr(m.Groups[1].Value, "name");
-                if (name != null) form[name] = WebUtility.HtmlDecode(m.Groups[2].Value);
+                if (name != null) form[name] = Regex.Replace(WebUtility.HtmlDecode(m.Groups[2].Value), "^\r?\n", ""); // a browser drops the newline after <textarea>
             }
             return form;
         }

@@ -203,6 +203,9 @@ Public Class Part005Tests
         Assert.Equal(pdf, b.Body)
         b = Empregado(5)
         Imagem(b, "grdDadosFaltasExtrasPonto$ctl03$btnNotas")
+        b.Click("lnkGravarNotas")
+        Assert.Equal("Atestado médico", Valor("SELECT Memo FROM ObjectosImagens WHERE IdObjecto = 50"))
+        Imagem(b, "grdDadosFaltasExtrasPonto$ctl03$btnNotas")
         Imagem(b, "btnEliminarPdf")
         Assert.Equal("False", Valor("SELECT Imagem IS NOT NULL FROM ObjectosImagens WHERE IdObjecto = 50"))
     End Sub
@@ -229,22 +232,30 @@ Public Class Part005Tests
 
     <Fact>
     Public Sub Picagens_com_ligacoes_de_edicao_e_cor()
+        Db.Exec("UPDATE HorasEmpregado SET Horas = '1899-12-30 07:30' WHERE TipoHora = 0 AND NumeroEmpregado = 2 AND Data = '2024-03-04';
+            INSERT INTO Faltas (CodigoFalta, Descricao, TipoFalta) VALUES (13, 'Compensação', 4);
+            INSERT INTO HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, Horas, Sinal) VALUES (6, 2, '2024-03-05', '2024-03-05', '1899-12-30 01:30', 1)")
         Dim b = Empregado(2)
+        Dim linhas = b.Rows("grdDadosPonto")
+        Assert.Equal({"0:00", "1:30"}, {linhas(1).Last(), linhas(2).Last()})
+        Assert.Equal("-0:30", linhas(3)(6))
         Assert.Contains("acc=editarPonto&Filtro=1&NumeroEmpregado=2&DataHoraEdicao=04-03-2024 09:00' style='text-decoration: none' ><font color='#FF0000'>09:00</font>", b.Html.Replace("&amp;", "&"))
         Assert.Contains("DataHoraEdicao=05-03-2024' style='text-decoration: none'><font color='#FF0000'>____</font>", b.Html.Replace("&amp;", "&"))
     End Sub
 
     <Fact>
     Public Sub Horarios_periodos_e_edicao()
-        Db.Exec("INSERT INTO Feriados VALUES ('2024-03-01', 'Feriado')")
+        Db.Exec("INSERT INTO Feriados VALUES ('2024-03-01', 'Feriado'); INSERT INTO FixaCores (ID, Cor, Codigo) VALUES (1, 'Lime', 65280)")
         Dim b = Empregado()
         Imagem(b, "lnkHorarios")
         Assert.Contains("Normal", b.Rows("grdDadosHorarios")(1)(1))
         b.PostBack("grdDadosHorarios", Nothing, "Select$0")
         Assert.Equal("Normal", b.FormFields()("txtHorariosHorarioDesc"))
         Assert.Equal(7, b.Rows("grdDadosHorariosPeriodos").Count)
-        b.PostBack("lnkGravarHorarios", Campos("txtHorariosHorarioDesc", "Diurno", "txtHorariosCorTexto", "255"))
-        Assert.Equal("Diurno|255", Valor("SELECT concat_ws('|', Descricao, CorTexto) FROM Horarios WHERE Horario = 1"))
+        Imagem(b, "btnCor")
+        b.PostBack("grdDadosCores", Nothing, "Select$0")
+        b.PostBack("lnkGravarHorarios", Campos("txtHorariosHorarioDesc", "Diurno"))
+        Assert.Equal("Diurno|65280", Valor("SELECT concat_ws('|', Descricao, CorTexto) FROM Horarios WHERE Horario = 1"))
     End Sub
 
     <Fact>
@@ -252,10 +263,17 @@ Public Class Part005Tests
         Dim b = Abrir()
         Imagem(b, "lnkTabelasAuxiliares")
         Assert.Equal("CAT1", b.Rows("grdDadosTabelaAuxiliar")(1)(1))
+        b.PostBack("grdDadosTabelaAuxiliar", Nothing, "Select$0")
+        b.PostBack("lnkTabelaAuxiliarGravar")
+        Assert.Equal("22|5", Valor("SELECT concat_ws('|', HorasTurnosMes, HorasTurnosSemana) FROM Categorias WHERE Categoria = 'CAT1'"))
+        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtDescricaoTabelaAuxiliar", ""))
+        Assert.Equal("É necessário indicar uma descrição.", b.Text("lblMsg2"))
         b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "CAT9", "txtDescricaoTabelaAuxiliar", "Nova", "txtTurnosMesTabelaAuxiliar", "20", "txtTurnosSemanaTabelaAuxiliar", "5"))
         Assert.Equal("Nova|20|5", Valor("SELECT concat_ws('|', Descricao, HorasTurnosMes, HorasTurnosSemana) FROM Categorias WHERE Categoria = 'CAT9'"))
         b.PostBack("grdDadosTabelaAuxiliar", Nothing, "Delete$1")
         Assert.Equal("0", Valor("SELECT count(*) FROM Categorias WHERE Categoria = 'CAT9'"))
+        Mudar(b, "cboTabela", "CentroCusto")
+        Assert.Equal("CC1", b.Rows("grdDadosTabelaAuxiliar")(1)(1))
     End Sub
 
     <Fact>
