@@ -133,8 +133,9 @@ public partial class pontopessoal
             if (strNotas != "") GravarNota(dtDataHora, strNotas);
         }
         string strMensagem = "";
+        DateTime dtDataDepois = blnAnular ? dtDataAntes : dtDataProcesso;
         FuncoesWeb.InserirNovoEvento(33, FuncoesWeb.LerCampoTabela("SisConfiguracaoGeral", "Aplicacao", "Codigo=1", "Cronos") == "Obras" ? 13 : 12, login.NumeroEmpregado, DateAndTime.Now, "", "", lngNumeroEmpregado, lngNumeroEmpregado,
-            blnAnular || dtDataAntes < dtDataProcesso ? dtDataAntes : dtDataProcesso, dtDataAntes > dtDataProcesso ? dtDataAntes : dtDataProcesso, "", "", true, ref strMensagem);
+            dtDataAntes < dtDataDepois ? dtDataAntes : dtDataDepois, dtDataAntes > dtDataDepois ? dtDataAntes : dtDataDepois, "", "", true, ref strMensagem);
         CarregaGrelha(lngNumeroEmpregado, DateTime.MinValue, DateTime.MinValue, false, false);
     }
 
