@@ -268,7 +268,7 @@ CREATE TABLE CabecalhosRodapes (               -- report logo
 CREATE TABLE CoresGrelha (
     Codigo    integer PRIMARY KEY,
     Descricao text,
-    Cor       integer
+    Cor       integer DEFAULT 0
 );
 
 -- Options, filters, configuration -----------------------------------------------------------

@@ -276,6 +276,15 @@ Public Class Part005Tests
         Assert.Equal("0", Valor("SELECT count(*) FROM Categorias WHERE Categoria = 'CAT9'"))
         Mudar(b, "cboTabela", "CentroCusto")
         Assert.Equal("CC1", b.Rows("grdDadosTabelaAuxiliar")(1)(1))
+        ' A colour row is inserted without its colour; the page keeps opening and a second save stores the colour.
+        Mudar(b, "cboTabela", "CoresGrelha")
+        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "-33", "txtDescricaoTabelaAuxiliar", "Rejeitada", "txtCorTabelaAuxiliar", "255"))
+        b = Abrir()
+        Imagem(b, "lnkTabelasAuxiliares")
+        Mudar(b, "cboTabela", "CoresGrelha")
+        b.PostBack("grdDadosTabelaAuxiliar", Nothing, "Select$0")
+        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCorTabelaAuxiliar", "255"))
+        Assert.Equal("Rejeitada|255", Valor("SELECT concat_ws('|', Descricao, Cor) FROM CoresGrelha WHERE Codigo = -33"))
     End Sub
 
     <Fact>
