@@ -102,15 +102,18 @@ public partial class TotalFaltasAnual
         return campos.Substring(2);
     }
 
-    // The absences of the employee (or cost centre) and month the acc=e link chose, in the current year.
+    // The absences of the employee (or cost centre) and month the acc=e link chose, in the current year;
+    // a personal or cost-centre user sees only their own or their centres' rows.
     private void CarregaGrelhaFaltas()
     {
         bool porEmpregado = lblNumeroEmpregado.Text != "";
         grdFaltas.DataSource = LigacaoFastOLEDB.FastExecReader("Select HorasEmpregado.NumeroEmpregado, Pessoal.Nome, HorasEmpregado.Data, Faltas.Descricao, HorasEmpregado.Horas" +
             " From (HorasEmpregado Inner Join Pessoal On Pessoal.NumeroEmpregado = HorasEmpregado.NumeroEmpregado) Left Join Faltas On Faltas.CodigoFalta = HorasEmpregado.CodigoFalta" +
-            " Where HorasEmpregado.TipoHora = 1 And HorasEmpregado.Ano = ? And " + (porEmpregado ? "HorasEmpregado.NumeroEmpregado" : "Pessoal.CentroCusto") + " = ? And" + lblFiltroMes.Text +
+            " Where HorasEmpregado.TipoHora = 1 And HorasEmpregado.Ano = ? And " + (porEmpregado ? "HorasEmpregado.NumeroEmpregado" : "Pessoal.CentroCusto") + " = ? And (? = 0 Or HorasEmpregado.NumeroEmpregado = ?)" +
+            " And (? = 0 Or Pessoal.CentroCusto In (Select CentroCusto From PessoalCentrosCusto Where NumeroEmpregado = ?)) And" + lblFiltroMes.Text +
             " Order By HorasEmpregado.Data, HorasEmpregado.NumeroEmpregado",
-            DateAndTime.Year(DateAndTime.Now), porEmpregado ? (object)Convert.ToInt64(Conversion.Val(lblNumeroEmpregado.Text)) : lblCentroCusto.Text.Trim());
+            DateAndTime.Year(DateAndTime.Now), porEmpregado ? (object)Convert.ToInt64(Conversion.Val(lblNumeroEmpregado.Text)) : Server.HtmlDecode(lblCentroCusto.Text.Trim()),
+            permissoes.Pessoal ? 1 : 0, login.NumeroEmpregado, PermissoesPorCC ? 1 : 0, login.NumeroEmpregado);
         grdFaltas.DataBind();
     }
 

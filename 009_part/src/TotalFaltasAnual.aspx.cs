@@ -45,11 +45,11 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                 {
                     if ((!blnOcultarEmpregado))
                     {
-                        lblNumeroEmpregado.Text = Request["NumeroEmpregadoEdicao"];
+                        lblNumeroEmpregado.Text = HttpUtility.HtmlEncode(Request["NumeroEmpregadoEdicao"]);
                     }
                     else
                     {
-                        lblCentroCusto.Text = (string)Request["CentroCustoEdicao"];
+                        lblCentroCusto.Text = HttpUtility.HtmlEncode((string)Request["CentroCustoEdicao"]);
                         if ((Strings.InStr(lblCentroCusto.Text, "-", CompareMethod.Binary) != 0))
                         {
                             lblCentroCusto.Text = lblCentroCusto.Text.Split(new char[] { '-' })[0];
@@ -198,6 +198,10 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
             if (lngNumeroEmpregado != 0)
             {
                 strSqlPlus = " And HorasEmpregado.NumeroEmpregado=" + lngNumeroEmpregado + " And HorasEmpregado.Ano = " + intAno;
+                if (permissoes.Pessoal)
+                    strSqlPlus += " And HorasEmpregado.NumeroEmpregado=" + login.NumeroEmpregado;
+                else if (PermissoesPorCC)
+                    strSqlPlus += " And Pessoal.CentroCusto In (Select PessoalCentrosCusto.CentroCusto From PessoalCentrosCusto Where PessoalCentrosCusto.NumeroEmpregado =" + login.NumeroEmpregado + ")";
             }
             else if (permissoes.Pessoal)
             {
@@ -358,6 +362,6 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
     protected void grdDados_PageIndexChanging(object sender, System.Web.UI.WebControls.GridViewPageEventArgs e)
     {
         grdDados.PageIndex = e.NewPageIndex;
-        CarregaGrelha(0, 0, 0, false);
+        CarregaGrelha(Convert.ToInt64(Math.Round(Conversion.Val(Request["NumeroEmpregadoEdicao"]))), 0, 0, false);
     }
 }

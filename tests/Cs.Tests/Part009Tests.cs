@@ -74,6 +74,8 @@ public class Part009Tests
         Db.Exec("Update Utilizadores Set Administrador = 0, NumeroEmpregado = 3; Insert Into PermissoesUtilizador (NumeroEmpregado, Opcao, Pessoal) Values (3, 54, -1), (3, 66, 0)");
         b.Get("TotalFaltasAnual.aspx");
         Assert.Equal(new[] { "3" }, b.Rows("grdDados").Skip(1).Select(r => r[0]).Distinct());
+        b.Get("TotalFaltasAnual.aspx?acc=e&NumeroEmpregadoEdicao=2&MesEdicao=3");
+        Assert.DoesNotContain(b.Rows("grdDados").Concat(b.Rows("grdFaltas")), r => r.Contains("Ana") || r.Contains("2"));
     }
 
     [Fact]
@@ -83,6 +85,8 @@ public class Part009Tests
         Db.Exec("Update Utilizadores Set Administrador = 0; Insert Into PermissoesUtilizador (NumeroEmpregado, Opcao) Values (1, 54), (1, 66); Insert Into PessoalCentrosCusto Values (1, 'C2')");
         b.Get("TotalFaltasAnual.aspx");
         Assert.Equal(new[] { "3" }, b.Rows("grdDados").Skip(1).Select(r => r[0]).Distinct());
+        b.Get("TotalFaltasAnual.aspx?acc=e&NumeroEmpregadoEdicao=2&MesEdicao=3");
+        Assert.DoesNotContain(b.Rows("grdDados").Concat(b.Rows("grdFaltas")), r => r.Contains("Ana") || r.Contains("2"));
     }
 
     [Fact]
@@ -95,6 +99,10 @@ public class Part009Tests
         Assert.Equal("2", Linha(b, "grdDados", "2")[6]);
         b.PostBack("grdDados", eventArgument: "Page$2");
         Assert.Equal("Férias", Linha(b, "grdDados", "2")[3]);
+        Db.Exec("Insert Into HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, Horas, CodigoFalta) Values (1, 3, @p0, @p0, '1899-12-30 08:00', 11)", new DateTime(Ano, 5, 7));
+        b.Get("TotalFaltasAnual.aspx?acc=e&NumeroEmpregadoEdicao=3&MesEdicao=5");
+        b.PostBack("grdDados", eventArgument: "Page$2");
+        Assert.Equal("Férias", Linha(b, "grdDados", "3")[3]);
     }
 
     [Fact]
