@@ -309,7 +309,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                      "Where " & _
                         "Horarios.Horario >= 1" & _
                         filtro
-            strSql = strSql & IIf((CStr(sqlCorHo) <> ""), " And ", "") & sqlCorHo
+            strSql = strSql & IIf((sqlCorHo <> ""), " And ", "") & sqlCorHo
 
 
             strSql = strSql & " ORDER BY Horarios.TipoHorario, Horarios.Horario"

@@ -342,7 +342,7 @@ Partial Class Controlo1CentroCustoCategoria
 
                                     End If
 
-                                    InserirNovoEvento(33, lowCodigoEvento, login.NumeroEmpregado, Now(), "", "", CLng(lowNumeroEmpregado), CLng(lowNumeroEmpregado), Nothing, strData, "", "", True, "")
+                                    InserirNovoEvento(33, lowCodigoEvento, login.NumeroEmpregado, Now(), "", "", lowNumeroEmpregado, lowNumeroEmpregado, Nothing, strData, "", "", True, "")
                                     Dim strSql1 As String = lblSqlFiltro.Text
                                     Dim strSql2 As String = lblSqlFiltroCentroCusto.Text & IIf(lblSqlFiltroCategoria.Text <> "", " And ", "") & lblSqlFiltroCategoria.Text
                                     strSql2 &= " And " & strSql1 & IIf(strSql1 = "", "", " And ") & " NumeroEmpregado = " & lowNumeroEmpregado
