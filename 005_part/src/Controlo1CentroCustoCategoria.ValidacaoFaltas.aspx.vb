@@ -119,7 +119,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 delim = "#"
             End If
             Dim linha As GridViewRow = sender.parent.parent
-            Dim nNumController As Long = Val(lblNumeroEmpregado.Text)
+            Dim lngNumeroEmpregado As Long = Val(lblNumeroEmpregado.Text)
 
             '#################################################################
             '#################################################################
@@ -190,16 +190,16 @@ Partial Public Class Controlo1CentroCustoCategoria
                 If x = 1 Then
 
                     dtAux = FastExecReader("Select Horas From HorasEmpregado " & _
-                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & nNumController & _
+                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & _
                             " And HorasEmpregado.Data=" & strHoras)
 
                     If dtAux.Rows.Count > 0 Then
                         If dtAux.Rows.Count > 1 Then
 
-                            lerHorarioIniFimHoras(nNumController, data, dataChegada, dataAux, dataSaida, confirmacao, Weekday(data), 0, nRegPointer)
+                            lerHorarioIniFimHoras(lngNumeroEmpregado, data, dataChegada, dataAux, dataSaida, confirmacao, Weekday(data), 0, nRegPointer)
 
                             FastExecNonQuery("Delete From HorasEmpregado " & _
-                              " WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado = " & nNumController & _
+                              " WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado = " & lngNumeroEmpregado & _
                               " AND HorasEmpregado.Data = " & strHoras & _
                               " AND HorasEmpregado.DataInicio <> " & strDia)
                             strSql = Format(dataSaida, "HH:mm")
@@ -209,12 +209,12 @@ Partial Public Class Controlo1CentroCustoCategoria
                             End If
 
                             FastExecNonQuery("UPDATE HorasEmpregado SET CodigoFalta=" & strAux & ", Horas='" & strSql & "', RegistadoPor=" & login.NumeroEmpregado & ", RegistadoEm='" & DataInglesaString(Now()) & "' WHERE HorasEmpregado.TipoHora=1 And " & _
-                            "HorasEmpregado.NumeroEmpregado=" & nNumController & " And HorasEmpregado.DataInicio=" & strDia)
+                            "HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & " And HorasEmpregado.DataInicio=" & strDia)
 
                         Else
 
                             FastExecNonQuery("UPDATE HorasEmpregado SET CodigoFalta=" & strAux & ", RegistadoPor=" & login.NumeroEmpregado & ", RegistadoEm='" & DataInglesaString(Now()) & "' " & _
-                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & nNumController & " And HorasEmpregado.DataInicio=" & strDia)
+                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & " And HorasEmpregado.DataInicio=" & strDia)
 
                         End If
 
@@ -224,9 +224,9 @@ Partial Public Class Controlo1CentroCustoCategoria
                 ElseIf strAux1 = "" Or strAux1 = "0" Then
 
                     FastExecNonQuery("UPDATE HorasEmpregado SET CodigoFalta=" & strAux & ", RegistadoPor=" & login.NumeroEmpregado & ", RegistadoEm='" & DataInglesaString(Now()) & "' " & _
-                    "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & nNumController & " And HorasEmpregado.DataInicio=" & strDia)
+                    "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & " And HorasEmpregado.DataInicio=" & strDia)
                     dtAux = FastExecReader("Select Horas From HorasEmpregado " & _
-                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & nNumController & _
+                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & _
                             " And HorasEmpregado.Data=" & strHoras)
 
 
@@ -245,14 +245,14 @@ Partial Public Class Controlo1CentroCustoCategoria
                 If strAux1 = "" Then
                     If data > Now() Then
                         FastExecNonQuery("Delete From HorasEmpregado " & _
-                         " WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado = " & nNumController & _
+                         " WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado = " & lngNumeroEmpregado & _
                          " AND HorasEmpregado.DataInicio = " & strDia)
                     Else
 
 
 
                         FastExecNonQuery("UPDATE HorasEmpregado SET CodigoFalta=Null, RegistadoPor=" & login.NumeroEmpregado & ", RegistadoEm='" & DataInglesaString(Now()) & "' " & _
-                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & nNumController & " And HorasEmpregado.DataInicio=" & strDia)
+                            "WHERE HorasEmpregado.TipoHora=1 And HorasEmpregado.NumeroEmpregado=" & lngNumeroEmpregado & " And HorasEmpregado.DataInicio=" & strDia)
                     End If
 
                 Else
@@ -266,7 +266,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
             strCentroCusto = lblSqlFiltro.Text
             CentroCustoCategoria = lblSqlFiltroCentroCusto.Text & IIf(lblSqlFiltroCategoria.Text <> "", " And ", "") & lblSqlFiltroCategoria.Text
-            CentroCustoCategoria = CentroCustoCategoria & " And " & strCentroCusto & IIf(strCentroCusto = "", "", " And ") & " NumeroEmpregado = " & nNumController
+            CentroCustoCategoria = CentroCustoCategoria & " And " & strCentroCusto & IIf(strCentroCusto = "", "", " And ") & " NumeroEmpregado = " & lngNumeroEmpregado
             CarregaGrelhaPessoal(CentroCustoCategoria, False)
             CarregaGrelhaFaltasExtrasPonto()
         Catch ex As Exception
