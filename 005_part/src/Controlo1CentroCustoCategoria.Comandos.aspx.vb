@@ -351,14 +351,14 @@ Partial Class Controlo1CentroCustoCategoria
                                        " WHERE (Ponto.Manual Is Null Or Ponto.DataHoraHorario Is Null) and Ponto.Anulado<>0 And Ponto.NumeroEmpregado = " & IdObjecto &
                                        " AND Ponto.Data = " & str)
 
-                    Dim ApCorr As Int32
+                    Dim intTipoEvento As Int32
                     If LerCampoTabela("SisConfiguracaoGeral", "Aplicacao", "Codigo=1", "Cronos") = "Obras" Then
-                        ApCorr = 13
+                        intTipoEvento = 13
                     Else
-                        ApCorr = 12
+                        intTipoEvento = 12
                     End If
 
-                    Call InserirNovoEvento(33, ApCorr, login.NumeroEmpregado, Now, "", "", IdObjecto, IdObjecto, FormataStrData(Left(e.Values.Item(15), 10), "#"), FormataStrData(Left(e.Values.Item(15), 10), "#"), "", "", True, "")
+                    Call InserirNovoEvento(33, intTipoEvento, login.NumeroEmpregado, Now, "", "", IdObjecto, IdObjecto, FormataStrData(Left(e.Values.Item(15), 10), "#"), FormataStrData(Left(e.Values.Item(15), 10), "#"), "", "", True, "")
 
                     Call CarregaGrelhaFaltasExtrasPonto()
                 Else
@@ -388,7 +388,7 @@ Partial Class Controlo1CentroCustoCategoria
         Dim dataFim, dataInicio As Date
         Dim Estado As Int32
         Dim msgLogPassoCorrente As String = ""
-        Dim ApCorr As Int32
+        Dim intTipoEvento As Int32
         Dim NumeroEmpregado As Int64
 
         NumeroEmpregado = lblNumeroEmpregado.Text
@@ -421,14 +421,14 @@ Partial Class Controlo1CentroCustoCategoria
                                   "Where Pessoal.NumeroEmpregado >= " & NumeroEmpregado & " And Pessoal.NumeroEmpregado <= " & NumeroEmpregado)
 
             If LerCampoTabela("SisConfiguracaoGeral", "Aplicacao", "Codigo=1", "Cronos") = "Obras" Then
-                ApCorr = 13
+                intTipoEvento = 13
             Else
-                ApCorr = 12
+                intTipoEvento = 12
             End If
 
-            If Not InserirNovoEvento(33, ApCorr, login.NumeroEmpregado, Now, "", "", NumeroEmpregado, NumeroEmpregado, dataInicio, dataFim, "", "", True, msgLogPassoCorrente) Then
-                If Val(FastExecScalar("Select sisEventos.TipoEvento From sisEventos Where sisEventos.TipoEvento=" & ApCorr) & "") > 0 Then
-                    Dim strEstado As String = FastExecScalar("Select Situacao From sisEventos Where sisEventos.TipoEvento=" & ApCorr) & ""
+            If Not InserirNovoEvento(33, intTipoEvento, login.NumeroEmpregado, Now, "", "", NumeroEmpregado, NumeroEmpregado, dataInicio, dataFim, "", "", True, msgLogPassoCorrente) Then
+                If Val(FastExecScalar("Select sisEventos.TipoEvento From sisEventos Where sisEventos.TipoEvento=" & intTipoEvento) & "") > 0 Then
+                    Dim strEstado As String = FastExecScalar("Select Situacao From sisEventos Where sisEventos.TipoEvento=" & intTipoEvento) & ""
                     lblMsg.ForeColor = Drawing.Color.Blue
                     lblMsg.Text = "Está a ser executado um processamento. Aguarde um pouco sff..." & IIf(strEstado <> "", " Situação: ", "") & strEstado
                     lblMsg.Visible = True
