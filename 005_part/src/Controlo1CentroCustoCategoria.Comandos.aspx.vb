@@ -273,23 +273,23 @@ Partial Class Controlo1CentroCustoCategoria
 
 #Region "Metodos OK"
     Protected Sub grdDadosFaltasExtrasPonto_RowDeleting(sender As Object, e As GridViewDeleteEventArgs) Handles grdDadosFaltasExtrasPonto.RowDeleting
-        Dim str, strDatasFaltas, strData As String
+        Dim str, strDatasFaltas, strCodigo As String
         Dim strMsgVal As String = ""
         Dim TipoLinha As Int32
-        Dim IdObjecto As Int64
-        Dim Ivc As String
-        Dim strBackSlash As String
+        Dim lngNumeroEmpregado As Int64
+        Dim strConfirmacaoJustificacao As String
+        Dim strDelimitador As String
 
         Try
 
             For Each k As Object In New ArrayList(e.Values.Keys) : e.Values(k) = IIf(e.Values(k) & "" = "&nbsp;", Nothing, e.Values(k)) : Next ' empty cells as Nothing, as .NET gives them
             'Verifica se é evento gerado aquando da importação do ficheiro de justificação de faltas ou extras
-            If e.Values.Item(6) = Nothing Then
+            If e.Values.Item(IndexFaltasExtrasPontoe_NumeroEmpregado) = Nothing Then
                 Exit Sub
             End If
 
             'Ver Tipo Linha
-            TipoLinha = e.Values.Item(11)
+            TipoLinha = e.Values.Item(IndexFaltasExtrasPontoe_TipoHora)
             If TipoLinha = 0 Then
                 lblMsg.Text = "Não pode Eliminar este registo. "
                 lblMsg.Visible = True
@@ -297,43 +297,43 @@ Partial Class Controlo1CentroCustoCategoria
             End If
 
             If TipoLinha = 1 Then
-                strData = e.Values.Item(7)
+                strCodigo = e.Values.Item(IndexFaltasExtrasPontoe_CodigoFalta)
             Else
-                strData = e.Values.Item(9)
+                strCodigo = e.Values.Item(IndexFaltasExtrasPontoe_CodigoExtra)
             End If
 
             'verificar se o utilizador tem permissões para Eliminar
             If IIf(TipoLinha = 1, permissoesFaltas.Apagar, permissoesExtras.Apagar) Then
 
-                'Obter Ivc
+                'Obter confirmação (falta) ou justificação (extra)
                 If TipoLinha = 1 Then
-                    Ivc = e.Values.Item(8)
+                    strConfirmacaoJustificacao = e.Values.Item(IndexFaltasExtrasPontoe_ConfirmacaoFalta)
                 Else
-                    Ivc = e.Values.Item(10)
+                    strConfirmacaoJustificacao = e.Values.Item(IndexFaltasExtrasPontoe_CodigoJustificacao)
                 End If
                 If InStr(LerWebConfig("ConnStr"), "sqloledb") <> 0 Then
-                    strBackSlash = "'"
+                    strDelimitador = "'"
                 Else
-                    strBackSlash = "#"
+                    strDelimitador = "#"
                 End If
 
-                If Ivc = "" Then
-                    If ValidaMesAberto(FormataStrData(Left(e.Values.Item(15), 10), "#"), FormataStrData(Left(e.Values.Item(15), 10), "#"), strMsgVal) = 2 Then
+                If strConfirmacaoJustificacao = "" Then
+                    If ValidaMesAberto(FormataStrData(Left(e.Values.Item(IndexFaltasExtrasPontoe_Data), 10), "#"), FormataStrData(Left(e.Values.Item(IndexFaltasExtrasPontoe_Data), 10), "#"), strMsgVal) = 2 Then
                         lblMsg.Text = "Não pode Eliminar dados em meses fechados."
                         lblMsg.Visible = True
                         Exit Sub
                     End If
 
-                    If Ivc <> "" Then
+                    If strConfirmacaoJustificacao <> "" Then
                         lblMsg.Text = "Não pode Eliminar este registo. "
                         lblMsg.Visible = True
                         Exit Sub
                     End If
-                    IdObjecto = e.Values.Item(6) 'IdObjecto
-                    str = FormataStrData(Left(e.Values.Item(15), 10), strBackSlash)
-                    strDatasFaltas = FormataStrData(e.Values.Item(12), strBackSlash)
-                    If TipoLinha = 1 And strData <> "" And lblAccao.Text <> IdObjecto & strDatasFaltas Then
-                        lblAccao.Text = IdObjecto & strDatasFaltas
+                    lngNumeroEmpregado = e.Values.Item(IndexFaltasExtrasPontoe_NumeroEmpregado)
+                    str = FormataStrData(Left(e.Values.Item(IndexFaltasExtrasPontoe_Data), 10), strDelimitador)
+                    strDatasFaltas = FormataStrData(e.Values.Item(IndexFaltasExtrasPontoe_DataInicio), strDelimitador)
+                    If TipoLinha = 1 And strCodigo <> "" And lblAccao.Text <> lngNumeroEmpregado & strDatasFaltas Then
+                        lblAccao.Text = lngNumeroEmpregado & strDatasFaltas
                         lblMsg.ForeColor = Drawing.Color.Blue
                         lblMsg.Text = "Ausência justificada. Voltar a clicar para confirmar eliminação."
                         lblMsg.Visible = True
@@ -344,11 +344,11 @@ Partial Class Controlo1CentroCustoCategoria
 
                     Call FastExecNonQuery("Delete From HorasEmpregado " &
                                        " WHERE HorasEmpregado.TipoHora=" & TipoLinha &
-                                       " And HorasEmpregado.NumeroEmpregado = " & IdObjecto &
+                                       " And HorasEmpregado.NumeroEmpregado = " & lngNumeroEmpregado &
                                        " AND HorasEmpregado.DataInicio = " & strDatasFaltas)
 
                     Call FastExecNonQuery("Delete From Ponto " &
-                                       " WHERE (Ponto.Manual Is Null Or Ponto.DataHoraHorario Is Null) and Ponto.Anulado<>0 And Ponto.NumeroEmpregado = " & IdObjecto &
+                                       " WHERE (Ponto.Manual Is Null Or Ponto.DataHoraHorario Is Null) and Ponto.Anulado<>0 And Ponto.NumeroEmpregado = " & lngNumeroEmpregado &
                                        " AND Ponto.Data = " & str)
 
                     Dim intTipoEvento As Int32
@@ -358,7 +358,7 @@ Partial Class Controlo1CentroCustoCategoria
                         intTipoEvento = 12
                     End If
 
-                    Call InserirNovoEvento(33, intTipoEvento, login.NumeroEmpregado, Now, "", "", IdObjecto, IdObjecto, FormataStrData(Left(e.Values.Item(15), 10), "#"), FormataStrData(Left(e.Values.Item(15), 10), "#"), "", "", True, "")
+                    Call InserirNovoEvento(33, intTipoEvento, login.NumeroEmpregado, Now, "", "", lngNumeroEmpregado, lngNumeroEmpregado, FormataStrData(Left(e.Values.Item(IndexFaltasExtrasPontoe_Data), 10), "#"), FormataStrData(Left(e.Values.Item(IndexFaltasExtrasPontoe_Data), 10), "#"), "", "", True, "")
 
                     Call CarregaGrelhaFaltasExtrasPonto()
                 Else
