@@ -19,7 +19,7 @@ Partial Public Class Controlo1CentroCustoCategoria
     End Sub
     Protected Sub grdDadosFaltasExtrasPonto_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDadosFaltasExtrasPonto.RowDataBound
         Try
-            Dim indexObjecto As Integer = 42
+            Dim tipoImagem As Integer = 42
             Dim memoNotas As String
 
             Dim tipoOperacao As Integer
@@ -44,7 +44,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                     Dim validado As Boolean
                     Dim cor As Long
                     Dim nFaltas, nConfirma, nExtras, nJust As Integer
-                    Dim nIdPonto As Long
+                    Dim idObjecto As Long
                     Dim i As Integer
 
                     If e.Row.Cells(19).Text = "1" Then
@@ -56,12 +56,12 @@ Partial Public Class Controlo1CentroCustoCategoria
                             nConfirma = IIf(e.Row.Cells(16).Text = "", 0, Val(e.Row.Cells(16).Text))
 
                             If IsNumeric(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text) Then
-                                nIdPonto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
+                                idObjecto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
                             Else
-                                nIdPonto = 0
+                                idObjecto = 0
                             End If
 
-                            memoNotas = NotaObjectosImagens_Memo(nIdPonto, FormataStrData(e.Row.Cells(20).Text, "#"), indexObjecto)
+                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(20).Text, "#"), tipoImagem)
 
                             CType(e.Row.Cells(7).FindControl("dropFaltas"), DropDownList).SelectedValue = nFaltas
                             CType(e.Row.Cells(8).FindControl("dropConfirmacao"), DropDownList).SelectedValue = nConfirma
@@ -103,12 +103,12 @@ Partial Public Class Controlo1CentroCustoCategoria
                             nJust = IIf(e.Row.Cells(18).Text = "", 0, Val(e.Row.Cells(18).Text))
 
                             If IsNumeric(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text) Then
-                                nIdPonto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
+                                idObjecto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
                             Else
-                                nIdPonto = 0
+                                idObjecto = 0
                             End If
 
-                            memoNotas = NotaObjectosImagens_Memo(nIdPonto, FormataStrData(e.Row.Cells(20).Text, "#"), indexObjecto)
+                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(20).Text, "#"), tipoImagem)
 
                             CType(e.Row.Cells(9).FindControl("dropExtras"), DropDownList).SelectedValue = nExtras
                             CType(e.Row.Cells(10).FindControl("dropJustificacao"), DropDownList).SelectedValue = nJust

@@ -90,7 +90,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         Dim IdObjecto As Long
         Dim LinkNotas As String
         '----------------------------------------------------------------------------------------------------------
-        Dim LarguraPadrao As Integer = 42
+        Dim tipoImagem As Integer = 42
         '----------------------------------------------------------------------------------------------------------
         Dim ObjErro As Exception
         '----------------------------------------------------------------------------------------------------------
@@ -122,7 +122,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                         Confirmacao = IIf(e.Row.Cells(18).Text = "", 0, Val(e.Row.Cells(18).Text))
                         '----------------------------------------------------------------------------------------------------------
                         If IsNumeric(e.Row.Cells(16).Text) Then IdObjecto = CLng(e.Row.Cells(16).Text) Else IdObjecto = 0
-                        e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), LarguraPadrao)
+                        e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), tipoImagem)
                         '----------------------------------------------------------------------------------------------------------
                         LinkNotas = "<a href='Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & txtFiltro.Text & "&NumeroEmpregado=" & e.Row.DataItem("NumeroEmpregado") & "&DataEdicao=" & e.Row.DataItem("Data") & "&DataInicioEdicao=" & e.Row.DataItem("DataInicio") & "&CodigoFaltaEdicao=" & e.Row.DataItem("CodigoFalta") & "&ConfirmacaoFaltaEdicao=" & e.Row.DataItem("ConfirmacaoFalta") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & e.Row.Cells(16).Text & "' style='text-decoration: none'>"
                         If e.Row.Cells(16).Text = "" Then
@@ -147,7 +147,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                         Justificacao = IIf(e.Row.Cells(20).Text = "", 0, Val(e.Row.Cells(20).Text))
                         '----------------------------------------------------------------------------------------------------------
                         If IsNumeric(e.Row.Cells(16).Text) Then IdObjecto = CLng(e.Row.Cells(16).Text) Else IdObjecto = 0
-                        e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), LarguraPadrao)
+                        e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), tipoImagem)
                         '----------------------------------------------------------------------------------------------------------
                         LinkNotas = "<a href='Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & txtFiltro.Text & "&NumeroEmpregado=" & e.Row.DataItem("NumeroEmpregado") & "&DataEdicao=" & e.Row.DataItem("Data") & "&DataInicioEdicao=" & e.Row.DataItem("DataInicio") & "&CodigoExtraEdicao=" & e.Row.DataItem("CodigoExtra") & "&JustificacaoExtraEdicao=" & e.Row.DataItem("JustificacaoExtra") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & e.Row.Cells(16).Text & "' style='text-decoration: none'>"
                         If e.Row.Cells(16).Text = "" Then
