@@ -446,7 +446,7 @@ Partial Class Controlo1CentroCustoCategoria
         Dim rowAtual As GridViewRow = sender.parent.parent
         Dim DataInicio As Date
 
-        DataInicio = IIf(rowAtual.Cells(6).Text <> "", CDate(rowAtual.Cells(20).Text), 0)
+        DataInicio = IIf(rowAtual.Cells(6).Text <> "", CDate(rowAtual.Cells(IndexFaltasExtrasPontogrdDataInicio).Text), 0)
         IdObjecto = IIf(rowAtual.Cells(indexFaltasExtrasPontogrdIdObjecto).Text <> "", Val(rowAtual.Cells(indexFaltasExtrasPontogrdIdObjecto).Text), 0)
 
         LerFicheiroJustificacaoFaltaExtra(TipoHorasEmpregado, IdObjecto, DataInicio)

@@ -32,7 +32,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             If e.Row.RowType = DataControlRowType.DataRow Then
                 e.Row.Cells(1).Text = Format(CDate(e.Row.DataItem("Data")), "ddd dd-MM-yyyy")
 
-                If e.Row.Cells(19).Text = "0" Then
+                If e.Row.Cells(IndexFaltasExtrasPontogrdTipoHora).Text = "0" Then
                     e.Row.Cells(7).Enabled = False
                     e.Row.Cells(8).Enabled = False
                     e.Row.Cells(9).Enabled = False
@@ -47,13 +47,13 @@ Partial Public Class Controlo1CentroCustoCategoria
                     Dim idObjecto As Long
                     Dim i As Integer
 
-                    If e.Row.Cells(19).Text = "1" Then
+                    If e.Row.Cells(IndexFaltasExtrasPontogrdTipoHora).Text = "1" Then
                         e.Row.Cells(9).Enabled = False
                         e.Row.Cells(10).Enabled = False
 
-                        nFaltas = IIf(e.Row.Cells(15).Text = "", 0, Val(e.Row.Cells(15).Text))
+                        nFaltas = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoFalta).Text = "", 0, Val(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoFalta).Text))
                         If nFaltas <> 0 Then
-                            nConfirma = IIf(e.Row.Cells(16).Text = "", 0, Val(e.Row.Cells(16).Text))
+                            nConfirma = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdConfirmacaoFalta).Text = "", 0, Val(e.Row.Cells(IndexFaltasExtrasPontogrdConfirmacaoFalta).Text))
 
                             If IsNumeric(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text) Then
                                 idObjecto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
@@ -61,7 +61,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                                 idObjecto = 0
                             End If
 
-                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(20).Text, "#"), tipoImagem)
+                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(IndexFaltasExtrasPontogrdDataInicio).Text, "#"), tipoImagem)
 
                             CType(e.Row.Cells(7).FindControl("dropFaltas"), DropDownList).SelectedValue = nFaltas
                             CType(e.Row.Cells(8).FindControl("dropConfirmacao"), DropDownList).SelectedValue = nConfirma
@@ -77,7 +77,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             CType(e.Row.Cells(13).FindControl("btnPdf"), ImageButton).Visible = False
                         End If
 
-                        validado = IIf(e.Row.Cells(21).Text = "-1", True, False)
+                        validado = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdValidado).Text = "-1", True, False)
                         CType(e.Row.Cells(11).FindControl("chkValidadoFaltasExtras"), CheckBox).Checked = validado
 
                         If validado Then
@@ -98,9 +98,9 @@ Partial Public Class Controlo1CentroCustoCategoria
                         e.Row.Cells(7).Enabled = False
                         e.Row.Cells(8).Enabled = False
 
-                        nExtras = IIf(e.Row.Cells(17).Text = "", 0, Val(e.Row.Cells(17).Text))
+                        nExtras = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoExtra).Text = "", 0, Val(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoExtra).Text))
                         If nExtras <> 0 Then
-                            nJust = IIf(e.Row.Cells(18).Text = "", 0, Val(e.Row.Cells(18).Text))
+                            nJust = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoJustificacao).Text = "", 0, Val(e.Row.Cells(IndexFaltasExtrasPontogrdCodigoJustificacao).Text))
 
                             If IsNumeric(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text) Then
                                 idObjecto = Val(e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Text)
@@ -108,7 +108,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                                 idObjecto = 0
                             End If
 
-                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(20).Text, "#"), tipoImagem)
+                            memoNotas = NotaObjectosImagens_Memo(idObjecto, FormataStrData(e.Row.Cells(IndexFaltasExtrasPontogrdDataInicio).Text, "#"), tipoImagem)
 
                             CType(e.Row.Cells(9).FindControl("dropExtras"), DropDownList).SelectedValue = nExtras
                             CType(e.Row.Cells(10).FindControl("dropJustificacao"), DropDownList).SelectedValue = nJust
@@ -124,7 +124,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             CType(e.Row.Cells(13).FindControl("btnPdf"), ImageButton).Visible = False
                         End If
 
-                        validado = IIf(e.Row.Cells(21).Text = "-1", True, False)
+                        validado = IIf(e.Row.Cells(IndexFaltasExtrasPontogrdValidado).Text = "-1", True, False)
                         CType(e.Row.Cells(11).FindControl("chkValidadoFaltasExtras"), CheckBox).Checked = validado
 
                         If validado Then
@@ -153,17 +153,17 @@ Partial Public Class Controlo1CentroCustoCategoria
                 e.Row.Cells(9).Visible = Not blnOcultarCodigoExtra
                 e.Row.Cells(10).Visible = Not blnOcultarJustificacaoExtra
 
-                e.Row.Cells(14).Visible = False
-                e.Row.Cells(15).Visible = False
-                e.Row.Cells(16).Visible = False
-                e.Row.Cells(17).Visible = False
-                e.Row.Cells(18).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdNumeroEmpregado).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdCodigoFalta).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdConfirmacaoFalta).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdCodigoExtra).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdCodigoJustificacao).Visible = False
 
-                e.Row.Cells(19).Visible = False
-                e.Row.Cells(20).Visible = False
-                e.Row.Cells(21).Visible = False
-                e.Row.Cells(22).Visible = False
-                e.Row.Cells(23).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdTipoHora).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdDataInicio).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdValidado).Visible = False
+                e.Row.Cells(IndexFaltasExtraspontogrdHorasFalta).Visible = False
+                e.Row.Cells(IndexFaltasExtrasPontogrdData).Visible = False
                 e.Row.Cells(indexFaltasExtrasPontogrdIdObjecto).Visible = False
 
             End If

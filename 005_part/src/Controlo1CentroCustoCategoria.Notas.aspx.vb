@@ -18,8 +18,8 @@ Partial Public Class Controlo1CentroCustoCategoria
         Dim idEmpregado As Long
         Dim gRow As GridViewRow = sender.parent.parent
 
-        idEmpregado = Val(gRow.Cells(14).Text)
-        data = CDate(IIf(gRow.Cells(6).Text <> "", CDate(gRow.Cells(20).Text), 0))
+        idEmpregado = Val(gRow.Cells(IndexFaltasExtrasPontogrdNumeroEmpregado).Text)
+        data = CDate(IIf(gRow.Cells(6).Text <> "", CDate(gRow.Cells(IndexFaltasExtrasPontogrdDataInicio).Text), 0))
         idObjecto = CLng(IIf(gRow.Cells(indexFaltasExtrasPontogrdIdObjecto).Text <> "", Val(gRow.Cells(indexFaltasExtrasPontogrdIdObjecto).Text), 0))
 
         lblAccao.Text = idEmpregado & ";;" & data & ";;;" & idObjecto
