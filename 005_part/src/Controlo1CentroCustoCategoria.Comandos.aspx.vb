@@ -22,7 +22,7 @@ Partial Class Controlo1CentroCustoCategoria
 
     Protected Sub lnkTabelaAuxiliarGravar_Click(sender As Object, e As EventArgs) Handles lnkTabelaAuxiliarGravar.Click
         Dim dt As New DataTable
-        Dim strDenomImagem, str, csql, strValor, strTabela As String
+        Dim strCampoCodigo, str, csql, strValor, strTabela As String
 
         Try
 
@@ -30,19 +30,19 @@ Partial Class Controlo1CentroCustoCategoria
 
                 strTabela = cboTabela.SelectedValue
 
-                strDenomImagem = "CentroCusto"
+                strCampoCodigo = "CentroCusto"
                 str = "CentroCusto='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
 
                 If strTabela = "Categorias" Then
-                    strDenomImagem = "Categoria"
+                    strCampoCodigo = "Categoria"
                     str = "Categoria='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                 ElseIf strTabela = "CoresGrelha" Then
-                    strDenomImagem = "Codigo"
+                    strCampoCodigo = "Codigo"
                     str = "Codigo='" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                 End If
 
                 'verificamos se existe
-                csql = "Select " & strDenomImagem & " From " & strTabela & " Where " & str
+                csql = "Select " & strCampoCodigo & " From " & strTabela & " Where " & str
                 strValor = FastExecScalar(csql)
 
                 If lblAccao.Text = "" Then
@@ -59,9 +59,9 @@ Partial Class Controlo1CentroCustoCategoria
                         csql &= ", Cor=" & Val(txtCorTabelaAuxiliar.Text)
                     End If
 
-                    csql &= " Where " & strDenomImagem & " = '" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
+                    csql &= " Where " & strCampoCodigo & " = '" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "'"
                 Else 'Insere
-                    csql = "Insert Into " & strTabela & "(" & strDenomImagem & ", Descricao"
+                    csql = "Insert Into " & strTabela & "(" & strCampoCodigo & ", Descricao"
                     If strTabela = "Categorias" Then
                         csql &= ", HorasTurnosMes, HorasTurnosSemana"
                     End If
@@ -97,9 +97,9 @@ Partial Class Controlo1CentroCustoCategoria
         lnkTabelasAuxiliares.Visible = True
     End Sub
     Protected Sub grdDadosTabelaAuxiliar_RowDeleting(sender As Object, e As GridViewDeleteEventArgs) Handles grdDadosTabelaAuxiliar.RowDeleting
-        Dim strDenomImg As String = ""
+        Dim strCampoCodigo As String = ""
         Dim str, strTabela As String
-        Dim strImagem As String = ""
+        Dim strWhere As String = ""
 
         Try
             strTabela = cboTabela.SelectedValue
@@ -107,19 +107,19 @@ Partial Class Controlo1CentroCustoCategoria
                 str = e.Values(0)
 
                 If strTabela = "CentroCusto" Then
-                    strDenomImg = "CentroCusto"
-                    strImagem = "CentroCusto='" & Replace(str, "'", "''") & "'"
+                    strCampoCodigo = "CentroCusto"
+                    strWhere = "CentroCusto='" & Replace(str, "'", "''") & "'"
                 ElseIf strTabela = "Categorias" Then
-                    strDenomImg = "Categoria"
-                    strImagem = "Categoria='" & Replace(str, "'", "''") & "'"
+                    strCampoCodigo = "Categoria"
+                    strWhere = "Categoria='" & Replace(str, "'", "''") & "'"
                 End If
 
                 If strTabela = "CentroCusto" Then
-                    strDenomImg = "CentroCusto"
+                    strCampoCodigo = "CentroCusto"
                 End If
 
                 'Vamos verificar que não existe associação a outras tabelas
-                If LerCampoTabela("Pessoal", strDenomImg, strImagem, "") <> "" Then
+                If LerCampoTabela("Pessoal", strCampoCodigo, strWhere, "") <> "" Then
                     lblMsg.ForeColor = Drawing.Color.Blue
                     lblMsg.Text = "Registo associado a Empregados, não pode ser eliminado."
                     lblMsg.Visible = True
@@ -129,7 +129,7 @@ Partial Class Controlo1CentroCustoCategoria
                 'vamos actualizar a tabela
                 If str <> "" Then
                     lblAccao.Text = ""
-                    Call FastExecNonQuery("Delete From " & strTabela & " WHERE " & strImagem)
+                    Call FastExecNonQuery("Delete From " & strTabela & " WHERE " & strWhere)
 
                     Call CarregaGrelhaTabelaAuxiliar()
                 End If
