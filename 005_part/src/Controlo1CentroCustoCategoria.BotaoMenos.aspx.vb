@@ -38,11 +38,11 @@ Partial Class Controlo1CentroCustoCategoria
 
         Dim FolgaPrimeiraSemana As Integer
 
-        Dim Var1 As String
+        Dim strSql As String
 
         Dim TipoHorasControlo As Integer
 
-        Dim z1 As Integer
+        Dim intDiaUtil As Integer
 
         Try
 
@@ -52,16 +52,16 @@ Partial Class Controlo1CentroCustoCategoria
 
             DataFim = lblDataFim.Text
 
-            z1 = diasUteisPrimeiraSemana(CDate(lblDataInicio.Text))
+            intDiaUtil = diasUteisPrimeiraSemana(CDate(lblDataInicio.Text))
 
             ' Only a partial first week can be changed. A result of 6 or 0 stops here with a blue
             ' message, before any database write.
-            If z1 = 6 Then
+            If intDiaUtil = 6 Then
                 lblMsg.ForeColor = Color.Blue
                 lblMsg.Text = "Primeira semana completa. Não pode alterar."
                 lblMsg.Visible = True
                 Exit Sub
-            ElseIf z1 = 0 Then
+            ElseIf intDiaUtil = 0 Then
                 lblMsg.ForeColor = Color.Blue
                 lblMsg.Text = "Primeira semana s/ dias úteis. Não pode alterar."
                 lblMsg.Visible = True
@@ -86,20 +86,20 @@ Partial Class Controlo1CentroCustoCategoria
 
             'ultima semana verificar se primeiro  a folga da primeira semana
 
-            Var1 = "Select HorasEmpregadoMesPrevisto.FolgaUltimaSemana From HorasEmpregadoMesPrevisto " _
+            strSql = "Select HorasEmpregadoMesPrevisto.FolgaUltimaSemana From HorasEmpregadoMesPrevisto " _
                 & "Where HorasEmpregadoMesPrevisto.NumeroEmpregado=" & NumeroEmpregado _
                 & " And Ano=" & IIf(Mes = 1, Ano - 1, Ano) _
                 & " And Mes=" & IIf(Mes = 1, 12, Mes - 1)
 
-            FolgaPrimeiraSemana = Val(FastExecScalar(Var1) & "")
+            FolgaPrimeiraSemana = Val(FastExecScalar(strSql) & "")
 
-            Var1 = "Select HorasEmpregadoMesPrevisto.FolgaPrimeiraSemana From HorasEmpregadoMesPrevisto Where HorasEmpregadoMesPrevisto.NumeroEmpregado=" _
+            strSql = "Select HorasEmpregadoMesPrevisto.FolgaPrimeiraSemana From HorasEmpregadoMesPrevisto Where HorasEmpregadoMesPrevisto.NumeroEmpregado=" _
                          & NumeroEmpregado _
                          & " And Ano=" & Ano _
                          & " And Mes=" & Mes
 
             ' A missing month row reads as 0, which means no first-week day off yet.
-            Folga = Val(FastExecScalar(Var1) & "")
+            Folga = Val(FastExecScalar(strSql) & "")
 
             ' When the start label is empty, DataInicio1 keeps the default Date (#12:00:00 AM#).
             ' The IIf filters further down then drop the date range, so those queries cover every
@@ -198,7 +198,7 @@ Partial Class Controlo1CentroCustoCategoria
                     Folga = 0
                 End If
 
-                Var1 = "Select HorasEmpregadoMesPrevisto.NumeroEmpregado From HorasEmpregadoMesPrevisto  " _
+                strSql = "Select HorasEmpregadoMesPrevisto.NumeroEmpregado From HorasEmpregadoMesPrevisto  " _
                 & "WHERE HorasEmpregadoMesPrevisto.NumeroEmpregado = " & NumeroEmpregado & " " _
                         & "And HorasEmpregadoMesPrevisto.Ano = " & Ano & " " _
                         & "And HorasEmpregadoMesPrevisto.Mes = " & Mes
@@ -207,18 +207,18 @@ Partial Class Controlo1CentroCustoCategoria
                 ' The lookup returns the employee number, and the queries here only ever pass
                 ' numbers of at least 1. Any result above 0 therefore means the month row exists
                 ' and is updated. A missing row is inserted with only the chosen column set.
-                If Val(FastExecScalar(Var1) & "") > 0 Then
+                If Val(FastExecScalar(strSql) & "") > 0 Then
 
 
                     ' The SET target is whichever column was chosen above, and each save stamps
                     ' who changed it and when.
-                    Var1 = "UPDATE HorasEmpregadoMesPrevisto SET " & TabControloSemana & "=" & HorasTurnosSemana & ", FolgaPrimeiraSemana=" & Folga & ", " _
+                    strSql = "UPDATE HorasEmpregadoMesPrevisto SET " & TabControloSemana & "=" & HorasTurnosSemana & ", FolgaPrimeiraSemana=" & Folga & ", " _
                             & "HorasEmpregadoMesPrevisto.RegistadoPor=" & login.NumeroEmpregado & ", HorasEmpregadoMesPrevisto.RegistadoEm='" & DataInglesaString(Now) & "' " _
                             & "WHERE HorasEmpregadoMesPrevisto.NumeroEmpregado = " & NumeroEmpregado & " " _
                             & "And HorasEmpregadoMesPrevisto.Ano = " & Ano & " " _
                             & "And HorasEmpregadoMesPrevisto.Mes = " & Mes
                 Else
-                    Var1 = "Insert Into HorasEmpregadoMesPrevisto(NumeroEmpregado, Ano, Mes, " & TabControloSemana & ", " _
+                    strSql = "Insert Into HorasEmpregadoMesPrevisto(NumeroEmpregado, Ano, Mes, " & TabControloSemana & ", " _
                                 & "FolgaPrimeiraSemana, RegistadoPor, RegistadoEm) Values(" _
                                 & NumeroEmpregado & "," _
                                 & Ano & "," _
@@ -226,7 +226,7 @@ Partial Class Controlo1CentroCustoCategoria
                                 & HorasTurnosSemana & ", " _
                                 & Folga & ", " & login.NumeroEmpregado & ", '" & DataInglesaString(Now) & "')"
                 End If
-                FastExecNonQuery(Var1)
+                FastExecNonQuery(strSql)
 
                 ' The label is updated in place without rebinding the grid, so other cells in the
                 ' row still show their earlier values.
