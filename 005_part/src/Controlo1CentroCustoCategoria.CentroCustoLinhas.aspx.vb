@@ -33,7 +33,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             Dim strSQL As String
             Dim dblValor As Double
             Dim intFolga As Integer
-            Dim grdCells2 As GridViewRow
+            Dim gvRow As GridViewRow
             Dim lngNumero As Long
             Dim intDiaUtil As Integer
             ' A zero, empty or null HorasTurnosSemana for the category ends the click silently,
@@ -64,11 +64,11 @@ Partial Public Class Controlo1CentroCustoCategoria
 
             ' The button sits in a cell, so its parent's parent is the GridViewRow. Moving the
             ' button into another container breaks this cast.
-            grdCells2 = sender.parent.parent
+            gvRow = sender.parent.parent
             ' Cell 12 is a hidden column that holds the employee number. An empty cell renders as
             ' "&nbsp;", which is stripped here. If the cell is still empty, the conversion throws
             ' and the Catch block shows the error.
-            lngNumero = CType(grdCells2.Cells(12).Text.Replace("&nbsp;", ""), Long)
+            lngNumero = CType(gvRow.Cells(12).Text.Replace("&nbsp;", ""), Long)
 
             dtmData = CType(lblDataFim.Text, Date)
 
@@ -230,7 +230,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
             ' The starting value is read from the label shown in the row, not from the database.
             ' The stored value and the displayed value must therefore agree.
-            dblValor = Val(CType(grdCells2.Cells(3).FindControl("lblCampo2"), Label).Text)
+            dblValor = Val(CType(gvRow.Cells(3).FindControl("lblCampo2"), Label).Text)
 
             ' A displayed value of zero or less changes nothing, neither the database nor the
             ' button caption.
@@ -282,7 +282,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 LigacaoFastOLEDB.FastExecNonQuery(strSQL)
                 ' The label is updated in place so the next click toggles from the new value
                 ' without the grid being rebound.
-                CType(grdCells2.Cells(3).FindControl("lblCampo2"), Label).Text = dblValor
+                CType(gvRow.Cells(3).FindControl("lblCampo2"), Label).Text = dblValor
 
                 ' The caption "F" marks a day off. It flips on its own and does not read the
                 ' stored FolgaUltimaSemana, so it only matches the flag if both started in step.
