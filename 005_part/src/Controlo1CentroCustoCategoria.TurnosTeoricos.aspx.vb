@@ -204,7 +204,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         Dim codigoDescontoBH As Integer
 
         Dim num As Integer
-        Dim tipoban As Integer
+        Dim intTipoHora As Integer
 
         Dim vData As String
 
@@ -271,19 +271,19 @@ Partial Public Class Controlo1CentroCustoCategoria
                         End If
                         If dtpessoal.Rows(i)("Campo2") > dtpessoal.Rows(i)("Campo5") Then 'Deve haver algo a mais
                             If codigoDescontoBH Then  'inserir desconto
-                                tipoban = 1
+                                intTipoHora = 1
                                 ' Writes one row per unit of difference. Each row's DataInicio is
                                 ' offset by num+1 seconds so the rows are distinct, and the
                                 ' existence check skips rows already present.
                                 minutos = CInt(dtpessoal.Rows(i)("Campo2") - dtpessoal.Rows(i)("Campo5"))
                                 For num = 0 To minutos - 1
                                     SqlStr = "Select HorasEmpregado.NumeroEmpregado From HorasEmpregado" & _
-                                             " Where HorasEmpregado.TipoHora=" & tipoban & " And " & _
+                                             " Where HorasEmpregado.TipoHora=" & intTipoHora & " And " & _
                                              "NumeroEmpregado=" & dtpessoal.Rows(i)("NumeroEmpregado1") & _
                                              " And DataInicio='" & DataInglesaString(DateAdd(DateInterval.Second, num + 1, dtInicio)) & "'"
                                     If Val("" & FastExecScalar(SqlStr)) = 0 Then
                                         SqlStr = "Insert Into HorasEmpregado(TipoHora, NumeroEmpregado, Data, DataInicio, DataFim, Horas, Validado)" & _
-                                            " Values(" & tipoban & ", " & dtpessoal.Rows(i)("NumeroEmpregado1") & _
+                                            " Values(" & intTipoHora & ", " & dtpessoal.Rows(i)("NumeroEmpregado1") & _
                                             ", '" & Mid(DataInglesaString(dtInicio), 1, 10) & "'" & _
                                                 ", '" & DataInglesaString(DateAdd(DateInterval.Second, num + 1, dtInicio)) & "'" & _
                                                 ", '" & DataInglesaString(dtInicio) & "'" & _
@@ -295,13 +295,13 @@ Partial Public Class Controlo1CentroCustoCategoria
                             End If
                         ElseIf dtpessoal.Rows(i)("Campo2") < dtpessoal.Rows(i)("Campo5") Then 'Deve haver algo a menos
                             If codigoDescontoBH Then  'inserir desconto
-                                tipoban = 2
+                                intTipoHora = 2
                                 minutos = CInt(dtpessoal.Rows(i)("Campo5") - dtpessoal.Rows(i)("Campo2"))
                                 ' Deduction rows use offsets from 0 seconds. They also differ from
                                 ' addition rows by TipoHora.
                                 For num = 0 To minutos - 1
                                     SqlStr = "Select HorasEmpregado.NumeroEmpregado From HorasEmpregado" & _
-                                             " Where HorasEmpregado.TipoHora=" & tipoban & " And " & _
+                                             " Where HorasEmpregado.TipoHora=" & intTipoHora & " And " & _
                                              "NumeroEmpregado=" & dtpessoal.Rows(i)("NumeroEmpregado1") & _
                                              " And DataInicio='" & DataInglesaString(DateAdd(DateInterval.Second, num, dtInicio)) & "'"
 
@@ -309,7 +309,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                                     ' row has a CodigoBancoHoras, which is stored as CodigoExtra.
                                     If Val("" & FastExecScalar(SqlStr)) = 0 And minutosJustificaDia > 0 Then
                                         SqlStr = "Insert Into HorasEmpregado(TipoHora, NumeroEmpregado, Data, DataInicio, DataFim, Horas, CodigoExtra, Validado)" & _
-                                            " Values(" & tipoban & ", " & dtpessoal.Rows(i)("NumeroEmpregado1") & _
+                                            " Values(" & intTipoHora & ", " & dtpessoal.Rows(i)("NumeroEmpregado1") & _
                                             ", '" & Mid(DataInglesaString(dtInicio), 1, 10) & "'" & _
                                                 ", '" & DataInglesaString(DateAdd(DateInterval.Second, num, dtInicio)) & "'" & _
                                                 ", '" & DataInglesaString(dtInicio) & "'" & _
