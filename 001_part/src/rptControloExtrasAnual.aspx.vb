@@ -26,8 +26,7 @@ Partial Class relatorios_rptControloExtrasAnual
 
     Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
 
-        Dim postData As New DataTable
-        Dim sSQL As String
+        Dim tblDadosRelatorio As New DataTable
 
         Call Cabecalho()
 
@@ -35,11 +34,9 @@ Partial Class relatorios_rptControloExtrasAnual
         ' gives 0 (hidden), and any other nonzero value also counts as shown.
         ColunaValorVisivel = Not CLng(FuncoesWeb.LerCampoTabela("OpcoesCampos", "Ocultar", "OpcoesCampos.Opcao In(41,42) And OpcoesCampos.Campo Like '%CodigoVencimento'", -1))
 
-        sSQL = Relatorios.LerSQL()
+        tblDadosRelatorio = DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(Relatorios.LerSQL())
 
-        postData = DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(sSQL)
-
-        Me.grdDados.DataSource = postData
+        Me.grdDados.DataSource = tblDadosRelatorio
         Me.grdDados.DataBind()
 
 

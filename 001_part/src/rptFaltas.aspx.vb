@@ -50,20 +50,16 @@ Partial Class relatorios_rptFaltas
 
     Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
 
-        Dim postData As New DataTable
+        Dim tblDadosRelatorio As New DataTable
 
         ' Any error skips to the end, so the print script is not written.
         On Error GoTo trata_erro
 
-        Dim sSQL As String
-
         Call Cabecalho()
 
-        sSQL = Relatorios.LerSQL()
+        tblDadosRelatorio = DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(Relatorios.LerSQL())
 
-        postData = DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(sSQL)
-
-        Me.grdDados.DataSource = postData
+        Me.grdDados.DataSource = tblDadosRelatorio
         Me.grdDados.DataBind()
 
         Response.Write("<script language='javascript'> { window.print(); window.setTimeout('close()',250)}</script>")
