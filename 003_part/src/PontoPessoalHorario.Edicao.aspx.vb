@@ -207,11 +207,11 @@ Partial Public Class PontoPessoalHorario
         End If
     End Sub
 
-    Private Sub CarregaEdit(ByVal dblInserir As Boolean)
+    Private Sub CarregaEdit(ByVal blnInserir As Boolean)
 
         Try
 
-            If dblInserir Then
+            If blnInserir Then
                 txtDataVigor.Text = Format(Now, "dd-MM-yyyy")
 
                 cboNumeroEmpregado.Enabled = True

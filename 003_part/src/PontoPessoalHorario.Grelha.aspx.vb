@@ -17,8 +17,8 @@ Imports System.Data.SqlClient
 Partial Public Class PontoPessoalHorario
     Inherits System.Web.UI.Page
 
-    Private Sub CarregaGrelha(ByVal lngNumeroEmpregado As Long, ByVal dtDataHora As Date, ByVal dblInserir As Boolean, ByVal dblPesquisar As Boolean)
-        Dim dblMinUnidades As Boolean
+    Private Sub CarregaGrelha(ByVal lngNumeroEmpregado As Long, ByVal dtDataHora As Date, ByVal blnInserir As Boolean, ByVal blnPesquisar As Boolean)
+        Dim blnMinUnidades As Boolean
 
         'definir a ligação às bases de dados
         Dim objConn As New LordaVex.DAL.OLEDB.LigacaoOLEDB
@@ -42,7 +42,7 @@ Partial Public Class PontoPessoalHorario
         Dim strFiltro1 As String = ""
         Dim strFiltro2 As String = ""
         Dim lngNumeroEmpregadoInicial As Long
-        Dim lngumeroEmpregadoFinal As Long
+        Dim lngNumeroEmpregadoFinal As Long
 
         Dim y As String
 
@@ -51,11 +51,11 @@ Partial Public Class PontoPessoalHorario
 
         Try
             'verificar se estão activos um ou vários turnos por dia
-            dblMinUnidades = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Horarios.UnidadeTempo From Horarios Where Horarios.UnidadeTempo='1'") & "") = 1
+            blnMinUnidades = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Horarios.UnidadeTempo From Horarios Where Horarios.UnidadeTempo='1'") & "") = 1
 
             PermissoesPorCC = LordaVex.FuncoesWeb.LerCampoTabela("PessoalCentrosCusto", "CentroCusto", "NumeroEmpregado=" & login.NumeroEmpregado, "") <> "" And Not permissoes.Pessoal
 
-            If dblInserir Then
+            If blnInserir Then
 
                 sqlComando = " 1<>1" 'então está a gerar a faltas dados e não carrega a grelha
 
@@ -82,7 +82,7 @@ Partial Public Class PontoPessoalHorario
 
                 sqlComando1 = "SELECT p.NumeroEmpregado As [Núm], P.Nome, P.CentroCusto As [Centro Custo], P.Ano, P.Mes As [Mês], P.Tipo,"
 
-                If dblMinUnidades Then sqlComando1 = sqlComando1 & " P.Unidade,"
+                If blnMinUnidades Then sqlComando1 = sqlComando1 & " P.Unidade,"
 
                 For ColNum = 1 To 31
                     sqlComando1 = sqlComando1 & " Case When P.UnidadeTempo='2' Or P.[" & ColNum & "] Is Null Then Cast(P.[" & ColNum & "] As Char) Else (Right('0' + RTrim(Cast(IsNull(P.[" & ColNum & "],0)/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(P.[" & ColNum & "],0)%60 As Char)),2)) End As [" & ColNum & "],"
@@ -90,13 +90,13 @@ Partial Public Class PontoPessoalHorario
 
                 sqlComando1 = sqlComando1 & " (Case When P.UnidadeTempo='2' Then Cast(IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0) As Char) Else  (Right('0' + RTrim(Cast((IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0))/60 As Char)),4) + ':' +  Right('0' + RTrim(Cast((IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0))%60 As Char)),2)) End) As Total FROM (SELECT DiasProcEmpregado.NumeroEmpregado, Pessoal.Nome," & strTemp & " Year(DiasProcEmpregado.Inicio) As Ano, Month(DiasProcEmpregado.Inicio) As Mes, 'Horário' As Tipo,"
 
-                If dblMinUnidades Then sqlComando1 = sqlComando1 & " Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then 'Turnos' Else 'Horas' End As Unidade,"
+                If blnMinUnidades Then sqlComando1 = sqlComando1 & " Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then 'Turnos' Else 'Horas' End As Unidade,"
 
                 sqlComando1 = sqlComando1 & " Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then qryHorasNormaisMinutos.NumeroHorarios Else qryHorasNormaisMinutos.MinutosPrevistos End As HorarioHoras, Day(DiasProcEmpregado.Inicio) As Dia, qryHorasNormaisMinutos.UnidadeTempo FROM Pessoal INNER JOIN (qryHorasEmpregadoFaltasPrevistas RIGHT JOIN (qryHorasNormaisMinutos INNER JOIN DiasProcEmpregado ON qryHorasNormaisMinutos.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado And qryHorasNormaisMinutos.Data = DiasProcEmpregado.Inicio) ON (qryHorasEmpregadoFaltasPrevistas.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado) AND (qryHorasEmpregadoFaltasPrevistas.Data = DiasProcEmpregado.Inicio)) ON Pessoal.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado Where " & sqlComando
 
                 sqlComandoExporta = "SELECT p.NumeroEmpregado As [Núm], P.Nome, P.CentroCusto As [Centro Custo], P.Ano, P.Mes As [Mês], P.Tipo,"
 
-                If dblMinUnidades Then sqlComandoExporta = sqlComandoExporta & " P.Unidade,"
+                If blnMinUnidades Then sqlComandoExporta = sqlComandoExporta & " P.Unidade,"
 
                 For ColNum = 1 To 31
                     sqlComandoExporta = sqlComandoExporta & " Case When P.UnidadeTempo='2' Or P.[" & ColNum & "] Is Null Then Cast(P.[" & ColNum & "] As Char) Else (Right('0' + RTrim(Cast(IsNull(P.[" & ColNum & "],0)/60 As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(P.[" & ColNum & "],0)%60 As Char)),2)) End As [" & ColNum & "],"
@@ -104,7 +104,7 @@ Partial Public Class PontoPessoalHorario
 
                 sqlComandoExporta = sqlComandoExporta & " (Case When P.UnidadeTempo='2' Then Cast(IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0) As Char) Else  (Right('0' + RTrim(Cast((IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0))/60 As Char)),4) + ':' +  Right('0' + RTrim(Cast((IsNull(P.[1],0) + IsNull(P.[2],0) + IsNull(P.[3],0) + IsNull(P.[4],0) + IsNull(P.[5],0) + IsNull(P.[6],0) + IsNull(P.[7],0) + IsNull(P.[8],0) + IsNull(P.[9],0) + IsNull(P.[10],0) + IsNull(P.[11],0) + IsNull(P.[12],0) + IsNull(P.[13],0) + IsNull(P.[14],0) + IsNull(P.[15],0) + IsNull(P.[16],0) + IsNull(P.[17],0) + IsNull(P.[18],0) + IsNull(P.[19],0) + IsNull(P.[20],0) + IsNull(P.[21],0) + IsNull(P.[22],0) + IsNull(P.[23],0) + IsNull(P.[24],0) + IsNull(P.[25],0) + IsNull(P.[26],0) + IsNull(P.[27],0) + IsNull(P.[28],0) + IsNull(P.[29],0) + IsNull(P.[30],0) + IsNull(P.[31],0))%60 As Char)),2)) End) As Total FROM (SELECT DiasProcEmpregado.NumeroEmpregado, Pessoal.Nome," & strTemp & " Year(DiasProcEmpregado.Inicio) As Ano, Month(DiasProcEmpregado.Inicio) As Mes, 'Ponto' As Tipo,"
 
-                If dblMinUnidades Then sqlComandoExporta = sqlComandoExporta & " Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then 'Turnos' Else 'Horas' End As Unidade,"
+                If blnMinUnidades Then sqlComandoExporta = sqlComandoExporta & " Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then 'Turnos' Else 'Horas' End As Unidade,"
 
                 sqlComandoExporta = sqlComandoExporta & " (Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then str(Case When qryHorasNormaisMinutos.MinutosPrevistos=0 Then (qryHorasNormaisMinutos.MinutosEfectuados+IsNull(qryHorasNormaisMinutos.MinutosToleranciaDia,0))/qryHorasNormaisMinutos.MinutosTurno Else (qryHorasNormaisMinutos.MinutosEfectuados+IsNull(qryHorasNormaisMinutos.MinutosToleranciaDia,0))/(qryHorasNormaisMinutos.MinutosPrevistos/qryHorasNormaisMinutos.NumeroHorarios) End) Else (Case When qryHorasNormaisMinutos.MinutosEfectuados Is Null Then '' Else qryHorasNormaisMinutos.MinutosEfectuados End) End) As HorarioHoras, Day(DiasProcEmpregado.Inicio) As Dia, qryHorasNormaisMinutos.UnidadeTempo FROM Pessoal INNER JOIN (qryHorasNormaisMinutos RIGHT JOIN (Horarios INNER JOIN DiasProcEmpregado ON Horarios.Horario = DiasProcEmpregado.HorarioDiaTrabalho) ON (qryHorasNormaisMinutos.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado) AND (qryHorasNormaisMinutos.Data = DiasProcEmpregado.Inicio)) ON Pessoal.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado Where not qryHorasNormaisMinutos.UnidadeTempo Is Null And " & sqlComando
 
@@ -185,7 +185,7 @@ Partial Public Class PontoPessoalHorario
             End If
 
 
-            If dblPesquisar And lngNumeroEmpregado = 0 And strSqlFiltro <> "" Then
+            If blnPesquisar And lngNumeroEmpregado = 0 And strSqlFiltro <> "" Then
                 'se tem filtro e pesquisar verifica se é pesquisa voluntária ou se é por mudança de página
                 datEventos = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader("Select DataFim From sisEventos Where DataFim = " & y & Format(dtDataFimFiltro, "yyyy-MM-dd") & y)
 
@@ -212,7 +212,7 @@ Partial Public Class PontoPessoalHorario
                     End If
 
                     lngNumeroEmpregadoInicial = strSqlFiltro.Split(";")(0)
-                    lngumeroEmpregadoFinal = strSqlFiltro.Split(";")(1)
+                    lngNumeroEmpregadoFinal = strSqlFiltro.Split(";")(1)
 
                     If strSqlFiltro.Split(";")(2) <> "" Then dtDataIniFiltro = strSqlFiltro.Split(";")(2)
                     If strSqlFiltro.Split(";")(3) <> "" Then dtDataFimFiltro = strSqlFiltro.Split(";")(3)
@@ -229,7 +229,7 @@ Partial Public Class PontoPessoalHorario
 
                     If lngNumeroEmpregadoInicial > 0 Then
 
-                        Call LordaVex.FuncoesWeb.InserirNovoEvento(33, 15, login.NumeroEmpregado, Now(), strFiltro1, strFiltro2, lngNumeroEmpregadoInicial, lngumeroEmpregadoFinal, dtDataIniFiltro, dtDataFimFiltro, "", "", False, "")
+                        Call LordaVex.FuncoesWeb.InserirNovoEvento(33, 15, login.NumeroEmpregado, Now(), strFiltro1, strFiltro2, lngNumeroEmpregadoInicial, lngNumeroEmpregadoFinal, dtDataIniFiltro, dtDataFimFiltro, "", "", False, "")
 
                     End If
 
@@ -258,7 +258,7 @@ Partial Public Class PontoPessoalHorario
             grdDados.DataSource = datModulos
             grdDados.DataBind()
 
-            If datModulos.Rows.Count = 0 And dblInserir = False Then
+            If datModulos.Rows.Count = 0 And blnInserir = False Then
 
                 lblMsg.ForeColor = System.Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
