@@ -66,7 +66,7 @@ Partial Public Class PontoPessoalHorario
         Dim strSql As String
         Dim curDatah As String
         Dim strValor(6, 1) As String
-        Dim y As String = "#"
+        Dim strCharSeparador As String = "#"
 
         Try
 
@@ -85,15 +85,15 @@ Partial Public Class PontoPessoalHorario
                 If strSqlFiltro <> "" Then
                     If InStr(LerWebConfig("ConnStr"), "sqloledb") <> Nothing Then
                         strSqlFiltro = funcoesWeb.StrTran(strSqlFiltro, "#", "'", 0, 0)
-                        y = "'"
+                        strCharSeparador = "'"
                     End If
                 End If
 
             End If
 
-            If InStr(strSqlFiltro, "<= (" & y) <> Nothing Then
-                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (" & y) + 4)
-                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, y & ")") - 2)
+            If InStr(strSqlFiltro, "<= (" & strCharSeparador) <> Nothing Then
+                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (" & strCharSeparador) + 4)
+                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, strCharSeparador & ")") - 2)
             Else
                 dtDataFimFiltro = Now
             End If

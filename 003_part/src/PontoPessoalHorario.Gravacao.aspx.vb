@@ -234,7 +234,7 @@ ProcError:
         Dim dtMarca7 As Date
         Dim totalH As Date
         Dim strHora As String
-        Dim strStr As String
+        Dim strCharSeparador As String
         Dim intTemDia As Boolean = False
 
         Try
@@ -251,9 +251,9 @@ ProcError:
             ' Date literals are delimited with ' for the SQL Server OLE DB provider and with #
             ' (the Access/Jet date literal form) for any other connection string.
             If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then ' Ver provider da LigaCao
-                strStr = "'"
+                strCharSeparador = "'"
             Else
-                strStr = "#"
+                strCharSeparador = "#"
             End If
 
             ' Only the first 10 characters are used, which drops anything after the date part of
@@ -282,7 +282,7 @@ ProcError:
                     strDia = CType(intDia, String)
 
                     dtInicio = CType(strAno & "-" & strMes & "-" & strDia, Date)
-                    Dim strData2 As String = LordaVex.FuncoesWeb.FormataStrData(CStr(dtInicio), strStr)
+                    Dim strData2 As String = LordaVex.FuncoesWeb.FormataStrData(CStr(dtInicio), strCharSeparador)
 
                     If intFalta >= 1 Then
                         ' Both marks start at the day itself and are later used as DataInicio and
@@ -312,21 +312,21 @@ ProcError:
                         ' absence rows on the day stay and stop the insert below.
                         LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
                         sql = "Delete From HorasEmpregado Where TipoHora=1 And (Validado=2 Or CodigoFalta Is Null)" & _
-                        " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio = " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr)
+                        " And NumeroEmpregado = " & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio = " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strCharSeparador)
                         ' This second delete targets the start time as it stands after
                         ' CalcHorasTrabalho2, which can differ from the day itself. When they
                         ' match, it repeats the first delete.
                         LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
 
                         sql = "INSERT INTO HorasEmpregado (NumeroEmpregado, TipoHora, Data, DataInicio, DataFim, Horas, CodigoFalta, RegistadoPor, RegistadoEm, Validado) " & _
-                        " VALUES (" & CLng(cboNumeroEmpregado2.SelectedValue) & ", 1, " & strData2 & ", " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr) & ", " & _
-                        LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca7), strStr) & ", " & strStr & strHora & strStr & ", " & intFalta & ", " & login.NumeroEmpregado & ", '" & _
+                        " VALUES (" & CLng(cboNumeroEmpregado2.SelectedValue) & ", 1, " & strData2 & ", " & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strCharSeparador) & ", " & _
+                        LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca7), strCharSeparador) & ", " & strCharSeparador & strHora & strCharSeparador & ", " & intFalta & ", " & login.NumeroEmpregado & ", '" & _
                         LordaVex.FuncoesWeb.DataInglesaString(Now) & "', 2)"
                         ' The row is inserted only when the lookup for the same start time yields
                         ' 0, so an absence row kept by the deletes above is not duplicated. New
                         ' rows carry Validado=2, so a later run on the same day deletes and
                         ' replaces them.
-                        If CDbl(LordaVex.FuncoesWeb.LerCampoTabela("HorasEmpregado", "CodigoFalta", "TipoHora=1 And NumeroEmpregado=" & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio=" & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strStr), "0")) = 0 Then
+                        If CDbl(LordaVex.FuncoesWeb.LerCampoTabela("HorasEmpregado", "CodigoFalta", "TipoHora=1 And NumeroEmpregado=" & CLng(cboNumeroEmpregado2.SelectedValue) & " And DataInicio=" & LordaVex.FuncoesWeb.FormataStrData(CStr(dtMarca6), strCharSeparador), "0")) = 0 Then
 
                             LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(sql)
                         End If

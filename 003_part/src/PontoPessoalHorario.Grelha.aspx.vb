@@ -44,7 +44,7 @@ Partial Public Class PontoPessoalHorario
         Dim lngNumeroEmpregadoInicial As Long
         Dim lngNumeroEmpregadoFinal As Long
 
-        Dim y As String
+        Dim strCharSeparador As String
 
         Dim strFiltro0(,) As String
         strFiltro0 = New String(6, 2) {}
@@ -77,7 +77,7 @@ Partial Public Class PontoPessoalHorario
             End If
 
             If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") Then
-                y = "'"
+                strCharSeparador = "'"
                 strTemp = " Case When Pessoal.CentroCusto Is Null Then Pessoal.CentroCusto Else Pessoal.CentroCusto End + Case When Pessoal.CentroCusto Is Null Then Case When Pessoal.CentroCusto Is Null Then '' Else '-' + (Select Descricao From CentroCusto Where CentroCusto= Pessoal.CentroCusto ) End Else '-' + (Select Descricao From CentroCusto Where CentroCusto= Pessoal.CentroCusto ) End As CentroCusto,"
 
                 sqlComando1 = "SELECT p.NumeroEmpregado As [Núm], P.Nome, P.CentroCusto As [Centro Custo], P.Ano, P.Mes As [Mês], P.Tipo,"
@@ -109,7 +109,7 @@ Partial Public Class PontoPessoalHorario
                 sqlComandoExporta = sqlComandoExporta & " (Case When qryHorasNormaisMinutos.UnidadeTempo='2' Then str(Case When qryHorasNormaisMinutos.MinutosPrevistos=0 Then (qryHorasNormaisMinutos.MinutosEfectuados+IsNull(qryHorasNormaisMinutos.MinutosToleranciaDia,0))/qryHorasNormaisMinutos.MinutosTurno Else (qryHorasNormaisMinutos.MinutosEfectuados+IsNull(qryHorasNormaisMinutos.MinutosToleranciaDia,0))/(qryHorasNormaisMinutos.MinutosPrevistos/qryHorasNormaisMinutos.NumeroHorarios) End) Else (Case When qryHorasNormaisMinutos.MinutosEfectuados Is Null Then '' Else qryHorasNormaisMinutos.MinutosEfectuados End) End) As HorarioHoras, Day(DiasProcEmpregado.Inicio) As Dia, qryHorasNormaisMinutos.UnidadeTempo FROM Pessoal INNER JOIN (qryHorasNormaisMinutos RIGHT JOIN (Horarios INNER JOIN DiasProcEmpregado ON Horarios.Horario = DiasProcEmpregado.HorarioDiaTrabalho) ON (qryHorasNormaisMinutos.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado) AND (qryHorasNormaisMinutos.Data = DiasProcEmpregado.Inicio)) ON Pessoal.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado Where not qryHorasNormaisMinutos.UnidadeTempo Is Null And " & sqlComando
 
             Else
-                y = "#"
+                strCharSeparador = "#"
                 strTemp = " iif(Pessoal.CentroCusto Is Null, Pessoal.CentroCusto, Pessoal.CentroCusto) & iif(Pessoal.CentroCusto Is Null, iif(Pessoal.CentroCusto Is Null, '', '-' & Dlookup(""Descricao"", ""CentroCusto"", ""CentroCusto='"" & Pessoal.CentroCusto & ""'"")), '-' & Dlookup(""Descricao"", ""CentroCusto"", ""CentroCusto='"" & Pessoal.CentroCusto & ""'"")) As [Centro Custo],"
 
                 sqlComando1 = "TRANSFORM Min(DiasProcEmpregado.HorarioDiaTrabalho & '|' & Horarios.Abreviatura & '|' & qryHorasEmpregadoFaltasPrevistas.CodigoFalta) As HorarioHoras SELECT DiasProcEmpregado.NumeroEmpregado As [Núm], Dlookup(""Nome"", ""Pessoal"", ""NumeroEmpregado="" & DiasProcEmpregado.NumeroEmpregado) As Nome, Pessoal.CentroCusto & iif(Not Pessoal.CentroCusto Is Null, '-' & Dlookup(""Descricao"", ""CentroCusto"", ""CentroCusto='"" & Pessoal.CentroCusto & ""'"")) As [Centro Custo], Year(DiasProcEmpregado.Inicio) As Ano, Month(DiasProcEmpregado.Inicio) As [Mês] FROM Pessoal INNER JOIN (qryHorasEmpregadoFaltasPrevistas RIGHT JOIN (Horarios INNER JOIN DiasProcEmpregado ON Horarios.Horario = DiasProcEmpregado.HorarioDiaTrabalho) ON (qryHorasEmpregadoFaltasPrevistas.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado) AND (qryHorasEmpregadoFaltasPrevistas.Data = DiasProcEmpregado.Inicio)) ON Pessoal.NumeroEmpregado = DiasProcEmpregado.NumeroEmpregado Where " & sqlComando
@@ -169,16 +169,16 @@ Partial Public Class PontoPessoalHorario
 
 
             'definir a data com o filtro
-            If InStr(strSqlFiltro, ">= (" & y) <> 0 Then
-                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, ">= (" & y) + 4)
+            If InStr(strSqlFiltro, ">= (" & strCharSeparador) <> 0 Then
+                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, ">= (" & strCharSeparador) + 4)
 
-                dtDataIniFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, y & ")") - 2)
+                dtDataIniFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, strCharSeparador & ")") - 2)
             End If
 
-            If InStr(strSqlFiltro, "<= (" & y) <> 0 Then
-                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (" & y) + 4)
+            If InStr(strSqlFiltro, "<= (" & strCharSeparador) <> 0 Then
+                strFiltroData = Mid(strSqlFiltro, InStr(strSqlFiltro, "<= (" & strCharSeparador) + 4)
 
-                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, y & ")") - 2)
+                dtDataFimFiltro = Mid(strFiltroData, 2, InStr(strFiltroData, strCharSeparador & ")") - 2)
 
             Else
                 dtDataFimFiltro = Now()
@@ -187,7 +187,7 @@ Partial Public Class PontoPessoalHorario
 
             If blnPesquisar And lngNumeroEmpregado = 0 And strSqlFiltro <> "" Then
                 'se tem filtro e pesquisar verifica se é pesquisa voluntária ou se é por mudança de página
-                datEventos = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader("Select DataFim From sisEventos Where DataFim = " & y & Format(dtDataFimFiltro, "yyyy-MM-dd") & y)
+                datEventos = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader("Select DataFim From sisEventos Where DataFim = " & strCharSeparador & Format(dtDataFimFiltro, "yyyy-MM-dd") & strCharSeparador)
 
                 If datEventos.Rows.Count = 0 And dtDataIniFiltro <> System.DateTime.MinValue And dtDataFimFiltro <> System.DateTime.MinValue Then 'se for voluntária apaga registos anteriores para inserir um novo evento
 
