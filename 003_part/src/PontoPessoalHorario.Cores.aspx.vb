@@ -187,10 +187,10 @@ PROC_ERR:
 
     Protected Sub chkActiva_Clicked(ByVal sender As Object, ByVal e As EventArgs)
         Dim objRowPai As GridViewRow = CType(sender.parent.parent, GridViewRow)
-        Dim idEmpregado As Integer = CInt(objRowPai.Cells(1).Text)
+        Dim idCor As Integer = CInt(objRowPai.Cells(1).Text)
         Dim blnActiva As Boolean = sender.FindControl("chkActiva").Checked
 
-        FastExecNonQuery("UPDATE FixaCores SET Activa=" & IIf(blnActiva, -1, 0) & " WHERE FixaCores.ID =" & idEmpregado)
+        FastExecNonQuery("UPDATE FixaCores SET Activa=" & IIf(blnActiva, -1, 0) & " WHERE FixaCores.ID =" & idCor)
 
         CarregaGrelhaCores()
     End Sub
