@@ -175,13 +175,13 @@ Partial Public Class PontoPessoalHorario
         ' Any error makes execution continue at the next statement, so this routine never raises.
         On Error GoTo ProcError
 
-        Dim codeCause As String = "teste"
-        Dim buffer() As Byte = System.Text.Encoding.UTF8.GetBytes(codeCause)
-        Dim continueException As String = Convert.ToBase64String(buffer)
-        Dim str As String = "ViewNotes.aspx?note=" & continueException
+        Dim strNota As String = "teste"
+        Dim buffer() As Byte = System.Text.Encoding.UTF8.GetBytes(strNota)
+        Dim strNotaBase64 As String = Convert.ToBase64String(buffer)
+        Dim strUrl As String = "ViewNotes.aspx?note=" & strNotaBase64
         ' With the key "Notas", a second registration in the same request is ignored and only the
         ' first script runs.
-        ClientScript.RegisterStartupScript(Me.GetType(), "Notas", "window.open('" & str & "', 'Notas', 'status=1,width=400,height=250');", True)
+        ClientScript.RegisterStartupScript(Me.GetType(), "Notas", "window.open('" & strUrl & "', 'Notas', 'status=1,width=400,height=250');", True)
         Exit Sub
 
 ProcError:
@@ -235,7 +235,7 @@ ProcError:
         Dim totalH As Date
         Dim strHora As String
         Dim strCharSeparador As String
-        Dim intTemDia As Boolean = False
+        Dim blnTemDia As Boolean = False
 
         Try
             intFalta = CInt(Val(cboFalta2.SelectedValue))
@@ -276,7 +276,7 @@ ProcError:
                 Dim strMes As String
                 Dim strDia As String
                 If ChkDia(intDia) > 0 Then
-                    intTemDia = True
+                    blnTemDia = True
                     strAno = CType(intAno, String)
                     strMes = CType(intMes, String)
                     strDia = CType(intDia, String)
@@ -347,7 +347,7 @@ ProcError:
 
             ' This message is reached only after the whole loop, and only if no box was checked,
             ' in which case no row was written or deleted.
-            If intTemDia = False Then
+            If blnTemDia = False Then
                 lblMsg.ForeColor = System.Drawing.Color.Blue
                 lblMsg.Text = "Nenhum dia seleccionado."
                 lblMsg.Visible = True
