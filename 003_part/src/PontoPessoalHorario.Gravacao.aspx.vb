@@ -8,7 +8,6 @@ Partial Public Class PontoPessoalHorario
     Function imputFiltro(ByVal Filtro As Integer, ByVal intEsta_Opcao As Integer) As String
         Dim strSQL As String
         Dim dtFiltro As New DataTable
-        Dim result As String
 
         Dim i As Integer = 1
         Dim intConta As Integer = 0
@@ -162,8 +161,7 @@ Partial Public Class PontoPessoalHorario
             End If
         End If
 
-        result = strResult
-        Return result
+        Return strResult
     End Function
 
 
