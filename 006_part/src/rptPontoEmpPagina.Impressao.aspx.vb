@@ -137,9 +137,7 @@ Partial Class relatorios_rptPontoEmpPagina
 		' Data2 and Tipo keeps each employee's rows in date order.
 		strSqlAux = strSqlAux & " Where NumeroEmpregado2=" & lngNumeroEmpregado & " Order By NumeroEmpregado2, Data2, Tipo"
 
-		Dim myRetorno As String = strSqlAux
-
-		Return myRetorno
+		Return strSqlAux
 
 	End Function
 
