@@ -37,14 +37,14 @@ Partial Class relatorios_rptPontoEmpPagina
         Dim strExec As String = ""
         Dim strAux1 As String
         Dim intJustificacao As Integer
-        Dim blnFeriado As Boolean
+        Dim blnNovoEmpregado As Boolean
 
         intMaxPontosDia = LermaxPontosDia()
 
 
         Try
-            blnFeriado = (lngNumeroFuncionarioAnterior > 0 And lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(0).Text.Replace("&nbsp;", "")))
-            If blnFeriado Then
+            blnNovoEmpregado = (lngNumeroFuncionarioAnterior > 0 And lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(0).Text.Replace("&nbsp;", "")))
+            If blnNovoEmpregado Then
 
             End If
 
