@@ -11,11 +11,11 @@ Partial Class relatorios_rptPontoEmpPagina
 
     Private lngNumeroFuncionarioAnterior As Long
     Private strNomeFuncionarioAnterior, strCentroCusto, strOficina, strHorarioAnterior, sacAux As String
-    Private dtDataFeriado As Date
+    Private dtDataLinha As Date
 
     ''' <summary>
     ''' Formats each grid row as it binds. Page fields such as lngNumeroFuncionarioAnterior,
-    ''' strHorarioAnterior, dtDataFeriado and sacAux carry values from one row to the next, so the
+    ''' strHorarioAnterior, dtDataLinha and sacAux carry values from one row to the next, so the
     ''' result depends on row order.
     ''' </summary>
     Protected Sub grdDados_RowData(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs)
@@ -144,11 +144,11 @@ Partial Class relatorios_rptPontoEmpPagina
 
                 If strCodigosFaltaCompensacao <> "" Then
                     If (e.Row.Cells(0).Text.Replace("&nbsp;", "") <> "") And Not IsDBNull(e.Row.DataItem("Data")) Then
-                        dtDataFeriado = e.Row.DataItem("Data")
+                        dtDataLinha = e.Row.DataItem("Data")
                         If Not blnOcultarAcumuladoDiarioBH Then
                             ' For Tipo 0 rows this computed value is replaced below by the bound
                             ' cell, formatted as HH:mm.
-                            sacAux = SaldoAcumuladoBH(e.Row.DataItem("Núm"), dtDataInicioProcessamento, dtDataFeriado, strCodigosFaltaCompensacao, Val(lblPeriodicidadeCompensacao.Text))
+                            sacAux = SaldoAcumuladoBH(e.Row.DataItem("Núm"), dtDataInicioProcessamento, dtDataLinha, strCodigosFaltaCompensacao, Val(lblPeriodicidadeCompensacao.Text))
                         End If
                         If blnOcultarAcumuladoDiarioBH Then
                             e.Row.Cells(e.Row.Cells.Count - 7).Text = ""
@@ -168,11 +168,11 @@ Partial Class relatorios_rptPontoEmpPagina
                     Else
                         ' This branch runs for a row with no employee number or no date, treated
                         ' as the period total. It uses lngNumeroFuncionarioAnterior and
-                        ' dtDataFeriado left by the daily rows above it, so rows must arrive
+                        ' dtDataLinha left by the daily rows above it, so rows must arrive
                         ' ordered by employee and date.
                         colunaAux = 4
                         If blnOcultarAcumuladoDiarioBH Then
-                            sacAux = SaldoAcumuladoBHTotal(lngNumeroFuncionarioAnterior, dtDataInicioProcessamento, dtDataFeriado, strCodigosFaltaCompensacao)
+                            sacAux = SaldoAcumuladoBHTotal(lngNumeroFuncionarioAnterior, dtDataInicioProcessamento, dtDataLinha, strCodigosFaltaCompensacao)
                             strMaximoBHMes = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 " + _
                                                "EspecialidadesEscaloes.LimiteHorasTransferirMesSeguinte " + _
                                            "From " + _
@@ -198,7 +198,7 @@ Partial Class relatorios_rptPontoEmpPagina
                         ' are.
                         If lblPeriodicidadeCompensacao.Text = "1" Then
                             If sacAux <> "" And InStr(sacAux, "-") = 0 Then
-                                intHorario = Val(DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 HorarioEmpregado.Horario From HorarioEmpregado Where HorarioEmpregado.NumeroEmpregado=" & lngNumeroFuncionarioAnterior & " And HorarioEmpregado.DataVigor<='" & Format(dtDataFeriado, "yyyy-MM-dd") & "' Order By HorarioEmpregado.DataVigor Desc") & "")
+                                intHorario = Val(DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 HorarioEmpregado.Horario From HorarioEmpregado Where HorarioEmpregado.NumeroEmpregado=" & lngNumeroFuncionarioAnterior & " And HorarioEmpregado.DataVigor<='" & Format(dtDataLinha, "yyyy-MM-dd") & "' Order By HorarioEmpregado.DataVigor Desc") & "")
                                 strExec = "Select Horarios.MaximoBHMensal From Horarios Where Horarios.Horario=" & intHorario
                                 strMaximoBHMes = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar(strExec) & ""
                                 If strMaximoBHMes <> "" Then dateHoraMaxima = CDate(strMaximoBHMes)
@@ -278,19 +278,19 @@ Partial Class relatorios_rptPontoEmpPagina
                     e.Row.Cells(5).Text = strLocalizacaoAux
                 End If
                 colunaDesfaseD = 8
-                ' With a null date, dtDataFeriado keeps the value from the previous row.
+                ' With a null date, dtDataLinha keeps the value from the previous row.
                 If Not IsDBNull(e.Row.DataItem("Data")) Then
-                    dtDataFeriado = e.Row.DataItem("Data")
+                    dtDataLinha = e.Row.DataItem("Data")
                 End If
-                e.Row.Cells(colunaDesfaseD - 2).Text = TraduzDiadeSemana(Weekday(dtDataFeriado, vbSunday))
+                e.Row.Cells(colunaDesfaseD - 2).Text = TraduzDiadeSemana(Weekday(dtDataLinha, vbSunday))
                 If blnOcultarExtrasFaltasWeb Then
                     ' Saturdays, Sundays and days whose holiday flag is "-1" show the weekday in
                     ' red.
-                    If Weekday(dtDataFeriado, vbSunday) = vbSunday Or Weekday(dtDataFeriado, vbSunday) = vbSaturday Or e.Row.Cells(e.Row.Cells.Count - 4).Text = "-1" Then e.Row.Cells(colunaDesfaseD - 2).ForeColor = Color.Red
+                    If Weekday(dtDataLinha, vbSunday) = vbSunday Or Weekday(dtDataLinha, vbSunday) = vbSaturday Or e.Row.Cells(e.Row.Cells.Count - 4).Text = "-1" Then e.Row.Cells(colunaDesfaseD - 2).ForeColor = Color.Red
                 Else
-                    If Weekday(dtDataFeriado, vbSunday) = vbSunday Or Weekday(dtDataFeriado, vbSunday) = vbSaturday Or e.Row.Cells(e.Row.Cells.Count - 4).Text = "-1" Then e.Row.Cells(colunaDesfaseD - 2).ForeColor = Color.Red
+                    If Weekday(dtDataLinha, vbSunday) = vbSunday Or Weekday(dtDataLinha, vbSunday) = vbSaturday Or e.Row.Cells(e.Row.Cells.Count - 4).Text = "-1" Then e.Row.Cells(colunaDesfaseD - 2).ForeColor = Color.Red
                 End If
-                e.Row.Cells(colunaDesfaseD - 1).Text = Format(dtDataFeriado, "dd-MM-yyyy")
+                e.Row.Cells(colunaDesfaseD - 1).Text = Format(dtDataLinha, "dd-MM-yyyy")
 
 
 
@@ -321,8 +321,8 @@ Partial Class relatorios_rptPontoEmpPagina
                             strAuxDataMarcacao = Left(e.Row.DataItem("Data"), IndexDiadeSemana) + " " + strAux
                             ' Joining the date part of Data with the time goes through CDate, so a
                             ' time that is not valid raises here.
-                            dtDataFeriado = CDate(strAuxDataMarcacao)
-                            strdataHora = Right("0" & Day(dtDataFeriado), 2) & "-" & Right("0" & Month(dtDataFeriado), 2) & "-" & Year(dtDataFeriado) & " " & strAux
+                            dtDataLinha = CDate(strAuxDataMarcacao)
+                            strdataHora = Right("0" & Day(dtDataLinha), 2) & "-" & Right("0" & Month(dtDataLinha), 2) & "-" & Year(dtDataLinha) & " " & strAux
                             strAux1 = Mid(e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text, 6)
                             ' An empty or non-numeric code counts as 0. Codes 0 to -6 pick intCor0
                             ' to intCor6, and any other number picks intCor7.
@@ -332,8 +332,8 @@ Partial Class relatorios_rptPontoEmpPagina
                             strda = ""
                             e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text = strda + "<font color='" + ConverterCorStr(lngCor) + "'>" + strAux + "</font></a>"
                         Else
-                            dtDataFeriado = CDate(Left(e.Row.DataItem("Data"), IndexDiadeSemana))
-                            strAuxDataMarcacao = Right("0" & Day(dtDataFeriado), 2) & "-" & Right("0" & Month(dtDataFeriado), 2) & "-" & Year(dtDataFeriado)
+                            dtDataLinha = CDate(Left(e.Row.DataItem("Data"), IndexDiadeSemana))
+                            strAuxDataMarcacao = Right("0" & Day(dtDataLinha), 2) & "-" & Right("0" & Month(dtDataLinha), 2) & "-" & Year(dtDataLinha)
                             strda = ""
                             ' An empty punch slot shows strHoraVazia in the colour for code 0.
                             e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text = strda + "<font color='" + ConverterCorStr(intCor0) + "'>" + strHoraVazia + "</font></a>"
@@ -351,8 +351,8 @@ Partial Class relatorios_rptPontoEmpPagina
                                 strAux = Left(RTrim(e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text), 5)
 
                                 strAuxDataMarcacao = Left(e.Row.DataItem("Data"), IndexDiadeSemana) + " " + strAux
-                                dtDataFeriado = CDate(strAuxDataMarcacao)
-                                strdataHora = Right("0" & Day(dtDataFeriado), 2) & "-" & Right("0" & Month(dtDataFeriado), 2) & "-" & Year(dtDataFeriado) & " " & strAux
+                                dtDataLinha = CDate(strAuxDataMarcacao)
+                                strdataHora = Right("0" & Day(dtDataLinha), 2) & "-" & Right("0" & Month(dtDataLinha), 2) & "-" & Year(dtDataLinha) & " " & strAux
                                 strAux1 = Mid(e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text, 6)
                                 If strAux1 = "" Or Not IsNumeric(strAux1) Then intJustificacao = 0 Else intJustificacao = CInt(strAux1)
 
@@ -360,8 +360,8 @@ Partial Class relatorios_rptPontoEmpPagina
                                 strda = ""
                                 e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text = strda + "<font color='" + ConverterCorStr(lngCor) + "'>" + strAux + "</font></a>"
                             Else
-                                dtDataFeriado = CDate(Left(e.Row.DataItem("Data"), IndexDiadeSemana))
-                                strAuxDataMarcacao = Right("0" & Day(dtDataFeriado), 2) & "-" & Right("0" & Month(dtDataFeriado), 2) & "-" & Year(dtDataFeriado)
+                                dtDataLinha = CDate(Left(e.Row.DataItem("Data"), IndexDiadeSemana))
+                                strAuxDataMarcacao = Right("0" & Day(dtDataLinha), 2) & "-" & Right("0" & Month(dtDataLinha), 2) & "-" & Year(dtDataLinha)
                                 strda = ""
                                 e.Row.Cells(colunaDesfaseD + intCol + intMaisColunasAux).Text = strda + "<font color='" + ConverterCorStr(intCor0) + "'>" + strHoraVazia + "</font></a>"
                             End If
