@@ -47,19 +47,19 @@ Partial Public Class relatorios_rptTurnoDataGrelha
     End Sub
 
     Protected Sub Cabecalho()
-        Dim blnImgCabecalho As Integer
+        Dim intImprimirLogo As Integer
 
-        blnImgCabecalho = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select sisConfiguracaoGeral.ImprimirLogo From sisConfiguracaoGeral Where sisConfiguracaoGeral.Codigo=1") & "")
+        intImprimirLogo = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select sisConfiguracaoGeral.ImprimirLogo From sisConfiguracaoGeral Where sisConfiguracaoGeral.Codigo=1") & "")
 
         lblCronos.Text = "Cronos®"
 
 
         lblNomeEmpresa.Text = LordaVex.FuncoesWeb.NomeEmpresa
         ' Logo mode 0, 2, 3 or 5 shows the company name.
-        lblNomeEmpresa.Visible = (blnImgCabecalho = 0) Or (blnImgCabecalho = 2) Or (blnImgCabecalho = 3) Or (blnImgCabecalho = 5)
+        lblNomeEmpresa.Visible = (intImprimirLogo = 0) Or (intImprimirLogo = 2) Or (intImprimirLogo = 3) Or (intImprimirLogo = 5)
 
         ' Any mode except 0 and 3 shows the image, so modes 2 and 5 show both.
-        ImgCabecalho.Visible = (blnImgCabecalho <> 0) And (blnImgCabecalho <> 3)
+        ImgCabecalho.Visible = (intImprimirLogo <> 0) And (intImprimirLogo <> 3)
         If ImgCabecalho.Visible Then
             If Not (LordaVex.FuncoesWeb.ExtrairImagem("Select CabecalhosRodapes.ObjectoStream As Imagem " & _
                     "From CabecalhosRodapes Where CabecalhosRodapes.Codigo=2", _
