@@ -78,7 +78,7 @@ Partial Public Class relatorios_rptTurnoDataGrelha
         Dim intTurno As Integer
         Dim OpenLink As String
         Dim strIndicador As String = ""
-        Dim strComando As String
+        Dim strCharSeparador As String
 
         Dim datData As Date
         Dim datDataFim As Date
@@ -88,9 +88,9 @@ Partial Public Class relatorios_rptTurnoDataGrelha
             ' The date literal delimiter depends on the provider: a quote when the connection
             ' string names sqloledb, otherwise a hash.
             If InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") <> 0 Then
-                strComando = "'"
+                strCharSeparador = "'"
             Else
-                strComando = "#"
+                strCharSeparador = "#"
             End If
 
             intIndexInicial = 7
@@ -147,14 +147,14 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                                 datDataFim = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 TurnoData.DataFim " & _
                                     "From TurnoData " & _
                                     "Where TurnoData.Turno=" & intTurno & _
-                                    " And TurnoData.DataInicio <= " & strComando & Format(datData, "yyyy-MM-dd") & strComando & _
+                                    " And TurnoData.DataInicio <= " & strCharSeparador & Format(datData, "yyyy-MM-dd") & strCharSeparador & _
                                     " Order By TurnoData.DataInicio DESC")
 
                                 e.Row.Cells(intIndexRow + intIndexInicial).Text = "" & _
                                     LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 " & _
                                     "Horarios.Abreviatura + '|' + str(Horarios.CorTexto) " & _
                                     "From Horarios INNER JOIN TurnoData ON Horarios.Horario = TurnoData.Horario Where TurnoData.Turno=" & intTurno & _
-                                " And TurnoData.DataInicio <= " & strComando & Format(datData, "yyyy-MM-dd") & strComando & _
+                                " And TurnoData.DataInicio <= " & strCharSeparador & Format(datData, "yyyy-MM-dd") & strCharSeparador & _
                                     " Order By TurnoData.DataInicio DESC")
                             End If
 
