@@ -43,7 +43,7 @@ Partial Class relatorios_rptPontoEmpPagina
 
 
         Try
-            blnNovoEmpregado = (lngNumeroFuncionarioAnterior > 0 And lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(0).Text.Replace("&nbsp;", "")))
+            blnNovoEmpregado = (lngNumeroFuncionarioAnterior > 0 And lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(IndexNumeroEmpregado).Text.Replace("&nbsp;", "")))
             If blnNovoEmpregado Then
 
             End If
@@ -106,10 +106,10 @@ Partial Class relatorios_rptPontoEmpPagina
 
             If e.Row.RowType = DataControlRowType.Header Or e.Row.RowType = DataControlRowType.DataRow Then
                 colunaAux = 2
-                e.Row.Cells(2).Visible = (Not blnOcultarCentroCusto)
-                e.Row.Cells(3).Visible = (Not blnOcultarOficina)
-                e.Row.Cells(4).Visible = (Not blnOcultarHorario)
-                e.Row.Cells(5).Visible = (Not blnOcultarLocalizacao Or Not blnOcultarLocalizacaoDescricao)
+                e.Row.Cells(IndexCentroCusto).Visible = (Not blnOcultarCentroCusto)
+                e.Row.Cells(IndexOficina).Visible = (Not blnOcultarOficina)
+                e.Row.Cells(IndexHorario).Visible = (Not blnOcultarHorario)
+                e.Row.Cells(IndexLocalizacao).Visible = (Not blnOcultarLocalizacao Or Not blnOcultarLocalizacaoDescricao)
                 ' Trailing columns are addressed from the end: Count-8 is punch failures, Count-7
                 ' the hour-bank accumulation, Count-6 notes and Count-4 the holiday flag.
                 If blnOcultarExtrasFaltasWeb = False And blnOcultarFalhaPicagem = True Then e.Row.Cells(e.Row.Cells.Count - 8).Visible = False
@@ -143,7 +143,7 @@ Partial Class relatorios_rptPontoEmpPagina
                 End If
 
                 If strCodigosFaltaCompensacao <> "" Then
-                    If (e.Row.Cells(0).Text.Replace("&nbsp;", "") <> "") And Not IsDBNull(e.Row.DataItem("Data")) Then
+                    If (e.Row.Cells(IndexNumeroEmpregado).Text.Replace("&nbsp;", "") <> "") And Not IsDBNull(e.Row.DataItem("Data")) Then
                         dtDataLinha = e.Row.DataItem("Data")
                         If Not blnOcultarAcumuladoDiarioBH Then
                             ' For Tipo 0 rows this computed value is replaced below by the bound
@@ -219,54 +219,54 @@ Partial Class relatorios_rptPontoEmpPagina
                 If e.Row.Cells(e.Row.Cells.Count - (1 + intColunasExtra)).Text.Replace("&nbsp;", "") = "2" Then Return
                 ' The first row of each employee looks up name, cost centre and workshop once,
                 ' only if the name cell is empty, and caches them for the following rows.
-                If lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(0).Text.Replace("&nbsp;", "")) Then
+                If lngNumeroFuncionarioAnterior <> Val(e.Row.Cells(IndexNumeroEmpregado).Text.Replace("&nbsp;", "")) Then
                     colunaAux = 5
-                    lngNumeroFuncionarioAnterior = Val(e.Row.Cells(0).Text.Replace("&nbsp;", ""))
+                    lngNumeroFuncionarioAnterior = Val(e.Row.Cells(IndexNumeroEmpregado).Text.Replace("&nbsp;", ""))
                     'Mostrar nome
-                    If e.Row.Cells(1).Text.Replace("&nbsp;", "") = "" Then
+                    If e.Row.Cells(IndexNome).Text.Replace("&nbsp;", "") = "" Then
                         strNomeFuncionarioAnterior = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Pessoal.Nome From Pessoal Where Pessoal.NumeroEmpregado=" & lngNumeroFuncionarioAnterior) & ""
-                        e.Row.Cells(1).Text = strNomeFuncionarioAnterior
+                        e.Row.Cells(IndexNome).Text = strNomeFuncionarioAnterior
                         If blnOcultarCentroCusto = False Then
                             strCentroCusto = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Pessoal.CentroCusto From Pessoal Where Pessoal.NumeroEmpregado=" & lngNumeroFuncionarioAnterior) & ""
                             ' Shown as "code - description". Quotes are doubled for the SQL
                             ' literal.
                             If strCentroCusto <> "" Then strCentroCusto = strCentroCusto + " - " + DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select CentroCusto.Descricao From CentroCusto Where CentroCusto='" + strCentroCusto.Replace("'", "''") + "'") & ""
-                            e.Row.Cells(2).Text = strCentroCusto
+                            e.Row.Cells(IndexCentroCusto).Text = strCentroCusto
                         End If
                         If blnOcultarOficina = False Then
                             strOficina = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Pessoal.Oficina From Pessoal Where Pessoal.NumeroEmpregado=" & lngNumeroFuncionarioAnterior) & ""
                             If strOficina <> "" Then strOficina = strOficina + " - " + DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Oficinas.Descricao From Oficinas Where Oficina='" + strOficina.Replace("'", "''") + "'") & ""
-                            e.Row.Cells(3).Text = strOficina
+                            e.Row.Cells(IndexOficina).Text = strOficina
                         End If
                     End If
                 Else
                     ' Later rows of the same employee either repeat the cached name and cost
                     ' centre or are blanked when repetitions are hidden.
                     If blnOcultarRepeticoes = False Then
-                        If e.Row.Cells(1).Text.Replace("&nbsp;", "") = "" Then
-                            e.Row.Cells(1).Text = strNomeFuncionarioAnterior
-                            e.Row.Cells(2).Text = strCentroCusto
+                        If e.Row.Cells(IndexNome).Text.Replace("&nbsp;", "") = "" Then
+                            e.Row.Cells(IndexNome).Text = strNomeFuncionarioAnterior
+                            e.Row.Cells(IndexCentroCusto).Text = strCentroCusto
                         End If
                     Else
-                        e.Row.Cells(0).Text = ""
-                        e.Row.Cells(1).Text = ""
-                        e.Row.Cells(2).Text = ""
+                        e.Row.Cells(IndexNumeroEmpregado).Text = ""
+                        e.Row.Cells(IndexNome).Text = ""
+                        e.Row.Cells(IndexCentroCusto).Text = ""
                     End If
                 End If
                 If blnOcultarHorario = False Then
                     ' The schedule is shown only when it changes from the previous row, if
                     ' repetitions are hidden.
-                    If strHorarioAnterior <> e.Row.Cells(4).Text.Replace("&nbsp;", "") Then
-                        strHorarioAnterior = e.Row.Cells(4).Text.Replace("&nbsp;", "")
+                    If strHorarioAnterior <> e.Row.Cells(IndexHorario).Text.Replace("&nbsp;", "") Then
+                        strHorarioAnterior = e.Row.Cells(IndexHorario).Text.Replace("&nbsp;", "")
                     ElseIf blnOcultarRepeticoes = True Then
-                        e.Row.Cells(4).Text = ""
+                        e.Row.Cells(IndexHorario).Text = ""
                     End If
                 End If
 
                 ' Cell 5 holds the clock object id. It is replaced by location, description or
                 ' "location - description", depending on which of the two flags leave it visible.
-                If (Not blnOcultarLocalizacao Or Not blnOcultarLocalizacaoDescricao) And e.Row.Cells(5).Text.Replace("&nbsp;", "") <> "" Then
-                    lngNumLocal = CLng(e.Row.Cells(5).Text.Replace("&nbsp;", ""))
+                If (Not blnOcultarLocalizacao Or Not blnOcultarLocalizacaoDescricao) And e.Row.Cells(IndexLocalizacao).Text.Replace("&nbsp;", "") <> "" Then
+                    lngNumLocal = CLng(e.Row.Cells(IndexLocalizacao).Text.Replace("&nbsp;", ""))
                     If blnOcultarLocalizacao = False And blnOcultarLocalizacaoDescricao = False Then
                         strExec = " Select Top 1 Objectos.Localizacao + ' - ' + Objectos.Descricao From Objectos Where Objectos.TipoObjecto=" & OBJ_RELOGIOS & " And Objectos.IdObjecto=" + CStr(lngNumLocal)
                     ElseIf blnOcultarLocalizacao = False Then
@@ -275,7 +275,7 @@ Partial Class relatorios_rptPontoEmpPagina
                         strExec = " Select Top 1 Objectos.Descricao From Objectos Where Objectos.TipoObjecto=" & OBJ_RELOGIOS & " And Objectos.IdObjecto=" + CStr(lngNumLocal)
                     End If
                     strLocalizacaoAux = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar(strExec) & ""
-                    e.Row.Cells(5).Text = strLocalizacaoAux
+                    e.Row.Cells(IndexLocalizacao).Text = strLocalizacaoAux
                 End If
                 colunaDesfaseD = 8
                 ' With a null date, dtDataLinha keeps the value from the previous row.
