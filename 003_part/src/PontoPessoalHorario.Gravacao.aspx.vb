@@ -337,7 +337,7 @@ ProcError:
 
                         intHorario = CInt(Val(cboHorario2.SelectedValue))
 
-                        LordaVex.FuncoesWeb.InserirHorarioEmpregado(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, CLng(intHorario), 0, False)
+                        LordaVex.FuncoesWeb.InserirHorarioEmpregado(CLng(cboNumeroEmpregado2.SelectedValue), dtInicio, intHorario, 0, False)
                     End If
                 End If
                 intDia += 1
