@@ -64,9 +64,9 @@ Namespace LordaVex
 
         ''' <summary>The schedule of the employee on dtData for weekday intDiaSemana: start, end and working time (as a time) of
         ''' its working periods, whether it has any, and the schedule's number.</summary>
-        Public Sub lerHorarioIniFimHoras(ByVal lngNumeroEmpregado As Long, ByVal dtData As Date, ByRef dtEntrada As Date, ByRef dtAux As Date, ByRef dtSaida As Date, ByRef blnConfirmacao As Boolean, ByVal intDiaSemana As Integer, ByVal intX As Integer, ByRef lngRegPointer As Long)
-            Dim dblMinutos As Double = HrsDia(lngNumeroEmpregado, dtData, intDiaSemana, dtEntrada, dtAux, lngRegPointer)
-            dtSaida = Date.MinValue.AddMinutes(dblMinutos)
+        Public Sub lerHorarioIniFimHoras(ByVal lngNumeroEmpregado As Long, ByVal dtData As Date, ByRef dtEntrada As Date, ByRef dtFim As Date, ByRef dtHorasTrabalho As Date, ByRef blnConfirmacao As Boolean, ByVal intDiaSemana As Integer, ByVal intX As Integer, ByRef lngHorario As Long)
+            Dim dblMinutos As Double = HrsDia(lngNumeroEmpregado, dtData, intDiaSemana, dtEntrada, dtFim, lngHorario)
+            dtHorasTrabalho = Date.MinValue.AddMinutes(dblMinutos)
             blnConfirmacao = dblMinutos > 0
         End Sub
 
