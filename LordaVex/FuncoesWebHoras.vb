@@ -58,8 +58,7 @@ Namespace LordaVex
         ''' <summary>The working time of the employee's schedule on dtData (see HrsDia) as a time (#12:00:00 AM# when none), with
         ''' dtInicio/dtFim set to its start and end.</summary>
         Public Function CalcHorasTrabalho2(ByVal lngNumeroEmpregado As Long, ByVal dtData As Date, ByRef dtInicio As Date, ByRef dtFim As Date) As Date
-            Dim dblMinutos As Double = HrsDia(lngNumeroEmpregado, dtData, Weekday(dtData), dtInicio, dtFim, 0)
-            Return Date.MinValue.AddMinutes(dblMinutos)
+            Return Date.MinValue.AddMinutes(HrsDia(lngNumeroEmpregado, dtData, Weekday(dtData), dtInicio, dtFim, 0))
         End Function
 
         ''' <summary>The schedule of the employee on dtData for weekday intDiaSemana: start, end and working time (as a time) of
