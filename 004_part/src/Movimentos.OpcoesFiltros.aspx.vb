@@ -98,7 +98,7 @@ Partial Public Class Movimentos
         Dim strCampoCodigoValor As String
         Dim strCampoLocalizacao As String
         Dim intNumero As Integer
-        Dim intIDCandidatura As Integer
+        Dim intFiltro As Integer
 
         Try
 
@@ -125,8 +125,8 @@ Partial Public Class Movimentos
             ElseIf strTabela = "OpcoesFiltros" Then
                 If blnNovoRegisto = True Then
 
-                    intIDCandidatura = ProximoNumero("Filtro", "OpcoesFiltros", 1, "", 0, 1)
-                    strCampoCodigoValor = intIDCandidatura
+                    intFiltro = ProximoNumero("Filtro", "OpcoesFiltros", 1, "", 0, 1)
+                    strCampoCodigoValor = intFiltro
 
                 Else
 
@@ -216,7 +216,7 @@ Partial Public Class Movimentos
                     End If
                     strSQL = strSQL & ")"
                     If strTabela = "OpcoesFiltros" Then
-                        strSQL = strSQL & " Values(" & intIDCandidatura & ", '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "', " & intEsta_Opcao & ", 1, '" & cboCampo1Ordenacao.SelectedValue & IIf(cboCampo1OrdenacaoTipo.SelectedValue = 1, " Desc", "") & "'"
+                        strSQL = strSQL & " Values(" & intFiltro & ", '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "', " & intEsta_Opcao & ", 1, '" & cboCampo1Ordenacao.SelectedValue & IIf(cboCampo1OrdenacaoTipo.SelectedValue = 1, " Desc", "") & "'"
                     Else
                         strSQL = strSQL & " Values('" & txtCodigoTabelaAuxiliar.Text.Replace("'", "''") & "', '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "'"
                     End If
@@ -363,18 +363,18 @@ Partial Public Class Movimentos
         Dim intAntigoNumero As Integer
         Dim intNovoNumero As Integer
         Dim strSQL As String
-        Dim intIDCandidatura As Integer = 0
+        Dim intFiltro As Integer = 0
 
         If txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", "") <> "" Then
-            intIDCandidatura = Val(txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", ""))
+            intFiltro = Val(txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", ""))
         End If
 
-        If (intIDCandidatura > 0) And (cboCamposOpcoesFiltros.SelectedValue <> "") And (cboOperadores.SelectedValue <> "") And (txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "") Then
+        If (intFiltro > 0) And (cboCamposOpcoesFiltros.SelectedValue <> "") And (cboOperadores.SelectedValue <> "") And (txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "") Then
 
-            intNovoNumero = ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intIDCandidatura & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
+            intNovoNumero = ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
 
             strSQL = "Insert into OpcoesFiltrosLinhas(Filtro, Contador, Opcao, Parenteses1, Campo, Condicao, Valor, Parenteses2, Conjuncao)" & _
-                     "Values(" & intIDCandidatura & ", " & intNovoNumero & ", " & intEsta_Opcao & ", " & IIf(txtParenteses1.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses1.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
+                     "Values(" & intFiltro & ", " & intNovoNumero & ", " & intEsta_Opcao & ", " & IIf(txtParenteses1.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses1.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
                      ", '" & cboCamposOpcoesFiltros.SelectedValue & "', " & cboOperadores.SelectedValue & ", " & "'" & txtValorOpcoesFiltros.Text.Replace("&nbsp;", "").Replace("'", "''") & "', " & _
                      IIf(txtParenteses2.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses2.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & ", " & IIf(cboCondicao.SelectedValue <> "", cboCondicao.SelectedValue, "Null") & ")"
 
@@ -386,18 +386,18 @@ Partial Public Class Movimentos
             End If
             If intNovoNumero <> intAntigoNumero Then
 
-                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intIDCandidatura, intNovoNumero, intAntigoNumero)
+                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intFiltro, intNovoNumero, intAntigoNumero)
 
             Else
 
-                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intIDCandidatura, 0, 0)
+                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intFiltro, 0, 0)
 
             End If
 
 
             txtContador.Text = intNovoNumero + 1
 
-            CarregaGrelhaOpcoesFiltrosCampos(intIDCandidatura)
+            CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
 
         End If
 
@@ -409,13 +409,13 @@ Partial Public Class Movimentos
         Dim intNovoNumero As Integer
         Dim strSQL As String
         Dim strCampo As String
-        Dim intIDCandidatura As Integer = 0
+        Dim intFiltro As Integer = 0
 
         If txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", "") <> "" Then
-            intIDCandidatura = Val(txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", ""))
+            intFiltro = Val(txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", ""))
         End If
 
-        If intIDCandidatura > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" Then
+        If intFiltro > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" Then
 
             intNovoNumero = Val(lblAccao.Text)
             If txtContador.Text.Replace("&nbsp;", "") <> "" Then
@@ -427,18 +427,18 @@ Partial Public Class Movimentos
 
             strSQL = "Update OpcoesFiltrosLinhas Set OpcoesFiltrosLinhas.Parenteses1=" & IIf(txtParenteses1.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses1.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
                      ", OpcoesFiltrosLinhas.Valor='" & txtValorOpcoesFiltros.Text.Replace("&nbsp;", "").Replace("'", "''") & "'" & ", OpcoesFiltrosLinhas.Parenteses2=" & IIf(txtParenteses2.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses2.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
-                     " Where OpcoesFiltrosLinhas.Filtro=" & intIDCandidatura & " And OpcoesFiltrosLinhas.Campo='" & strCampo.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intAntigoNumero & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
+                     " Where OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Campo='" & strCampo.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intAntigoNumero & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
             LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
             If intNovoNumero <> intAntigoNumero Then
-                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intIDCandidatura, intNovoNumero, intAntigoNumero)
+                actualizarOrdemFiltrosOpcoesCampos(intEsta_Opcao, intFiltro, intNovoNumero, intAntigoNumero)
             End If
 
-            txtContador.Text = ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intIDCandidatura & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
+            txtContador.Text = ProximoNumero("Contador", "OpcoesFiltrosLinhas", 1, "OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao, 0, 1)
 
-            CarregaGrelhaOpcoesFiltrosCampos(intIDCandidatura)
+            CarregaGrelhaOpcoesFiltrosCampos(intFiltro)
 
-            OpcoesFiltrosCamposEdicao(True, True, intIDCandidatura)
+            OpcoesFiltrosCamposEdicao(True, True, intFiltro)
 
         End If
 
