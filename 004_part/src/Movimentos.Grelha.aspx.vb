@@ -25,13 +25,13 @@ Partial Public Class Movimentos
         Dim SQLTotais As String = ""
         Dim Inicio As String = "<FONT style=""BACKGROUND-COLOR: #330099"" color=""#ffffff"">"
         Dim Fim As String = "</FONT>"
-        Dim Campo As String
-        Dim NomeGrelha As String
+        Dim strArmazem As String
+        Dim FiltroSeleccionado As String
         Dim CriteriosUtilizador As String
         Dim AnoFuturo As Integer
         Dim Resultado As Long
         Dim Registo As String
-        Dim vAnoPesquisaValores(6, 2) As String
+        Dim ValoresFiltro(6, 2) As String
         Dim _ExcepLevantada As Exception
 
         Try
@@ -134,10 +134,10 @@ Partial Public Class Movimentos
 
             ' Limpar
             TabelasJuntar = ""
-            NomeGrelha = ""
+            FiltroSeleccionado = ""
 
             ' Quais os armazens/contas dos quais se listará informações
-            Campo = Replace(cboArmazensContas.SelectedValue, "'", "''")
+            strArmazem = Replace(cboArmazensContas.SelectedValue, "'", "''")
 
             CriteriosUtilizador = ""
 
@@ -145,21 +145,21 @@ Partial Public Class Movimentos
             If Me.txtFiltro.Text <> "" Then
 
                 ' Inicializar variaveis de campos
-                vAnoPesquisaValores(1, 0) = Me.txtFiltroValor1.Text
-                vAnoPesquisaValores(1, 1) = Me.txtFiltroData1.Text
-                vAnoPesquisaValores(2, 0) = Me.txtFiltroValor2.Text
-                vAnoPesquisaValores(2, 1) = Me.txtFiltroData2.Text
-                vAnoPesquisaValores(3, 0) = Me.txtFiltroValor3.Text
-                vAnoPesquisaValores(3, 1) = Me.txtFiltroData3.Text
-                vAnoPesquisaValores(4, 0) = Me.txtFiltroValor4.Text
-                vAnoPesquisaValores(4, 1) = Me.txtFiltroData4.Text
-                vAnoPesquisaValores(5, 0) = Me.txtFiltroValor5.Text
-                vAnoPesquisaValores(5, 1) = Me.txtFiltroData5.Text
-                vAnoPesquisaValores(6, 0) = Me.txtFiltroValor6.Text
-                vAnoPesquisaValores(6, 1) = Me.txtFiltroData6.Text
+                ValoresFiltro(1, 0) = Me.txtFiltroValor1.Text
+                ValoresFiltro(1, 1) = Me.txtFiltroData1.Text
+                ValoresFiltro(2, 0) = Me.txtFiltroValor2.Text
+                ValoresFiltro(2, 1) = Me.txtFiltroData2.Text
+                ValoresFiltro(3, 0) = Me.txtFiltroValor3.Text
+                ValoresFiltro(3, 1) = Me.txtFiltroData3.Text
+                ValoresFiltro(4, 0) = Me.txtFiltroValor4.Text
+                ValoresFiltro(4, 1) = Me.txtFiltroData4.Text
+                ValoresFiltro(5, 0) = Me.txtFiltroValor5.Text
+                ValoresFiltro(5, 1) = Me.txtFiltroData5.Text
+                ValoresFiltro(6, 0) = Me.txtFiltroValor6.Text
+                ValoresFiltro(6, 1) = Me.txtFiltroData6.Text
 
                 ' Criar critérios
-                CriteriosUtilizador = CriaFiltro2(CInt(Me.txtFiltro.SelectedValue), vAnoPesquisaValores, "", "")
+                CriteriosUtilizador = CriaFiltro2(CInt(Me.txtFiltro.SelectedValue), ValoresFiltro, "", "")
 
                 ' Verificações se a Base de Dados é SQL 
                 If CriteriosUtilizador <> "" Then
@@ -173,7 +173,7 @@ Partial Public Class Movimentos
             If CriteriosUtilizador <> "" Then
 
                 ' Ler parâmetros do filtro
-                NomeGrelha = lerfiltroSeleccionado(CInt(Me.txtFiltro.Text), Me.txtFiltroValor1.Text, Me.txtFiltroData1.Text, _
+                FiltroSeleccionado = lerfiltroSeleccionado(CInt(Me.txtFiltro.Text), Me.txtFiltroValor1.Text, Me.txtFiltroData1.Text, _
                         Me.txtFiltroValor2.Text, Me.txtFiltroData2.Text, _
                         Me.txtFiltroValor3.Text, Me.txtFiltroData3.Text, _
                         Me.txtFiltroValor4.Text, Me.txtFiltroData4.Text, _
@@ -181,21 +181,21 @@ Partial Public Class Movimentos
                         Me.txtFiltroValor6.Text, Me.txtFiltroData6.Text, _
                         "")
 
-                If NomeGrelha.Split(";"c)(2) <> "" Then
-                    DataInicioSessao = CDate(NomeGrelha.Split(";"c)(2))
+                If FiltroSeleccionado.Split(";"c)(2) <> "" Then
+                    DataInicioSessao = CDate(FiltroSeleccionado.Split(";"c)(2))
                 End If
                 If DataInicioSessao = Nothing Then
                     DataInicioSessao = Now()
                 End If
 
-                If NomeGrelha.Split(";"c)(3) <> "" Then
-                    DataFimSessao = CDate(NomeGrelha.Split(";"c)(3))
+                If FiltroSeleccionado.Split(";"c)(3) <> "" Then
+                    DataFimSessao = CDate(FiltroSeleccionado.Split(";"c)(3))
                 Else
                     DataFimSessao = CDate(Year(DataInicioSessao) & "-12-31")
                 End If
 
-                If NomeGrelha.Split(";"c)(12) <> "" Then
-                    AnoFuturo = CInt(NomeGrelha.Split(";"c)(12))
+                If FiltroSeleccionado.Split(";"c)(12) <> "" Then
+                    AnoFuturo = CInt(FiltroSeleccionado.Split(";"c)(12))
                 End If
 
                 ' Preencher na tabela MesesAberturaFecho, se ainda não existir
@@ -254,10 +254,10 @@ Partial Public Class Movimentos
                         & "Null As Despesa, " _
                         & "'' As Saldo, " _
                         & "MeiosMateriaisEntradas.NumeroEmpregado, " _
-                        & "'" & Campo & "' As Armazem " _
+                        & "'" & strArmazem & "' As Armazem " _
                         & "FROM MeiosMateriaisEntradasLinhas " _
                         & "INNER JOIN MeiosMateriaisEntradas ON MeiosMateriaisEntradasLinhas.Entrada = MeiosMateriaisEntradas.Entrada And MeiosMateriaisEntradasLinhas.Armazem = MeiosMateriaisEntradas.Armazem " _
-                        & "Where MeiosMateriaisEntradas.TipoEntrada=0 And MeiosMateriaisEntradas.Armazem='" & Campo & "'"
+                        & "Where MeiosMateriaisEntradas.TipoEntrada=0 And MeiosMateriaisEntradas.Armazem='" & strArmazem & "'"
 
             ' Despesas
             ' ========
@@ -281,10 +281,10 @@ Partial Public Class Movimentos
                     & "MeiosMateriaisSaidasLinhas.Preco As Despesa, " _
                     & "'' As Saldo, " _
                     & "MeiosMateriaisSaidas.NumeroEmpregado, " _
-                    & "'" & Campo & "' As Armazem " _
+                    & "'" & strArmazem & "' As Armazem " _
                     & "FROM MeiosMateriaisSaidasLinhas " _
                     & "INNER JOIN MeiosMateriaisSaidas ON MeiosMateriaisSaidasLinhas.Saida = MeiosMateriaisSaidas.Saida And MeiosMateriaisSaidasLinhas.Armazem = MeiosMateriaisSaidas.Armazem " _
-                    & "Where MeiosMateriaisSaidas.TipoSaida=0 And MeiosMateriaisSaidas.Armazem='" & Campo & "'"
+                    & "Where MeiosMateriaisSaidas.TipoSaida=0 And MeiosMateriaisSaidas.Armazem='" & strArmazem & "'"
 
             SQL = "Select * From ( " _
                     & SQLMovimentosRecebimentos _
