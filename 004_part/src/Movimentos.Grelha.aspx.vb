@@ -32,7 +32,6 @@ Partial Public Class Movimentos
         Dim Resultado As Long
         Dim Registo As String
         Dim ValoresFiltro(6, 2) As String
-        Dim _ExcepLevantada As Exception
 
         Try
 
@@ -369,10 +368,9 @@ Partial Public Class Movimentos
             Relatorios.DefinirSQLExportacao(SQLRef)
 
         Catch ex As Exception
-            _ExcepLevantada = ex
             ' Presentation
             Me.lblMsg.ForeColor = Drawing.Color.Red
-            Me.lblMsg.Text = "Erro: " & _ExcepLevantada.Message
+            Me.lblMsg.Text = "Erro: " & ex.Message
             Me.lblMsg.Visible = True
 
             Exit Sub
