@@ -118,7 +118,7 @@ Partial Public Class RelatorioAnual
             strSQL2D = strSQL2D & " Where MeiosMateriaisSaidas.TipoSaida=" & lblTipoMovimento.Text & " And MeiosMateriaisSaidas.Armazem='" & strArmazem & "'"
 
             strSQL2 = "Select * From ( " & strSQL2R & " Union " & strSQL2D & ") As ReceitasDespesas" & IIf(strFiltro <> "", " Where " & strFiltro, "")
-            strOrdenacao = LigacaoFastOLEDB.FastExecScalar("Select OpcoesFiltros.Ordenacao from OpcoesFiltros Where OpcoesFiltros.Filtro=" & Val(CStr(txtFiltro.Text))) & ""
+            strOrdenacao = LigacaoFastOLEDB.FastExecScalar("Select OpcoesFiltros.Ordenacao from OpcoesFiltros Where OpcoesFiltros.Filtro=" & Val(txtFiltro.Text)) & ""
             If strOrdenacao <> "" Then
                 strSQL2 = strSQL2 & " Order By Ordem, " & strOrdenacao & ", Tipo, Movimento"
             Else
