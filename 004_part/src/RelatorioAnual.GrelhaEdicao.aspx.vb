@@ -11,7 +11,7 @@ Partial Public Class RelatorioAnual
 #Region "Propriedades"
 #End Region
 
-    Dim bData1 As Long, bData2 As Long
+    Dim lngBSAcumulado As Long, lngBIAcumulado As Long
 
 #Region "Variáveis"
 #End Region
@@ -185,13 +185,13 @@ Partial Public Class RelatorioAnual
                 End If
 
                 If Val(e.Row.Cells(e.Row.Cells.Count - 3).Text.Replace("&nbsp;", "")) = 1 Then
-                    bData2 = Val(e.Row.Cells(e.Row.Cells.Count - 8).Text.Replace("&nbsp;", ""))
+                    lngBIAcumulado = Val(e.Row.Cells(e.Row.Cells.Count - 8).Text.Replace("&nbsp;", ""))
                 Else
-                    bData1 = Val(e.Row.Cells(e.Row.Cells.Count - 8).Text.Replace("&nbsp;", ""))
+                    lngBSAcumulado = Val(e.Row.Cells(e.Row.Cells.Count - 8).Text.Replace("&nbsp;", ""))
                 End If
 
                 strTextoBotao = "1"
-                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, bData2, bData1, DataInicio, CDate(e.Row.DataItem("Data")), Val(lblTipoMovimento.Text), Acumulado)
+                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, lngBIAcumulado, lngBSAcumulado, DataInicio, CDate(e.Row.DataItem("Data")), Val(lblTipoMovimento.Text), Acumulado)
 
                 e.Row.Cells(5).Text = Acumulado
                 If e.Row.Cells(5).Text.Replace("&nbsp;", "") <> "" Then
