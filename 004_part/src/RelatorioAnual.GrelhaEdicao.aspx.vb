@@ -161,8 +161,6 @@ Partial Public Class RelatorioAnual
 
         Dim Tipo As Integer
 
-        Dim strTextoBotao As String
-
         Try
             If e.Row.RowType = DataControlRowType.DataRow Then
 
@@ -190,8 +188,7 @@ Partial Public Class RelatorioAnual
                     lngBSAcumulado = Val(e.Row.Cells(e.Row.Cells.Count - 8).Text.Replace("&nbsp;", ""))
                 End If
 
-                strTextoBotao = "1"
-                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco(strTextoBotao, lngBIAcumulado, lngBSAcumulado, DataInicio, CDate(e.Row.DataItem("Data")), Val(lblTipoMovimento.Text), Acumulado)
+                Acumulado = LordaVex.FuncoesWeb.SaldoAcumuladoPreco("1", lngBIAcumulado, lngBSAcumulado, DataInicio, CDate(e.Row.DataItem("Data")), Val(lblTipoMovimento.Text), Acumulado)
 
                 e.Row.Cells(5).Text = Acumulado
                 If e.Row.Cells(5).Text.Replace("&nbsp;", "") <> "" Then
