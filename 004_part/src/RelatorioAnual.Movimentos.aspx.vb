@@ -21,9 +21,9 @@ Partial Public Class RelatorioAnual
                 lblTipoMovimento.Text = "11"
                 Dim sCodigoMaterial As String = rowGrid.Cells(7).Text.Replace("&nbsp;", "")
                 dtData = rowGrid.Cells(8).Text.Replace("&nbsp;", "")
-                Dim sCodigoArmazem As String = rowGrid.Cells(3).Text.Replace("&nbsp;", "")
+                Dim sDespesa As String = rowGrid.Cells(3).Text.Replace("&nbsp;", "")
                 Dim sPreco As String = rowGrid.Cells(4).Text.Replace("&nbsp;", "")
-                If sPreco <> "" Or sCodigoArmazem <> "" Then
+                If sPreco <> "" Or sDespesa <> "" Then
                     sSQL = "Select MeiosMateriaisEntradas.Entrada, MeiosMateriaisEntradas.Data, MeiosMateriaisEntradas.NumeroEmpregado, MeiosMateriaisEntradasLinhas.Preco"
                     sSQL &= " FROM MeiosMateriaisEntradasLinhas INNER JOIN MeiosMateriaisEntradas "
                     sSQL &= " ON MeiosMateriaisEntradasLinhas.Armazem=MeiosMateriaisEntradas.Armazem And"
@@ -38,10 +38,10 @@ Partial Public Class RelatorioAnual
                             nNumeroEmpregado = dtDados.Rows(0)("NumeroEmpregado")
                         End If
                         dtData = dtDados.Rows(0)("Data")
-                        If sPreco <> "" Then sPreco = dtDados.Rows(0)("Preco") Else sCodigoArmazem = dtDados.Rows(0)("Preco")
+                        If sPreco <> "" Then sPreco = dtDados.Rows(0)("Preco") Else sDespesa = dtDados.Rows(0)("Preco")
                     End If
                 End If
-                CarregaEdicao(sCodigoMaterial, dtData, sCodigoArmazem, sPreco, "Relatorio")
+                CarregaEdicao(sCodigoMaterial, dtData, sDespesa, sPreco, "Relatorio")
             Else
                 lblMsg.ForeColor = Color.Blue
                 lblMsg.Text = "Aviso: Não tem permissão para alterar dados."
