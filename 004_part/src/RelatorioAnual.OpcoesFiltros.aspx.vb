@@ -26,11 +26,11 @@ Partial Public Class RelatorioAnual
                 Dim strCampo, strConjuncao, strSQL As String
                 '************************************************************************
                 'Obtem dados para alterar na linha seleccionada
-                Dim gridRowObra As GridViewRow = (sender.parent).parent
-                intFiltro = Val(gridRowObra.Cells(IndexFiltrosCamposgrdFiltro).Text)
-                strCampo = gridRowObra.Cells(12).Text
-                intLinhaContador = Val(gridRowObra.Cells(13).Text)
-                strConjuncao = CType((gridRowObra.Cells(1).FindControl("dropConjuncao")), DropDownList).SelectedValue
+                Dim objLinha As GridViewRow = (sender.parent).parent
+                intFiltro = Val(objLinha.Cells(IndexFiltrosCamposgrdFiltro).Text)
+                strCampo = objLinha.Cells(12).Text
+                intLinhaContador = Val(objLinha.Cells(13).Text)
+                strConjuncao = CType((objLinha.Cells(1).FindControl("dropConjuncao")), DropDownList).SelectedValue
                 '************************************************************************
                 'Cria instrução SQL para alterar linha seleccionada
                 strSQL = "Update OpcoesFiltrosLinhas Set OpcoesFiltrosLinhas.Conjuncao=" & IIf(strConjuncao = "", "Null", Val(strConjuncao)) & " " & _
