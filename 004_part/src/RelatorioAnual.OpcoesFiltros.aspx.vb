@@ -91,7 +91,7 @@ Partial Public Class RelatorioAnual
         'blnNovoRegisto - passa para a função , Valor boleano para novo registo
 
         Dim strSQL, strCampoChave, strCodigo, strSQLVerifica1, strSQLVerifica2, strTabela As String
-        Dim intTabName As Integer
+        Dim intNumero As Integer
         Dim datatableNumFil = New DataTable()
 
         strSQL = ""
@@ -105,12 +105,12 @@ Partial Public Class RelatorioAnual
                 strCodigo = txtNumero.Text
             ElseIf strTabela = "FixaSubsidios" Then
             ElseIf strTabela = "JustificacaoExtras" Then
-                intTabName = FuncoesWeb.ProximoNumero("JustificacaoExtra", "JustificacaoExtras", -1, "JustificacaoExtras.JustificacaoExtra < 0", 0, 1)
-                strCodigo = intTabName
+                intNumero = FuncoesWeb.ProximoNumero("JustificacaoExtra", "JustificacaoExtras", -1, "JustificacaoExtras.JustificacaoExtra < 0", 0, 1)
+                strCodigo = intNumero
             ElseIf strTabela = "OpcoesFiltros" Then
                 If blnNovoRegisto Then
-                    intTabName = FuncoesWeb.ProximoNumero("Filtro", "OpcoesFiltros", 1, "", 0, 1)
-                    strCodigo = intTabName
+                    intNumero = FuncoesWeb.ProximoNumero("Filtro", "OpcoesFiltros", 1, "", 0, 1)
+                    strCodigo = intNumero
                 Else
                     strCodigo = txtTabelaAuxiliarCodigo.Text
                 End If
@@ -169,7 +169,7 @@ Partial Public Class RelatorioAnual
                         End If
                         strSQL = strSQL & ")"
                         If strTabela = "OpcoesFiltros" Then
-                            strSQL = strSQL & " Values(" & intTabName & ", '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "', " & intEsta_Opcao & ", 1, '" & cboCampo1Ordenacao.SelectedValue.Replace("'", "''") & "'"
+                            strSQL = strSQL & " Values(" & intNumero & ", '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "', " & intEsta_Opcao & ", 1, '" & cboCampo1Ordenacao.SelectedValue.Replace("'", "''") & "'"
                         Else
                             strSQL = strSQL & " Values('" & txtTabelaAuxiliarCodigo.Text.Replace("'", "''") & "', '" & txtDescricaoTabelaAuxiliar.Text.Replace("'", "''") & "'"
                         End If
