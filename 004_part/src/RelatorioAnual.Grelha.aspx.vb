@@ -6,7 +6,7 @@ Partial Public Class RelatorioAnual
   Inherits System.Web.UI.Page
 
   Private Sub CarregaGrelha()
-    Dim l As New LordaVex.DAL.OLEDB.LigacaoOLEDB
+    Dim objLigacao As New LordaVex.DAL.OLEDB.LigacaoOLEDB
     ' In VB each variable in this list gets its own New DataTable, so each Fill below writes to a
     ' separate table.
     Dim dtSQL1, dtSQL2, dtSQL3, dtSQL4, dtSQL5 As New DataTable
@@ -21,7 +21,7 @@ Partial Public Class RelatorioAnual
     Dim strSqlExport2 As String
     Dim strSqlExport3 As String
     Dim strSQLHeader, strSqlFixa, strSqlReceita, strSqlDespesa, strSqlPrestacoes, strSqlContaPrazo As String
-    Dim r As Long
+    Dim lngResultado As Long
     strsql2 = ""
     strSqlReceita = ""
     strSqlDespesa = ""
@@ -36,25 +36,25 @@ Partial Public Class RelatorioAnual
     Try
       ' This registers the page's option once, so its filters and fields have a row to refer to.
       If LerCampoTabela("Opcoes", "Opcao", "Opcao=" & intEsta_Opcao, "") = "" Then
-        r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into Opcoes(Opcao, Descricao)  values(" & intEsta_Opcao & ", 'Condomínios relatório anual')")
+        lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into Opcoes(Opcao, Descricao)  values(" & intEsta_Opcao & ", 'Condomínios relatório anual')")
       End If
       ' Type 10 marks forecasts and type 11 annual-report movements. The queries below filter on
       ' these codes, so the rows are seeded if missing.
       If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisEntradasTipos.TipoEntrada=10", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisEntradasTipos(TipoEntrada, Descricao) Values(10, 'Previsões')"
-        r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+        lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       If LerCampoTabela("FixaMeiosMateriaisEntradasTipos", "TipoEntrada", "FixaMeiosMateriaisEntradasTipos.TipoEntrada=11", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisEntradasTipos(TipoEntrada, Descricao) Values(11, 'Relatório anual')"
-        r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+        lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       If LerCampoTabela("FixaMeiosMateriaisSaidasTipos", "TipoSaida", "FixaMeiosMateriaisSaidasTipos.TipoSaida=10", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaida, Descricao, Activo) Values(10, 'Previsões', -1)"
-        r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+        lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       If LerCampoTabela("FixaMeiosMateriaisSaidasTipos", "TipoSaida", "FixaMeiosMateriaisSaidasTipos.TipoSaida=11", 0) = 0 Then
         strSqlFixa = "Insert Into FixaMeiosMateriaisSaidasTipos(TipoSaida, Descricao, Activo) Values(11, 'Relatório anual', -1)"
-        r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+        lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       End If
       strSqlFiltro = ""
       If txtFiltro.Text <> "" Then
@@ -89,7 +89,7 @@ Partial Public Class RelatorioAnual
         ' A year with no period row gets one covering the whole calendar year, opened today, so
         ' the two lookups below always find dates.
         If LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 DataInicio From MesesAberturaFecho Where MesesAberturaFecho.Ano=" & lblAno.Text) & "" = "" Then
-          r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert Into MesesAberturaFecho(Ano, Mes, Situacao, Abertura, DataInicio, DataFim) Values(" & lblAno.Text & ", 1, 1, '" & Format(Now, "yyyy-MM-dd") & "', '" & Format(CDate(lblAno.Text & "-01-01"), "yyyy-MM-dd") & "', '" & Format(CDate(lblAno.Text & "-12-31"), "yyyy-MM-dd") & "')")
+          lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert Into MesesAberturaFecho(Ano, Mes, Situacao, Abertura, DataInicio, DataFim) Values(" & lblAno.Text & ", 1, 1, '" & Format(Now, "yyyy-MM-dd") & "', '" & Format(CDate(lblAno.Text & "-01-01"), "yyyy-MM-dd") & "', '" & Format(CDate(lblAno.Text & "-12-31"), "yyyy-MM-dd") & "')")
         End If
         ' Without a filter both dates keep the Date default, so every range below spans only that
         ' single day.
@@ -120,7 +120,7 @@ Partial Public Class RelatorioAnual
         "End " & _
         "RETURN @ResultVar " & _
         " END;"
-      r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+      lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       ' This is the same walk as NomeCondominosEntradas, over exits of type 0 and 11, and
       ' strSqlSaidas relies on it.
       strSqlFixa = "CREATE FUNCTION [dbo].[NomeCondominosSaidas](@strCodigoMaterial As VarChar(20), @dtDataInicio Date, @dtDataFim Date) " & _
@@ -142,7 +142,7 @@ Partial Public Class RelatorioAnual
         "End " & _
         "RETURN @ResultVar " & _
         " END;"
-      r = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
+      lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery(strSqlFixa)
       ' Entries sort as Ordem 0, exits as 1 and the totals row as 2, so the final Order By keeps
       ' that grouping. Materials of CodigoTipo 7 that carry an employee get the names appended.
       ' The union takes its column names from this query, so the code column comes out as
@@ -213,20 +213,20 @@ Partial Public Class RelatorioAnual
       strSqlExport3 = strsql
       strSqlExport2 = strsql2
       ' One adapter serves all four grids, and only its CommandText changes between fills.
-      l.DataAdapter.SelectCommand.CommandText = strsql
-      l.DataAdapter.Fill(dtSQL2)
+      objLigacao.DataAdapter.SelectCommand.CommandText = strsql
+      objLigacao.DataAdapter.Fill(dtSQL2)
       grdDadosRelatorio.DataSource = dtSQL2
       grdDadosRelatorio.DataBind()
-      l.DataAdapter.SelectCommand.CommandText = strSqlContaPrazo
-      l.DataAdapter.Fill(dtSQL5)
+      objLigacao.DataAdapter.SelectCommand.CommandText = strSqlContaPrazo
+      objLigacao.DataAdapter.Fill(dtSQL5)
       grdDadosContaPrazo.DataSource = dtSQL5
       grdDadosContaPrazo.DataBind()
-      l.DataAdapter.SelectCommand.CommandText = strsql2
-      l.DataAdapter.Fill(dtSQL4)
+      objLigacao.DataAdapter.SelectCommand.CommandText = strsql2
+      objLigacao.DataAdapter.Fill(dtSQL4)
       grdDadosPrevisao.DataSource = dtSQL4
       grdDadosPrevisao.DataBind()
-      l.DataAdapter.SelectCommand.CommandText = strSqlPrestacoes
-      l.DataAdapter.Fill(dtSQL3)
+      objLigacao.DataAdapter.SelectCommand.CommandText = strSqlPrestacoes
+      objLigacao.DataAdapter.Fill(dtSQL3)
       grdDadosPagamentos.DataSource = dtSQL3
       grdDadosPagamentos.DataBind()
 
@@ -263,13 +263,13 @@ MyError:
   ''' </summary>
   Private Sub CarregaCombosFiltros(ByRef intFiltro As Integer)
     Dim strSql As String
-    Dim db As Int64
+    Dim lngResultado As Int64
     Try
       ' If no web filter named Ano exists, the Ano field is added to OpcoesCampos so one can be
       ' defined.
       If LerCampoTabela("OpcoesFiltros", "Opcao", "Opcao=" & intEsta_Opcao & " And OpcoesFiltros.Web<>0 And Descricao='Ano'", "") = "" Then
         If LerCampoTabela("OpcoesCampos", "Opcao", "Opcao=" & intEsta_Opcao & " And Campo='Ano'", "") = "" Then
-          db = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into OpcoesCampos(Opcao, Campo, Descricao, Tipo)  values(" & intEsta_Opcao & ", 'Ano', 'Ano', 1)")
+          lngResultado = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("Insert into OpcoesCampos(Opcao, Campo, Descricao, Tipo)  values(" & intEsta_Opcao & ", 'Ano', 'Ano', 1)")
         End If
       End If
       ' This lists the user's own filters and the shared ones with a Null NumeroEmpregado. The
