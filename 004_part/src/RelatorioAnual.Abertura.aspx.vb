@@ -42,13 +42,13 @@ Partial Public Class RelatorioAnual
 
             ' Reads the page size for this employee and the filter value left in intFiltros after
             ' the combos load. If no row exists, it yields "0".
-            Dim Contador As Integer = CInt(LerCampoTabela("OpcoesFiltrosLinhasValores", "LinhasPagina", "OpcoesFiltrosLinhasValores.Filtro = " & intFiltros & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & HttpContext.Current.Session("NumeroEmpregado"), "0"))
+            Dim LinhasPagina As Integer = CInt(LerCampoTabela("OpcoesFiltrosLinhasValores", "LinhasPagina", "OpcoesFiltrosLinhasValores.Filtro = " & intFiltros & " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" & HttpContext.Current.Session("NumeroEmpregado"), "0"))
 
             ' A zero or missing per-user value falls back to the menu-wide default, and to 20 if
             ' that is also absent.
-            If Contador = 0 Then
+            If LinhasPagina = 0 Then
                 'PARA CASO NAO EXISTA LINHAS DE FILTROS POR CAUSA DA NOVA CONSTRAINT
-                Contador = CInt(LerCampoTabela("FixaOpcoesMenus", "LinhasPagina", "OpcaoMenu=403", "20"))
+                LinhasPagina = CInt(LerCampoTabela("FixaOpcoesMenus", "LinhasPagina", "OpcaoMenu=403", "20"))
             End If
 
             CarregaGrelha()
