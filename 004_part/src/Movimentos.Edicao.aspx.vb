@@ -305,11 +305,11 @@ Partial Public Class Movimentos
     End Sub
     Protected Sub grdDados_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDados.SelectedIndexChanged
 
-        If grdDados.SelectedRow.Cells(1).Text.Replace("&nbsp;", "") = "" Then Exit Sub
+        If grdDados.SelectedRow.Cells(indexData).Text.Replace("&nbsp;", "") = "" Then Exit Sub
 
         If permissoes.Alterar Then
             If grdDados.SelectedIndex > -1 Then
-                CarregaEdicao(grdDados.SelectedRow.Cells(12).Text.Replace("&nbsp;", ""), True, False, False)
+                CarregaEdicao(grdDados.SelectedRow.Cells(indexTipo).Text.Replace("&nbsp;", ""), True, False, False)
 
             Else
                 lblMsg.ForeColor = Drawing.Color.Blue
@@ -380,22 +380,22 @@ Partial Public Class Movimentos
                 '
                 'Movimentos
                 '
-                If grdDados.SelectedRow.Cells(7).Text.Replace("&nbsp;", "") <> "" Then
-                    lblMovimento.Text = grdDados.SelectedRow.Cells(7).Text
-                    lblEntradasLinhasContador.Text = grdDados.SelectedRow.Cells(8).Text
-                    lblCodigoMaterial.Text = grdDados.SelectedRow.Cells(9).Text
+                If grdDados.SelectedRow.Cells(indexMovimento).Text.Replace("&nbsp;", "") <> "" Then
+                    lblMovimento.Text = grdDados.SelectedRow.Cells(indexMovimento).Text
+                    lblEntradasLinhasContador.Text = grdDados.SelectedRow.Cells(indexContador).Text
+                    lblCodigoMaterial.Text = grdDados.SelectedRow.Cells(indexCodigoMaterial).Text
                 End If
 
-                If grdDados.SelectedRow.Cells(1).Text.Replace("&nbsp;", "") <> "" Then
-                    dtData = CDate(grdDados.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
+                If grdDados.SelectedRow.Cells(indexData).Text.Replace("&nbsp;", "") <> "" Then
+                    dtData = CDate(grdDados.SelectedRow.Cells(indexData).Text.Replace("&nbsp;", ""))
                     txtData.Text = Format(dtData, "dd-MM-yyyy")
                 End If
 
-                cboCodigoMaterialDescricao.SelectedValue = grdDados.SelectedRow.Cells(9).Text.Replace("&nbsp;", "") & ""
+                cboCodigoMaterialDescricao.SelectedValue = grdDados.SelectedRow.Cells(indexCodigoMaterial).Text.Replace("&nbsp;", "") & ""
                 ActualizacboNumeroEmpregado(Val(grdDados.SelectedRow.Cells(indexNumeroEmpregado).Text.Replace("&nbsp;", "")))
 
-                txtReceita.Text = grdDados.SelectedRow.Cells(4).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
-                txtDespesa.Text = grdDados.SelectedRow.Cells(3).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
+                txtReceita.Text = grdDados.SelectedRow.Cells(indexReceita).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
+                txtDespesa.Text = grdDados.SelectedRow.Cells(indexDespesa).Text.Replace("&nbsp;", "").Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "") & ""
             End If
 
         End If
