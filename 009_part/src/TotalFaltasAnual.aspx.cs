@@ -49,7 +49,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     }
                     else
                     {
-                        lblCentroCusto.Text = HttpUtility.HtmlEncode((string)Request["CentroCustoEdicao"]);
+                        lblCentroCusto.Text = HttpUtility.HtmlEncode(Request["CentroCustoEdicao"]);
                         if ((Strings.InStr(lblCentroCusto.Text, "-", CompareMethod.Binary) != 0))
                         {
                             lblCentroCusto.Text = lblCentroCusto.Text.Split(new char[] { '-' })[0];
@@ -109,10 +109,9 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                                                               " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                               HttpContext.Current.Session["NumeroEmpregado"], "0")));
                 grdDados.GridLines =
-                    (GridLines)
-                    ((Conversions.ToDouble(cboGrelha.SelectedValue) == (double)0)
+                    ((Conversions.ToDouble(cboGrelha.SelectedValue) == 0)
                          ? GridLines.Vertical
-                         : ((Conversions.ToDouble(cboGrelha.SelectedValue) == (double)1)
+                         : ((Conversions.ToDouble(cboGrelha.SelectedValue) == 1)
                                 ? GridLines.Horizontal
                                 : GridLines.Both));
                 CarregaGrelha(Convert.ToInt64(Math.Round(Conversion.Val(Request["NumeroEmpregadoEdicao"]))),0, Conversions.ToInteger(Request["MesEdicao"]), false);
