@@ -57,12 +57,12 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     }
                     lblFiltroMes.Text = " Month(HorasEmpregado.Data)=" + Request["MesEdicao"];
                 }
-                int Configuracao = 0;
-                CarregaCombosFiltros(ref Configuracao);
+                int intFiltro = 0;
+                CarregaCombosFiltros(ref intFiltro);
                 int iLinhasPag = Conversions.ToInteger(FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhasValores",
                                                                    "LinhasPagina",
                                                                    "OpcoesFiltrosLinhasValores.Filtro = " +
-                                                                       Convert.ToString(Configuracao) +
+                                                                       Convert.ToString(intFiltro) +
                                                                        " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                                        HttpContext.Current.Session[
                                                                            "NumeroEmpregado"], "0"));
@@ -78,7 +78,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     (Conversions.ToInteger(FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhasValores",
                                                                "Visualizacao",
                                                                "OpcoesFiltrosLinhasValores.Filtro = " +
-                                                               Convert.ToString(Configuracao) +
+                                                               Convert.ToString(intFiltro) +
                                                                " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                                HttpContext.Current.Session["NumeroEmpregado"], "0")) ==
                      1))
@@ -89,7 +89,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     Conversions.ToInteger(FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhasValores",
                                                               "PaginacaoPosicao",
                                                               "OpcoesFiltrosLinhasValores.Filtro = " +
-                                                              Convert.ToString(Configuracao) +
+                                                              Convert.ToString(intFiltro) +
                                                               " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                               HttpContext.Current.Session["NumeroEmpregado"], "0")));
                 grdDados.PagerSettings.Position = (PagerPosition)(Conversions.ToInteger(cboPaginacaoPosicao.SelectedValue));
@@ -97,7 +97,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     Conversions.ToInteger(FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhasValores",
                                                               "PaginacaoTipo",
                                                               "OpcoesFiltrosLinhasValores.Filtro = " +
-                                                              Convert.ToString(Configuracao) +
+                                                              Convert.ToString(intFiltro) +
                                                               " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                               HttpContext.Current.Session["NumeroEmpregado"], "3")));
                 grdDados.PagerSettings.Mode = (PagerButtons)Conversions.ToInteger(cboPaginacaoTipo.SelectedValue);
@@ -105,7 +105,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
                     Conversions.ToInteger(FuncoesWeb.LerCampoTabela("OpcoesFiltrosLinhasValores",
                                                               "Grelha",
                                                               "OpcoesFiltrosLinhasValores.Filtro = " +
-                                                              Convert.ToString(Configuracao) +
+                                                              Convert.ToString(intFiltro) +
                                                               " And OpcoesFiltrosLinhasValores.NumeroEmpregado=" +
                                                               HttpContext.Current.Session["NumeroEmpregado"], "0")));
                 grdDados.GridLines =
@@ -132,7 +132,7 @@ public partial class TotalFaltasAnual : System.Web.UI.Page
 
     }
 
-    private void CarregaGrelha(long lngNumeroEmpregado, int intAno, int intMes, bool dblPesquisar)
+    private void CarregaGrelha(long lngNumeroEmpregado, int intAno, int intMes, bool blnPesquisar)
     {
         DataTable objTabelaDados = new DataTable();
         DataTable objTabelaDados2 = new DataTable();
