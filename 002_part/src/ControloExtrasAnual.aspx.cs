@@ -301,7 +301,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
             }
             if (e.Row.RowType == DataControlRowType.DataRow)
             {
-                for (intColuna = 4; intColuna <= (Convert.ToInt32(e.Row.Cells.Count) - Convert.ToInt32(Interaction.IIf(ColunaValorVisivel, 4, 3))); intColuna++)
+                for (intColuna = 4; intColuna <= (e.Row.Cells.Count - Convert.ToInt32(Interaction.IIf(ColunaValorVisivel, 4, 3))); intColuna++)
                 {
                     if (intColuna <= (4 + intNumColunas + 1))
                     {
@@ -456,7 +456,7 @@ public partial class ControloExtrasAnual : System.Web.UI.Page
             txtFiltro.SelectedValue = Convert.ToString(intFiltro);
 
             imputFiltro(intFiltro, intEsta_Opcao);
-            lngErro = LigacaoFastOLEDB.FastExecNonQuery(Convert.ToString("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Form='ControloExtrasAnual.aspx' Where OpcoesFiltrosLinhasValores.Filtro In (Select OpcoesFiltrosLinhas.Filtro From OpcoesFiltrosLinhas Where OpcoesFiltrosLinhas.Opcao = 51) And OpcoesFiltrosLinhasValores.NumeroEmpregado=" + HttpContext.Current.Session["NumeroEmpregado"]));
+            lngErro = LigacaoFastOLEDB.FastExecNonQuery("Update OpcoesFiltrosLinhasValores Set OpcoesFiltrosLinhasValores.Form='ControloExtrasAnual.aspx' Where OpcoesFiltrosLinhasValores.Filtro In (Select OpcoesFiltrosLinhas.Filtro From OpcoesFiltrosLinhas Where OpcoesFiltrosLinhas.Opcao = 51) And OpcoesFiltrosLinhasValores.NumeroEmpregado=" + HttpContext.Current.Session["NumeroEmpregado"]);
         }
         catch (Exception ex)
         {
