@@ -41,7 +41,7 @@ public partial class faltas : System.Web.UI.Page
                 int iXFalta = Conversions.ToInteger(Interaction.IIf(Operators.CompareString(e.Row.Cells[18].Text, "", false) == 0, -1, Conversion.Val(e.Row.Cells[18].Text)));
                 if (iXFalta != -1)
                 {
-                    ((DropDownList)e.Row.Cells[1].FindControl("dropAtrasosFaltas")).SelectedValue = Conversions.ToString(iXFalta);
+                    ((DropDownList)e.Row.Cells[indexcpCodigoFalta].FindControl("dropAtrasosFaltas")).SelectedValue = Conversions.ToString(iXFalta);
                 }
                 //--Extras - pretence substituir o cpoJustificao
                 int iXExtra = Conversions.ToInteger(Interaction.IIf(Operators.CompareString(e.Row.Cells[indexAtrasosCpoCodigoExtra].Text, "", false) == 0, 0, Conversion.Val(e.Row.Cells[indexAtrasosCpoCodigoExtra].Text)));
