@@ -80,7 +80,7 @@ Partial Class relatorios_rptControloFaltasMensal
             End If
 
         Catch ex
-
+            Trace.Warn("grdDados_RowDataBound", ex.Message, ex)
         End Try
     End Sub
 
