@@ -28,7 +28,7 @@ Partial Class relatorios_rptExtras
     Public indexTotal As Integer = 7
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        Title.Remove(0)
+        Title = String.Empty
     End Sub
 
     Public strMoedaSimbolo As String = ""
