@@ -66,6 +66,8 @@ Partial Class relatorios_rptFaltas
 
         Exit Sub
 trata_erro:
+        Trace.Warn("Page_Load", Err.Description)
+        Response.Write("<p>Não foi possível gerar o relatório.</p>")
 
     End Sub
 
@@ -155,7 +157,7 @@ trata_erro:
             End If
 
         Catch ex As Exception
-
+            Trace.Warn("grdDados_RowDataBound", ex.Message, ex)
         End Try
     End Sub
 End Class
