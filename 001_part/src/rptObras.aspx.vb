@@ -7,10 +7,10 @@ Partial Public Class relatorios_rptObras
     Inherits System.Web.UI.Page
 
     ''' <summary>
-    ''' Page_Init only calls Title.Remove(0); the header and grid are filled in Page_Load.
+    ''' Page_Init clears the page title; the header and grid are filled in Page_Load.
     ''' </summary>
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        Page.Title.Remove(0)
+        Page.Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
