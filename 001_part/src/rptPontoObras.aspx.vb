@@ -48,7 +48,7 @@ Partial Public Class relatorios_rptPontoObras
     Public IndexTipo As Integer = 26
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        Page.Title.Remove(0)
+        Page.Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
