@@ -245,7 +245,7 @@ Partial Public Class PontoPessoalHorario
 
             End If
 
-            sqlComandoUniao = sqlComando1 & " Union " & sqlComandoExporta
+            sqlComandoUniao = sqlComando1 & If(InStr(LordaVex.FuncoesWeb.LerWebConfig("ConnStr"), "sqloledb") <> 0, " Union " & sqlComandoExporta, "")
 
             sqlComandoListagem = sqlComandoUniao
             sqlComandoHeader = sqlComandoUniao
