@@ -248,7 +248,7 @@ Partial Class PontoPessoalHorario
                 If strTabela = "Horarios" Then
                     If e.Row.Cells(3).Text.Replace("&nbsp;", "") <> "" Then
                         strLink = "<a href='TurnoDataGrelha.aspx?acc=e&Valor=" & e.Row.Cells(3).Text & " ' style='text-decoration: none'>"
-                        e.Row.Cells(3).Text = strLink & "<font color='" & LordaVex.FuncoesWeb.ConverterCorStr(CLng(e.Row.Cells(4).Text)) & "'>" & e.Row.Cells(3).Text & "</font></a>"
+                        e.Row.Cells(3).Text = strLink & "<font color='" & LordaVex.FuncoesWeb.ConverterCorStr(CLng(Val(e.Row.Cells(4).Text.Replace("&nbsp;", "")))) & "'>" & e.Row.Cells(3).Text & "</font></a>"
                     End If
 
                     If e.Row.Cells(4).Text.Replace("&nbsp;", "") <> "" Then
@@ -276,7 +276,7 @@ Partial Class PontoPessoalHorario
                     Exit Sub
                 End If
                 strCampo = "Horario"
-                strCriterio = "Horario=" & "'" & Replace(strCodigo, "'", "''") & "'"
+                strCriterio = "Horario=" & CLng(Val(strCodigo))
 
                 If strTabela = "Turnos" Then
                     strCampo = "Turno"
@@ -381,6 +381,9 @@ Partial Class PontoPessoalHorario
 
         Exit Sub
 L0:
+        lblMsg2.ForeColor = Drawing.Color.Red
+        lblMsg2.Text = "Erro: " & Err.Description
+        lblMsg2.Visible = True
 
     End Sub
 
