@@ -203,14 +203,14 @@ Partial Public Class RelatorioAnual
                 If TipoMovimento = 0 Then
 
                     strSqlString = "Select Top 1 MeiosMateriaisEntradas.Entrada From MeiosMateriaisEntradas  WHERE MeiosMateriaisEntradas.TipoEntrada=" & TipoEntradaMovimento & " " & _
-                    "AND MeiosMateriaisEntradas.Data='" & Format(dtData, "yyyy-MM-dd") & "' And MeiosMateriaisEntradas.Entrada In (Select MeiosMateriaisEntradasLinhas.Entrada From MeiosMateriaisEntradasLinhas Where " & _
-                    "MeiosMateriaisEntradasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisEntradasLinhas.Data='" & Format(dtData, "yyyy-MM-dd") & "')"
+                    "AND MeiosMateriaisEntradas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & " And MeiosMateriaisEntradas.Entrada In (Select MeiosMateriaisEntradasLinhas.Entrada From MeiosMateriaisEntradasLinhas Where " & _
+                    "MeiosMateriaisEntradasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisEntradasLinhas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & ")"
                     lngID = FastExecScalar(strSqlString)
                 Else
 
                     strSqlString = "Select Top 1 MeiosMateriaisSaidas.Saida From MeiosMateriaisSaidas  WHERE MeiosMateriaisSaidas.TipoSaida=" & TipoSaidaMovimento & " " & _
-                      "AND MeiosMateriaisSaidas.Data='" & Format(dtData, "yyyy-MM-dd") & "' And MeiosMateriaisSaidas.Saida In (Select MeiosMateriaisSaidasLinhas.Saida From MeiosMateriaisSaidasLinhas Where " & _
-                      "MeiosMateriaisSaidasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisSaidasLinhas.Data='" & Format(dtData, "yyyy-MM-dd") & "')"
+                      "AND MeiosMateriaisSaidas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & " And MeiosMateriaisSaidas.Saida In (Select MeiosMateriaisSaidasLinhas.Saida From MeiosMateriaisSaidasLinhas Where " & _
+                      "MeiosMateriaisSaidasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisSaidasLinhas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & ")"
                     lngID = FastExecScalar(strSqlString)
 
                 End If
@@ -405,8 +405,8 @@ Partial Public Class RelatorioAnual
                 If TipoMovimento = 0 Then
 
                     strSqlString = "Select Top 1 MeiosMateriaisEntradas.Entrada From MeiosMateriaisEntradas  WHERE MeiosMateriaisEntradas.TipoEntrada=" & TipoEntradaMovimento & " " & _
-                    "AND MeiosMateriaisEntradas.Data='" & Format(dtData, "yyyy-MM-dd") & "' And MeiosMateriaisEntradas.Entrada In (Select MeiosMateriaisEntradasLinhas.Entrada From MeiosMateriaisEntradasLinhas Where " & _
-                    "MeiosMateriaisEntradasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisEntradasLinhas.Data='" & Format(dtData, "yyyy-MM-dd") & "')"
+                    "AND MeiosMateriaisEntradas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & " And MeiosMateriaisEntradas.Entrada In (Select MeiosMateriaisEntradasLinhas.Entrada From MeiosMateriaisEntradasLinhas Where " & _
+                    "MeiosMateriaisEntradasLinhas.CodigoMaterial='" & strCodigoSql & "' And MeiosMateriaisEntradasLinhas.Data=" & strLimitadorSql & Format(dtData, "yyyy-MM-dd") & strLimitadorSql & ")"
                     lngID = FastExecScalar(strSqlString)
                 End If
 
