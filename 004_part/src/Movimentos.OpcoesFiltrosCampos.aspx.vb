@@ -127,6 +127,9 @@ Partial Class Movimentos
 
         Exit Sub
 ErrHandler:
+        lblMsg.ForeColor = Drawing.Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
     End Sub
 
     Protected Sub grdDadosOpcoesFiltrosCampos_RowDeleting(ByVal sender As Object, ByVal e As GridViewDeleteEventArgs) Handles grdDadosOpcoesFiltrosCampos.RowDeleting
