@@ -61,7 +61,7 @@ Partial Public Class Movimentos
             If Not lnkConfirmarEliminacao.Visible Then
                 Dim objRow As GridViewRow = CType(sender.parent.parent, GridViewRow)
                 intTipoImagem = Val(objRow.Cells(12).Text.Replace("&nbsp;", ""))
-                G_DataFicheiro = IIf(objRow.Cells(1).Text.Replace("&nbsp;", "") <> "", CDate(objRow.Cells(1).Text.Replace("&nbsp;", "")), 0) '=> Tem espaço no fim, a não converter para data  
+                If objRow.Cells(1).Text.Replace("&nbsp;", "") <> "" Then G_DataFicheiro = CDate(objRow.Cells(1).Text.Replace("&nbsp;", "")) Else G_DataFicheiro = Nothing '=> Tem espaço no fim, a não converter para data  
                 lngIdObjecto = IIf(objRow.Cells(13).Text.Replace("&nbsp;", "") <> "", Val(objRow.Cells(13).Text.Replace("&nbsp;", "")), 0)
                 lblAccao.Text = lngCodigo & ";" & "" & ";" & G_DataFicheiro & ";" & "" & ";" & "" & ";" & lngIdObjecto & ";" & IIf(intTipoImagem = 1, OBJ_ENTRADAS, OBJ_SAIDAS)
                 lblMsg.Text = "Confirma eliminar documento?"
@@ -210,7 +210,7 @@ Partial Public Class Movimentos
 
         Try
             '=> Determina qual código de material/serviço está seleccionado para "A Converter"  (pode ser diferente do registo corrente)
-            If cboAlterarDe.SelectedValue <> "" Then intCodigoTipo = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & cboAlterarDe.SelectedValue.Replace("'", "''") & "'") & ""
+            If cboAlterarDe.SelectedValue <> "" Then intCodigoTipo = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & cboAlterarDe.SelectedValue.Replace("'", "''") & "'") & "")
 
             '==> Lista de condições com where 
             lblAccao.Text = lblSqlFiltro.Text
@@ -317,6 +317,10 @@ Partial Public Class Movimentos
         If strFicheiro <> "" Then CarregaGrelha()
         Exit Sub
 L0:
+        lblMsg.ForeColor = Drawing.Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
+        If strFicheiro <> "" AndAlso strPath <> "" AndAlso File.Exists(strPath & strFicheiro) Then ApagarFicheiros(strPath, strFicheiro)
     End Sub
 
     Protected Sub lnkCancelarImportacaoFicheiro_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkCancelarImportacaoFicheiro.Click
