@@ -203,7 +203,8 @@ Partial Public Class Movimentos
                         FastExecNonQuery(strSql)
                     Else
                         FastExecNonQuery("Update ImportacaoCampos Set ImportacaoCampos.Ordem=" & intOrdem & _
-                         " Where ImportacaoCampos.CodigoTabela=" & intNumeroFicheiro & _
+                         " Where ImportacaoCampos.Opcao=" & intEsta_Opcao & _
+                            " And ImportacaoCampos.CodigoTabela=" & intNumeroFicheiro & _
                             " And ImportacaoCampos.NumeroFicheiro=" & intFicheiro & _
                             " And ImportacaoCampos.Campo='" & strCampoAlfa.Replace("'", "''") & "'")
 
@@ -255,7 +256,7 @@ Partial Public Class Movimentos
                         FastExecNonQuery(strSql)
                     Else
                         If txtOrdenacaoCampo.Text.Replace("&nbsp;", "") <> "" Then
-                            intOrdem = CType(txtOrdenacaoCampo.Text.Replace("&nbsp;", ""), Integer)
+                            intOrdem = Val(txtOrdenacaoCampo.Text.Replace("&nbsp;", ""))
 
                             strSql = "Select ImportacaoCampos.Ordem From ImportacaoCampos Where ImportacaoCampos.Opcao=" & intEsta_Opcao & _
                                 " And ImportacaoCampos.CodigoTabela=" & intNumeroFicheiro & _
