@@ -33,7 +33,7 @@ Partial Public Class Movimentos
 
             ' When the grid shows no separator, the stored value for the same option, table and
             ' file is used.
-            If txtSeparadorColunas.Text = "" Then txtSeparadorColunas.Text = LerCampoTabela("ImportacaoTabelas", "Separador", "Opcao=" & intEsta_Opcao & " And CodigoTabela=" & intCodigoTabela & " And NumeroFicheiro=" & grdDadosImportacaoTabelas.SelectedRow.Cells(9).Text, "")
+            If txtSeparadorColunas.Text = "" Then txtSeparadorColunas.Text = LerCampoTabela("ImportacaoTabelas", "Separador", "Opcao=" & intEsta_Opcao & " And CodigoTabela=" & intCodigoTabela & " And NumeroFicheiro=" & intFicheiro, "")
 
             strCampoSeleccionado = grdDadosImportacaoTabelas.SelectedRow.Cells(10).Text
             ' A field is selected only when the row carries one.
@@ -317,7 +317,7 @@ Partial Public Class Movimentos
     End Sub
 
     Private Sub CarregaGrelhaMeiosMateriais()
-        ' Any error leaves the grid unbound and shows no message.
+        ' Any error leaves the grid unbound and shows the error message.
         On Error GoTo Erro
 
         Dim objLigacao As New LigacaoOLEDB
@@ -342,6 +342,9 @@ Partial Public Class Movimentos
         grdDadosMeiosMateriais.DataBind()
         Exit Sub
 Erro:
+        lblMsg.ForeColor = Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
     End Sub
 
     Protected Sub grdDadosMeiosMateriais_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDadosMeiosMateriais.RowDataBound
