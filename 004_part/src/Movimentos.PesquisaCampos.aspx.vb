@@ -514,7 +514,7 @@ ErrHandler:
         If cboCodigoMaterialDescricao.SelectedValue <> "" Then
             strCodigoMaterial = cboCodigoMaterialDescricao.SelectedValue
             ' Quotes in the code are doubled so it stays a single SQL string literal.
-            intCodigoTipo = DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & Replace(strCodigoMaterial, "'", "''") & "'") & ""
+            intCodigoTipo = Val(DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & Replace(strCodigoMaterial, "'", "''") & "'") & "")
             If intCodigoTipo >= 6 And intCodigoTipo <= 8 Then
                 RotuloCondomino.Visible = True
                 cboNumeroEmpregado.Visible = True
