@@ -43,6 +43,9 @@ Partial Public Class RelatorioAnual
 
         Exit Sub
 ErroCarregagrdOpcoesFiltrosCampos:
+        lblMsg.ForeColor = System.Drawing.Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
     End Sub
 
     Protected Sub grdDadosOpcoesFiltrosCampos_RowDeleting(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewDeleteEventArgs) Handles grdDadosOpcoesFiltrosCampos.RowDeleting
