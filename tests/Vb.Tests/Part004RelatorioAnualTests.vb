@@ -170,6 +170,13 @@ Public Class Part004RelatorioAnualTests
     End Sub
 
     <Fact>
+    Sub Alterar_DuasLinhasIguaisDaMesmaSaidaContamNoSaldo()
+        Dim b = Abrir(extra:="Insert Into MeiosMateriaisSaidasLinhas (Saida, Armazem, CodigoMaterial, Data, Preco) Values (1, '1', 'L', '2024-06-01', 300);")
+        Clicar(b, "grdDadosRelatorio$ctl02$btnEditarMovimento")
+        Assert.Equal({"", "01-06-2024", "Limpeza", "300,00 €", "", "600,00 €"}, b.Rows("grdDadosEdit")(3))
+    End Sub
+
+    <Fact>
     Sub Eliminar_ConfirmaComSegundoClique()
         Dim b = Abrir()
         Clicar(b, "grdDadosRelatorio$ctl03$btnEliminarMovimento")
