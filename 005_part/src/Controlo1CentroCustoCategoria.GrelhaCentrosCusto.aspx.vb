@@ -78,7 +78,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
             strSqlFiltroFalta = "SELECT HorasEmpregado.NumeroEmpregado, HorasEmpregado.Data, HorasEmpregado.Horas, DateDiff(minute ,'1899-12-30',HorasEmpregado.Horas) As Minutos, HorasEmpregado.TipoHora, HorasEmpregado.CodigoFalta, HorasEmpregado.CodigoExtra, Faltas.Compensacao, HorasEmpregado.UnidadeTempo, HorasEmpregado.Ano, HorasEmpregado.Mes " & _
                 "FROM Faltas RIGHT JOIN HorasEmpregado ON Faltas.CodigoFalta = HorasEmpregado.CodigoFalta WHERE (((HorasEmpregado.NumeroEmpregado)>=1) AND HorasEmpregado.TipoHora=1 And Faltas.Compensacao = (Select JustificacaoExtra From JustificacaoExtras Where JustificacaoExtras.Filtro=-1) )"
-            IIf(dtmInicio <> Date.MinValue, " And HorasEmpregado.Data>='" & Format(dtmInicio, "yyyy-MM-dd") & "' And HorasEmpregado.Data<='" & Format(dtmFim, "yyyy-MM-dd") & "'", "")
+            strSqlFiltroFalta &= IIf(dtmInicio <> Date.MinValue, " And HorasEmpregado.Data>='" & Format(dtmInicio, "yyyy-MM-dd") & "' And HorasEmpregado.Data<='" & Format(dtmFim, "yyyy-MM-dd") & "'", "")
 
             strSqlPessoal = "SELECT Pessoal.CentroCusto, Pessoal.Categoria, HorasEmpregado.NumeroEmpregado, Pessoal.Nome, HorasEmpregado.Data, HorasEmpregado.UnidadeTempo, " & _
                 " (Select Count(HorariosPeriodos.Horario) From HorariosPeriodos Where HorariosPeriodos.TipoPeriodo=1 And HorariosPeriodos.MinimoHoras > '1899-12-30' And HorariosPeriodos.DiadeSemana = DiasProcEmpregado.DiaDeSemana And HorariosPeriodos.Horario In (DiasProcEmpregado.HorarioDiaTrabalho, DiasProcEmpregado.Horario2, DiasProcEmpregado.Horario3)) As NumeroHorarios, " & _
@@ -154,7 +154,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             grdDadosCentrosCusto.DataSource = dttDados
             grdDadosCentrosCusto.DataBind()
 
-            If grdDadosCentrosCusto.Rows.Count = 0 And lblMsg.Text <> "" Then
+            If grdDadosCentrosCusto.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True

@@ -111,6 +111,8 @@ Public Class Part005Tests
         Mudar(b, "txtFiltro", "1")
         Imagem(b, "Pesquisar5", "txtFiltroValor1", "CC1")
         Assert.Equal({"CC1 - Centro Um"}, b.Rows("grdDadosCentrosCusto").Skip(1).Select(Function(r) r(1)))
+        Imagem(b, "Pesquisar5", "txtFiltroValor1", "CC9")
+        Assert.Equal("Não existem registos para o filtro indicado", b.Text("lblMsg"))
     End Sub
 
     <Fact>
