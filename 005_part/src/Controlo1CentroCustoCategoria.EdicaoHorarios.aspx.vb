@@ -39,7 +39,7 @@ Partial Class Controlo1CentroCustoCategoria
                 If Not grdDadosCentroCusto.SelectedRow.Cells(13).Text.Replace("&nbsp;", "") = "" Then
                     strSqlFiltroCC &= IIf(strSqlFiltroCC = "", "", " And ") & " Categoria <= '" & grdDadosCentroCusto.SelectedRow.Cells(13).Text.Replace("&nbsp;", "").Replace("'", "''") & "'"
                 End If
-                strSqlFiltroCC &= " And NumeroEmpregado <= " & Val(grdDadosCentroCusto.SelectedRow.Cells(14).Text.Replace("&nbsp;", ""))
+                strSqlFiltroCC &= IIf(strSqlFiltroCC = "", "", " And ") & " NumeroEmpregado <= " & Val(grdDadosCentroCusto.SelectedRow.Cells(14).Text.Replace("&nbsp;", ""))
                 strSqlFiltro &= IIf(strSqlFiltro = "", "", " And ") & " NumeroEmpregado = " & Val(grdDadosCentroCusto.SelectedRow.Cells(14).Text.Replace("&nbsp;", ""))
                 lblNumeroEmpregado.Text = grdDadosCentroCusto.SelectedRow.Cells(14).Text.Replace("&nbsp;", "")
             End If
