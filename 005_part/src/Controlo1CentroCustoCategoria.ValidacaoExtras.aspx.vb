@@ -219,7 +219,7 @@ Partial Class Controlo1CentroCustoCategoria
                 lowTipoHora = CType(gvRow.Cells(19).Text, Integer)
                 dataInicio = CType(FormataStrData(gvRow.Cells(23).Text, "#"), Date)
                 strJustificacao = FormataStrData(gvRow.Cells(20).Text, aspas)
-                lowJustificacao = CType(CType(gvRow.Cells(17).FindControl("dropJustificacao"), System.Web.UI.WebControls.DropDownList).SelectedValue, Integer)
+                lowJustificacao = Val(CType(gvRow.Cells(17).FindControl("dropJustificacao"), System.Web.UI.WebControls.DropDownList).SelectedValue)
             Else
                 lowTipoHora = CType(gvRow.Cells(21).Text, Integer)
                 dataInicio = CType(FormataStrData(gvRow.Cells(4).Text, "#"), Date)

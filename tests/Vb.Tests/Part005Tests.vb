@@ -172,6 +172,10 @@ Public Class Part005Tests
         Mudar(b, "grdDadosFaltasExtras$ctl02$dropJustificacao", "1")
         Assert.Equal("11", Valor("SELECT CodigoFalta FROM HorasEmpregado WHERE TipoHora = 1"))
         Assert.Equal("2|1|-1", Valor("SELECT concat_ws('|', CodigoExtra, JustificacaoExtra, Validado) FROM HorasEmpregado WHERE TipoHora = 2"))
+        ' In the daily view, with its justification column shown, the blank justification clears it.
+        Db.Exec("INSERT INTO OpcoesCamposCategoria (Opcao, Categoria, Campo, Descricao, Ocultar) VALUES (113, 'CAT1', 'HorasNormaisEfectuadas', 'Normais', 0)")
+        Mudar(Empregado(5), "grdDadosFaltasExtrasPonto$ctl02$dropJustificacao", "")
+        Assert.Equal("2|0", Valor("SELECT concat_ws('|', CodigoExtra, JustificacaoExtra, Validado) FROM HorasEmpregado WHERE TipoHora = 2"))
     End Sub
 
     <Fact>
