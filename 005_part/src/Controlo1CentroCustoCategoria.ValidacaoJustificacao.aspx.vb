@@ -106,7 +106,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 			Else
 				CType(sender, DropDownList).Items.Add(New ListItem(result.Rows(indexP).Item("Confirmacao") & "-" & Left(result.Rows(indexP).Item("Descricao"), 40), result.Rows(indexP).Item("Confirmacao")))
 
-				If valor <> "" Then
+				If valor <> "" AndAlso CStr(result.Rows(indexP).Item("Confirmacao")) = valor Then
 					If cboVisualizacao.SelectedValue = "5" Or cboVisualizacao.SelectedValue = "6" Or cboVisualizacao.SelectedValue = "7" Then
 						CType(row.Cells(8).FindControl("DropConfirmacao"), DropDownList).SelectedValue = valor
 					Else
