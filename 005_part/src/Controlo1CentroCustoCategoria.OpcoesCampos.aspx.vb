@@ -55,7 +55,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                     End If
                 Next
 
-                If e.Row.Cells(15).Text.Replace("&nbsp;", "") = 1 Then
+                If Val(e.Row.Cells(15).Text.Replace("&nbsp;", "")) = 1 Then
                     DirectCast(e.Row.Cells(3).FindControl("btnMenos"), Button).ForeColor = Color.Blue
                     DirectCast(e.Row.Cells(3).FindControl("btnMenos"), Button).Text = "F"
 
@@ -65,7 +65,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                     DirectCast(e.Row.Cells(3).FindControl("btnMenos"), Button).Text = ""
                 End If
 
-                If e.Row.Cells(16).Text.Replace("&nbsp;", "") = 1 Then
+                If Val(e.Row.Cells(16).Text.Replace("&nbsp;", "")) = 1 Then
                     DirectCast(e.Row.Cells(3).FindControl("btnMais"), Button).ForeColor = Color.Blue
                     DirectCast(e.Row.Cells(3).FindControl("btnMais"), Button).Text = "F"
 
@@ -242,6 +242,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         dtListaCampos = New DataTable
 
         intEsta_Opcao = 110
+        ViewState("OpcaoCamposCategoria") = intEsta_Opcao
 
         strCategoria = Replace(strCategoria, "'", "''")
 
@@ -301,6 +302,7 @@ Partial Public Class Controlo1CentroCustoCategoria
         dtListaCampos = New DataTable
 
         intEsta_Opcao = 110 + IIf(cboVisualizacao.SelectedValue = "1" Or cboVisualizacao.SelectedValue = "2", 1, IIf(cboVisualizacao.SelectedValue = "3" Or cboVisualizacao.SelectedValue = "4", 2, 3))
+        ViewState("OpcaoCamposCategoria") = intEsta_Opcao
 
         strCategoria = Replace(strCategoria, "'", "''")
 
@@ -335,7 +337,9 @@ Partial Public Class Controlo1CentroCustoCategoria
             DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("UPDATE OpcoesCampos SET Ocultar=" & IIf(booValor, -1, 0) & " WHERE OpcoesCampos.Opcao =" & intOpcao & " And OpcoesCampos.Campo='" & Replace(strCampo, "'", "''") & "'")
         ElseIf objControlGrid.Cells(7).Text.Replace("&nbsp;", "") <> "" Then
 
-            If lblNumeroEmpregado.Text <> "" Then
+            If ViewState("OpcaoCamposCategoria") IsNot Nothing Then
+                intOpcao = CInt(ViewState("OpcaoCamposCategoria"))
+            ElseIf lblNumeroEmpregado.Text <> "" Then
                 intOpcao = 110 + IIf(cboVisualizacao.SelectedValue = "1" Or cboVisualizacao.SelectedValue = "2", 1, IIf(cboVisualizacao.SelectedValue = "3" Or cboVisualizacao.SelectedValue = "4", 2, 3))
 
             Else

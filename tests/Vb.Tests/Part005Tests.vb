@@ -306,6 +306,13 @@ Public Class Part005Tests
         Imagem(b, "btnOpcoesCamposPessoal")
         Mudar(b, "grdDadosOpcoesCampos$ctl02$chkInserirDescontoBH", "on")
         Assert.Equal("-1", Valor("SELECT InserirDescontoBH FROM OpcoesCamposCategoria WHERE Opcao = 110 AND Categoria = 'CAT1' AND Campo = 'BancoHorasAcumulado'"))
+        ' In the daily view, after the personnel options, the absences/extras options (option 113) hide their own field.
+        Db.Exec("INSERT INTO OpcoesCamposCategoria (Opcao, Categoria, Campo, Descricao, Ocultar) VALUES (113, 'CAT1', 'HorasNormaisEfectuadas', 'Normais', 0)")
+        b = Empregado(5)
+        Imagem(b, "btnOpcoesCamposPessoal")
+        Imagem(b, "btnOpcoesCamposFaltasExtras")
+        Mudar(b, "grdDadosOpcoesCampos$ctl02$chkOcultar", "on")
+        Assert.Equal("-1", Valor("SELECT Ocultar FROM OpcoesCamposCategoria WHERE Opcao = 113 AND Campo = 'HorasNormaisEfectuadas'"))
     End Sub
 
     <Fact>
