@@ -198,6 +198,9 @@ Partial Public Class Controlo1CentroCustoCategoria
         Exit Sub
 
 ErrTrataAlterarDados:
+        lblMsg.ForeColor = Drawing.Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
         Exit Sub
     End Sub
     Protected Sub grdDadosTabelaAuxiliar_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grdDadosTabelaAuxiliar.RowDataBound
@@ -223,6 +226,8 @@ ErrTrataAlterarDados:
             txtCodigoTabelaAuxiliar.Text = ""
 
             txtDescricaoTabelaAuxiliar.Text = ""
+            txtCodigoTabelaAuxiliar.Enabled = cboTabela.SelectedValue = "CoresGrelha"
+            txtDescricaoTabelaAuxiliar.Enabled = cboTabela.SelectedValue = "CoresGrelha"
             RotuloTurnosMes.Visible = cboTabela.SelectedValue = "Categorias"
             txtTurnosMesTabelaAuxiliar.Visible = cboTabela.SelectedValue = "Categorias"
             RotuloTurnosSemana.Visible = cboTabela.SelectedValue = "Categorias"
