@@ -57,7 +57,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
                 ' Only rows whose Valor is "?" ask the user for a value; the other rows take no
                 ' input here.
-                If IsDBNull(Dt_FiltroTotal.Rows(Local - 1).Item("Valor")) = False And CStr(Dt_FiltroTotal.Rows(Local - 1).Item("Valor")) = "?" Then
+                If IsDBNull(Dt_FiltroTotal.Rows(Local - 1).Item("Valor")) = False AndAlso CStr(Dt_FiltroTotal.Rows(Local - 1).Item("Valor")) = "?" Then
                     Dim strFiltro_Descricao As String
                     If IsDBNull(Dt_FiltroTotal.Rows(Local - 1).Item("Descricao")) = True Then
                         strFiltro_Descricao = ""
@@ -93,7 +93,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                         ' The label is the description, a space, the operator and a colon. For
                         ' example, description "Centro" with an empty operator gives "Centro :".
                         LabelValor1.Text = strFiltro_Descricao & " " & strFiltro_Operador & ":"
-                        txtFiltroValor1.Focus()
+                        If txtFiltroData1.Visible Then txtFiltroData1.Focus() Else txtFiltroValor1.Focus()
                     ElseIf Local = 2 Then
                         If Val(Dt_FiltroTotal.Rows(Local - 1).Item("Tipo")) = 2 Then
                             txtFiltroData2.Visible = True
