@@ -65,7 +65,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             grdDadosFaltasExtras.DataSource = ObjTabela
             grdDadosFaltasExtras.DataBind()
             '----------------------------------------------------------------------------------------------------------------
-            If ObjTabela.Rows.Count = 0 And lblMsg.Text <> "" Then
+            If ObjTabela.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = System.Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True
@@ -124,11 +124,11 @@ Partial Public Class Controlo1CentroCustoCategoria
                         If IsNumeric(e.Row.Cells(16).Text) Then IdObjecto = CLng(e.Row.Cells(16).Text) Else IdObjecto = 0
                         e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), tipoImagem)
                         '----------------------------------------------------------------------------------------------------------
-                        LinkNotas = "<a href='Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & txtFiltro.Text & "&NumeroEmpregado=" & e.Row.DataItem("NumeroEmpregado") & "&DataEdicao=" & e.Row.DataItem("Data") & "&DataInicioEdicao=" & e.Row.DataItem("DataInicio") & "&CodigoFaltaEdicao=" & e.Row.DataItem("CodigoFalta") & "&ConfirmacaoFaltaEdicao=" & e.Row.DataItem("ConfirmacaoFalta") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & e.Row.Cells(16).Text & "' style='text-decoration: none'>"
+                        LinkNotas = "<a href='" & System.Web.HttpUtility.HtmlAttributeEncode("Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & System.Web.HttpUtility.UrlEncode(txtFiltro.Text) & "&NumeroEmpregado=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("NumeroEmpregado") & "") & "&DataEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("Data") & "") & "&DataInicioEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("DataInicio") & "") & "&CodigoFaltaEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("CodigoFalta") & "") & "&ConfirmacaoFaltaEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("ConfirmacaoFalta") & "") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.Cells(16).Text)).Replace("'", "%27") & "' style='text-decoration: none'>"
                         If e.Row.Cells(16).Text = "" Then
                             e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>____</font></a>"
                         Else
-                            e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>" & e.Row.Cells(16).Text & "</font></a>"
+                            e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>" & System.Web.HttpUtility.HtmlEncode(e.Row.Cells(16).Text) & "</font></a>"
                         End If
                         '----------------------------------------------------------------------------------------------------------
                         CType(e.Row.Cells(8).FindControl("dropFaltas"), DropDownList).SelectedValue = Faltas
@@ -149,11 +149,11 @@ Partial Public Class Controlo1CentroCustoCategoria
                         If IsNumeric(e.Row.Cells(16).Text) Then IdObjecto = CLng(e.Row.Cells(16).Text) Else IdObjecto = 0
                         e.Row.Cells(16).Text = NotaObjectosImagens_Memo(IdObjecto, FormataStrData(e.Row.Cells(22).Text, "#"), tipoImagem)
                         '----------------------------------------------------------------------------------------------------------
-                        LinkNotas = "<a href='Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & txtFiltro.Text & "&NumeroEmpregado=" & e.Row.DataItem("NumeroEmpregado") & "&DataEdicao=" & e.Row.DataItem("Data") & "&DataInicioEdicao=" & e.Row.DataItem("DataInicio") & "&CodigoExtraEdicao=" & e.Row.DataItem("CodigoExtra") & "&JustificacaoExtraEdicao=" & e.Row.DataItem("JustificacaoExtra") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & e.Row.Cells(16).Text & "' style='text-decoration: none'>"
+                        LinkNotas = "<a href='" & System.Web.HttpUtility.HtmlAttributeEncode("Controlo1CentroCustoCategoria.aspx?acc=editarFaltas&Filtro=" & System.Web.HttpUtility.UrlEncode(txtFiltro.Text) & "&NumeroEmpregado=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("NumeroEmpregado") & "") & "&DataEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("Data") & "") & "&DataInicioEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("DataInicio") & "") & "&CodigoExtraEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("CodigoExtra") & "") & "&JustificacaoExtraEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.DataItem("JustificacaoExtra") & "") & "&IdObjectoEdicao=" & CStr(IdObjecto) & "&NotasEdicao=" & System.Web.HttpUtility.UrlEncode(e.Row.Cells(16).Text)).Replace("'", "%27") & "' style='text-decoration: none'>"
                         If e.Row.Cells(16).Text = "" Then
                             e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>____</font></a>"
                         Else
-                            e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>" & e.Row.Cells(16).Text & "</font></a>"
+                            e.Row.Cells(16).Text = LinkNotas & "<font color='#333333'>" & System.Web.HttpUtility.HtmlEncode(e.Row.Cells(16).Text) & "</font></a>"
                         End If
                         '----------------------------------------------------------------------------------------------------------
                         CType(e.Row.Cells(13).FindControl("dropExtras"), DropDownList).SelectedValue = Extra

@@ -216,6 +216,9 @@ Public Class Part005Tests
         Imagem(b, "grdDadosFaltasExtrasPonto$ctl03$btnNotas")
         Imagem(b, "btnEliminarPdf")
         Assert.Equal("False", Valor("SELECT Imagem IS NOT NULL FROM ObjectosImagens WHERE IdObjecto = 50"))
+        ' The absences grid shows the note as written.
+        Db.Exec("UPDATE ObjectosImagens SET Memo = 'Atestado <3 dias> & baixa' WHERE IdObjecto = 50")
+        Assert.Contains(Empregado().Rows("grdDadosFaltasExtras"), Function(r) r.Contains("Atestado <3 dias> & baixa"))
     End Sub
 
     <Fact>
