@@ -265,7 +265,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             lngNumero & " And HorasEmpregadoMesPrevisto.Ano = " & intAno & " And HorasEmpregadoMesPrevisto.Mes = " & intMes
 
                     strSQLProv = "Delete From HorasEmpregadoMesPrevisto  WHERE HorasEmpregadoMesPrevisto.NumeroEmpregado = " & _
-                     lngNumero & " And HorasEmpregadoMesPrevisto.Ano >= " & intAno & " And HorasEmpregadoMesPrevisto.Mes > " & intMes
+                     lngNumero & " And (HorasEmpregadoMesPrevisto.Ano > " & intAno & " Or (HorasEmpregadoMesPrevisto.Ano = " & intAno & " And HorasEmpregadoMesPrevisto.Mes > " & intMes & "))"
 
                     LigacaoFastOLEDB.FastExecNonQuery(strSQLProv)
                 Else
