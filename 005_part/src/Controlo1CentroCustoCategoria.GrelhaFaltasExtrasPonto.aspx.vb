@@ -178,7 +178,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             " (Case When DiasProcEmpregado.Horario3<>0 Then 3 Else Case When DiasProcEmpregado.Horario2<>0 Then 2 Else 1 End End)-IsNull((Select qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno From (" & strSqlHorasNormaisMinutosTotal & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.NumeroEmpregado=qryPontoRefCruzada2.NumeroEmpregado And qryHorasNormaisMinutosTotalDia.Data=qryPontoRefCruzada2.Data),0) As NumeroTurnosPrevistos," &
             " qryPontoRefCruzada2.[1] + Case when qryPontoRefCruzada2.[2] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[2] End + Case when qryPontoRefCruzada2.[3] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[3] End + Case when qryPontoRefCruzada2.[4] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[4] End +" &
             " Case when qryPontoRefCruzada2.[5] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[5] End + Case when qryPontoRefCruzada2.[6] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[6] End + Case when qryPontoRefCruzada2.[7] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[7] + Case when qryPontoRefCruzada2.[8] Is Null Then '' Else ' - ' + qryPontoRefCruzada2.[8] End End As HorarioRealizado," &
-            " (Select Top 1 (IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno From (" & strSqlHorasNormaisMinutosTotal & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.NumeroEmpregado=DiasProcEmpregado.NumeroEmpregado And qryHorasNormaisMinutosTotalDia.Data=DiasProcEmpregado.Inicio) As HorasNormaisEfectuadas," &
+            " (Select Top 1 (IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuadosNormais,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno From (" & strSqlHorasNormaisMinutosTotal & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.NumeroEmpregado=DiasProcEmpregado.NumeroEmpregado And qryHorasNormaisMinutosTotalDia.Data=DiasProcEmpregado.Inicio) As HorasNormaisEfectuadas," &
             " (Select Top 1 (IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno From (" & strSqlHorasNormaisMinutosTotal & ") As qryHorasNormaisMinutosTotalDia Where qryHorasNormaisMinutosTotalDia.NumeroEmpregado=DiasProcEmpregado.NumeroEmpregado And qryHorasNormaisMinutosTotalDia.Data=DiasProcEmpregado.Inicio) As HorasTotaisEfectuadas," &
             " Null As IniFalta, Null As FimFalta, Null As HorasFalta, Null As CodigoFalta, Null As ConfirmacaoFalta, Null As IniExtra, Null As FimExtra, Null As HorasExtra, Null As CodigoExtra, Null As JustificacaoExtra, 0 As TipoHora, Null As DataInicio," &
             " Pessoal.IdObjecto As Notas, Null As Validado, qryPontoRefCruzada2.Data As Data2, Pessoal.IdObjecto" &
@@ -195,7 +195,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             Me.grdDadosFaltasExtrasPonto.DataSource = tblDados
             Me.grdDadosFaltasExtrasPonto.DataBind()
 
-            If tblDados.Rows.Count = 0 And lblMsg.Text <> "" Then
+            If tblDados.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True
