@@ -197,7 +197,8 @@ Partial Public Class Controlo1CentroCustoCategoria
             ElseIf lngNumeroEmpregado = 0 And lngNumeroEmpregado <> -2 Then
                 strCmd = "Select PessoalCentrosCusto.CentroCusto From PessoalCentrosCusto Where PessoalCentrosCusto.NumeroEmpregado =" & login.NumeroEmpregado
                 dt1 = DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(strCmd)
-                strCmdES = strCmdES & " WHERE 1=1"
+                strCmdES = strCmdES & " WHERE Pessoal.CentroCusto IN (" & strCmd & ")"
+                strSQLConstr = "( " & strSQLConstr & " ) And Pessoal.CentroCusto IN (" & strCmd & ")"
             ElseIf lngNumeroEmpregado = -2 Then
                 strCmdES = strCmdES & " WHERE 1=1"
             End If
@@ -252,11 +253,13 @@ saida_leitura:
                 strSQLTotalSelect = strSQLTotalSelect & " WHERE " & Replace(strSQLConstr, "qryPontoRefCruzada", "qryTotaisRefCruzada")
             Else
 
+                strSQLSelect = lercamposSql(strSQLConstr, strCmdEs2, strSQLTot, False, 0, "")
                 strSQLConstr = StrTran(strSQLConstr, " Ponto.", " qryPontoRefCruzada.", 0, 0)
                 strCmd = "SELECT " & strSQLSelect & " FROM qryPontoRefCruzadaSubsidios RIGHT JOIN (CentroCusto RIGHT JOIN (DiasProcEmpregado INNER JOIN (((qryPontoRefCruzada INNER JOIN Pessoal ON qryPontoRefCruzada.NumeroEmpregado = Pessoal.NumeroEmpregado) LEFT JOIN qryPontoRefCruzadaExtras ON (qryPontoRefCruzada.Data = qryPontoRefCruzadaExtras.DataE) AND (qryPontoRefCruzada.NumeroEmpregado = qryPontoRefCruzadaExtras.NumeroEmpregadoE)) LEFT JOIN qryPontoRefCruzadaFaltas ON (qryPontoRefCruzada.NumeroEmpregado = qryPontoRefCruzadaFaltas.NumeroEmpregadoF) AND (qryPontoRefCruzada.Data = qryPontoRefCruzadaFaltas.DataF)) ON (DiasProcEmpregado.NumeroEmpregado = qryPontoRefCruzada.NumeroEmpregado) AND (DiasProcEmpregado.Inicio = qryPontoRefCruzada.Data)) ON CentroCusto.CentroCusto = Pessoal.CentroCusto) ON (qryPontoRefCruzadaSubsidios.DataS = qryPontoRefCruzada.Data) AND (qryPontoRefCruzadaSubsidios.NumeroEmpregadoS = qryPontoRefCruzada.NumeroEmpregado)"
 
                 strCmd = strCmd & " WHERE " & strSQLConstr
-                strCmd = strCmd & " Order By qryPontoRefCruzada.NumeroEmpregado, qryPontoRefCruzada.Data"
+                strSQLTotalSelect = "SELECT " & strSQLTot & " FROM qryTotaisRefCruzada"
+                strSQLTotalSelect = strSQLTotalSelect & " WHERE " & Replace(Replace(strSQLConstr, "Pessoal.", "qryTotaisRefCruzada."), "qryPontoRefCruzada", "qryTotaisRefCruzada")
             End If
 
             strSQLTotalSelect = strSQLTotalSelect & " Group By qryTotaisRefCruzada.NumeroEmpregado"

@@ -255,6 +255,17 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub Responsavel_de_centro_de_custo_ve_so_as_picagens_dos_seus_centros()
+        SemAdministrador("")
+        Db.Exec("INSERT INTO PessoalCentrosCusto VALUES (1, 'CC1'); INSERT INTO Ponto (NumeroEmpregado, Data, DataHora, Anulado) VALUES (3, '2024-03-04', '2024-03-04 08:00', 0)")
+        Dim b = Abrir(4)
+        b.PostBack("grdDadosCentroCusto", Nothing, "Select$0")
+        Assert.Contains(b.Rows("grdDadosPonto"), Function(r) r.Contains("09:00"))
+        b.PostBack("grdDadosCentroCusto", Nothing, "Select$3")
+        Assert.DoesNotContain(b.Rows("grdDadosPonto"), Function(r) r.Contains("08:00"))
+    End Sub
+
+    <Fact>
     Public Sub Horarios_periodos_e_edicao()
         Db.Exec("INSERT INTO Feriados VALUES ('2024-03-01', 'Feriado'); INSERT INTO FixaCores (ID, Cor, Codigo) VALUES (1, 'Lime', 65280)")
         Dim b = Empregado()
