@@ -31,7 +31,7 @@ Partial Class relatorios_rptHorariosPessoal
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
-        Title.Remove(0)
+        Title = String.Empty
 
     End Sub
 
