@@ -29,7 +29,7 @@ Partial Class relatorios_rptPontoEmpPagina
         ' them.
         intEsta_Opcao = 1
 
-        intFiltro = Variaveis.LerintFiltro
+        If Request("Filtro") = Nothing Then intFiltro = Variaveis.LerintFiltro
 
         ' Appending "" turns a missing scalar into an empty string, which Val reads as 0, so
         ' repetitions stay shown when no row exists for this filter and employee.
