@@ -25,7 +25,7 @@ Partial Public Class relatorios_rptTurnoDataGrelha
 
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        Me.Title.Remove(0)
+        Me.Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -122,6 +122,7 @@ Partial Public Class relatorios_rptTurnoDataGrelha
 
                     strIndicador = ""
                     For intIndexRow = 0 To NumeroDiasMes - 1
+                        Try
                         If intIndexRow > 0 Then
                             datData = DateAdd(DateInterval.Day, 1, datData)
                         End If
@@ -143,12 +144,13 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                                 ' continuação do turno
                             ElseIf (e.Row.Cells(intIndexRow + intIndexInicial).Text.Replace("&nbsp;", "") = "") And (strIndicador = "") And (datData <= datDataFim) Then
                                 ' The lookup uses the latest TurnoData row starting on or before
-                                ' this day, and its end date replaces the current one.
-                                datDataFim = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 TurnoData.DataFim " & _
+                                ' this day, and its end date (none for a shift with no end) replaces the current one.
+                                Dim objDataFim As Object = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 TurnoData.DataFim " & _
                                     "From TurnoData " & _
                                     "Where TurnoData.Turno=" & intTurno & _
                                     " And TurnoData.DataInicio <= " & strCharSeparador & Format(datData, "yyyy-MM-dd") & strCharSeparador & _
                                     " Order By TurnoData.DataInicio DESC")
+                                datDataFim = IIf(IsDBNull(objDataFim), Nothing, objDataFim)
 
                                 e.Row.Cells(intIndexRow + intIndexInicial).Text = "" & _
                                     LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select Top 1 " & _
@@ -181,6 +183,9 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                             ' reuse it.
                             e.Row.Cells(intIndexRow + intIndexInicial).Text = OpenLink & "<font Color='" & LordaVex.FuncoesWeb.ConverterCorStr(longCorLetra) & "'>" & strIndicador & "</font></a>"
                         End If
+                        Catch exDia As Exception
+                            Trace.Warn("grdDados_RowDataBound", exDia.Message, exDia)
+                        End Try
                     Next intIndexRow
                 End If
                 e.Row.Cells(IndexMes2).Visible = False
@@ -189,7 +194,13 @@ Partial Public Class relatorios_rptTurnoDataGrelha
                 e.Row.Cells(IndexDataFim2).Visible = False
             End If
         Catch ex As Exception
-
+            Trace.Warn("grdDados_RowDataBound", ex.Message, ex)
+            If e.Row.RowType = DataControlRowType.DataRow Then
+                e.Row.Cells(IndexMes2).Visible = False
+                e.Row.Cells(IndexTipo).Visible = False
+                e.Row.Cells(IndexTurno2).Visible = False
+                e.Row.Cells(IndexDataFim2).Visible = False
+            End If
         End Try
     End Sub
 End Class

@@ -29,8 +29,9 @@ Public Class Part006Tests
         Db.Exec("Insert Into TurnoData (Turno, DataInicio, DataFim, Horario) Values (3, '2024-02-26', '2024-03-31', 6)")
         Db.Exec("Insert Into Feriados (Data, Descricao) Values ('2024-03-04', 'Feriado')")
         ' Day 1 (Friday) is read from TurnoData, day 2 continues it, day 3 brings its own code and colour; day 4 is a holiday.
-        Dim b = AbrirRelatorio("relatorios/rptTurnoDataGrelha.aspx", "Select Pessoal.NumeroEmpregado As Turno, 2024 As Ano, 3 As [Mês], 3 As Mes2, 1 As Tipo, 3 As Turno2, '2024-03-31' As DataFim2, " &
-                      "Null As [1], Null As [2], 'T|65280' As [3], Null As [4] From Pessoal Where Pessoal.NumeroEmpregado=1", "Turnos")
+        Dim sql = "Select Pessoal.NumeroEmpregado As Turno, 2024 As Ano, 3 As [Mês], 3 As Mes2, 1 As Tipo, 3 As Turno2, '2024-03-31' As DataFim2, " &
+                  "Null As [1], Null As [2], 'T|65280' As [3], Null As [4] From Pessoal Where Pessoal.NumeroEmpregado=1"
+        Dim b = AbrirRelatorio("relatorios/rptTurnoDataGrelha.aspx", sql, "Turnos")
         Cabecalho(b, "Turnos")
         Dim r = b.Rows("grdDados")
         Assert.Equal({"Turno", "Ano", "Mês", "1", "2", "3", "4"}, r(0))
@@ -39,6 +40,9 @@ Public Class Part006Tests
         Assert.Contains("<a href='TurnoDataGrelha.aspx?acc=e&Filtro=3&DataEdicao=01/03/2024' style='text-decoration: none'><font Color='#FF0000'>N</font></a>", b.Html)
         Assert.Contains("<a href='TurnoDataGrelha.aspx?acc=e&Filtro=3&DataEdicao=02/03/2024' ><font Color='#FF0000'>N</font></a>", b.Html)
         Assert.Contains("<a href='TurnoDataGrelha.aspx?acc=e&Filtro=3&DataEdicao=03/03/2024' ><font Color='#00FF00'>T</font></a>", b.Html)
+        ' A shift with no end date still fills the days it starts.
+        Db.Exec("Update TurnoData Set DataFim = Null")
+        Assert.Equal({"1", "2024", "mar", "N", "N", "T", "T"}, AbrirRelatorio("relatorios/rptTurnoDataGrelha.aspx", sql, "Turnos").Rows("grdDados")(1))
         ' A day link opens the shift's day edit from beside the print page.
         b.Get("relatorios/TurnoDataGrelha.aspx?acc=e&Filtro=3&DataEdicao=04/03/2024")
         Assert.Equal(200, b.Status)
