@@ -21,7 +21,7 @@ Partial Class relatorios_rptControloExtrasAnual
     Private ColunaValorVisivel As Boolean
 
     Protected Sub Page_Init(sender As Object, e As System.EventArgs) Handles Me.Init
-        Title.Remove(0)
+        Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load

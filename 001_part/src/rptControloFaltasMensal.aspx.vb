@@ -7,7 +7,7 @@ Partial Class relatorios_rptControloFaltasMensal
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        Title.Remove(0)
+        Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -45,7 +45,7 @@ Partial Class relatorios_rptFaltas
     Public Const IndexcpRegistadoEm = 29
 
     Protected Sub Page_Init(sender As Object, e As System.EventArgs) Handles Me.Init
-        Title.Remove(0)
+        Title = String.Empty
     End Sub
 
     Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
