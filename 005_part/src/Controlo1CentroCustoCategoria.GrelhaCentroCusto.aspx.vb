@@ -203,7 +203,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             grdDadosCentroCusto.DataSource = dtbDados
             grdDadosCentroCusto.DataBind()
 
-            If grdDadosCentroCusto.Rows.Count = 0 And lblMsg.Text <> "" Then
+            If grdDadosCentroCusto.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = System.Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True

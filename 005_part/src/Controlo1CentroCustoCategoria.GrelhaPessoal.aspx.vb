@@ -235,7 +235,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             objDAL.DataAdapter.Fill(dtbDados)
             grdDadosPessoal.DataSource = dtbDados
             grdDadosPessoal.DataBind()
-            If grdDadosPessoal.Rows.Count = 0 And Not lblMsg.Text = "" Then
+            If grdDadosPessoal.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True

@@ -280,7 +280,7 @@ Partial Class Controlo1CentroCustoCategoria
             grdDadosPessoalDetalhe.DataSource = tabelaPessoal
             grdDadosPessoalDetalhe.DataBind()
 
-            If grdDadosPessoalDetalhe.Rows.Count = 0 And lblMsg.Text <> "" Then
+            If grdDadosPessoalDetalhe.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True

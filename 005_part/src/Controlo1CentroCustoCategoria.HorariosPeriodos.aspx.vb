@@ -162,7 +162,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             grdDadosHorariosPeriodos.DataSource = dt
             grdDadosHorariosPeriodos.DataBind()
 
-            If grdDadosHorariosPeriodos.Rows.Count = 0 And Not lblMsg.Text = "" Then
+            If grdDadosHorariosPeriodos.Rows.Count = 0 And lblMsg.Text = "" Then
                 lblMsg.ForeColor = System.Drawing.Color.Blue
                 lblMsg.Text = "Não existem registos para o filtro indicado"
                 lblMsg.Visible = True
