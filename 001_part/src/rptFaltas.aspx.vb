@@ -147,7 +147,7 @@ trata_erro:
                     If iNota <> 0 Then
                         ' This parses the Início cell after it was reformatted above as
                         ' "dd-MM-yyyy HH:mm", so that format and this parse must change together.
-                        e.Row.Cells(e.Row.Cells.Count - 4).Text = FuncoesWeb.NotaObjectosImagens_Memo(iNota, CDate(FuncoesWeb.FormataStrData(e.Row.Cells(indexDataInicio).Text, "#")), iOpcao)
+                        e.Row.Cells(e.Row.Cells.Count - 4).Text = HttpUtility.HtmlEncode(FuncoesWeb.NotaObjectosImagens_Memo(iNota, CDate(FuncoesWeb.FormataStrData(e.Row.Cells(indexDataInicio).Text, "#")), iOpcao))
                     End If
                 End If
 

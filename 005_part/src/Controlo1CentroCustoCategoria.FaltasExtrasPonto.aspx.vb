@@ -66,7 +66,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             CType(e.Row.Cells(7).FindControl("dropFaltas"), DropDownList).SelectedValue = nFaltas
                             CType(e.Row.Cells(8).FindControl("dropConfirmacao"), DropDownList).SelectedValue = nConfirma
 
-                            CType(e.Row.Cells(12).FindControl("lblNotas"), Label).Text = memoNotas
+                            CType(e.Row.Cells(12).FindControl("lblNotas"), Label).Text = HttpUtility.HtmlEncode(memoNotas)
                             e.Row.Cells(12).Visible = True
                             If Right(memoNotas, 1) <> ChrW(160) Then
                                 CType(e.Row.Cells(13).FindControl("btnPdf"), ImageButton).Visible = False
@@ -113,7 +113,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                             CType(e.Row.Cells(9).FindControl("dropExtras"), DropDownList).SelectedValue = nExtras
                             CType(e.Row.Cells(10).FindControl("dropJustificacao"), DropDownList).SelectedValue = nJust
 
-                            CType(e.Row.Cells(12).FindControl("lblNotas"), Label).Text = memoNotas
+                            CType(e.Row.Cells(12).FindControl("lblNotas"), Label).Text = HttpUtility.HtmlEncode(memoNotas)
                             e.Row.Cells(12).Visible = True
                             If Right(memoNotas, 1) <> ChrW(160) Then
                                 CType(e.Row.Cells(13).FindControl("btnPdf"), ImageButton).Visible = False

@@ -26,7 +26,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
 
         pnlEditNotas.Visible = True
-        txtNotas.Text = CType(gRow.Cells(12).FindControl("lblNotas"), Label).Text
+        txtNotas.Text = HttpUtility.HtmlDecode(CType(gRow.Cells(12).FindControl("lblNotas"), Label).Text)
         btnEliminarPdf.Visible = Right(txtNotas.Text, 1) = ChrW(160)
         RotuloFileUploadFaltas.Visible = Not btnEliminarPdf.Visible
         FileUploadFaltas.Visible = Not btnEliminarPdf.Visible
