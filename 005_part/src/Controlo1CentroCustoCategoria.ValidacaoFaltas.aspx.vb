@@ -312,7 +312,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 sender.Items.Add(New ListItem("", ""))
             Else
                 sender.Items.Add(New ListItem(dtAux.Rows(i).Item("Confirmacao") & "-" & Left(dtAux.Rows(i).Item("Descricao"), 40), dtAux.Rows(i).Item("Confirmacao")))
-                If strConfirmado <> "" Then
+                If strConfirmado <> "" AndAlso CStr(dtAux.Rows(i).Item("Confirmacao")) = strConfirmado Then
                     If cboVisualizacao.SelectedValue = "5" Or cboVisualizacao.SelectedValue = "6" Or cboVisualizacao.SelectedValue = "7" Then
                         CType(linha.Cells(8).FindControl("DropConfirmacao"), DropDownList).SelectedValue = strConfirmado
                     Else
