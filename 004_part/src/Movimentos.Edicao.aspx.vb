@@ -140,7 +140,7 @@ Partial Public Class Movimentos
                 '
                 'Ler o campo do Tipo de material para validar se deve ou não inserir Nº motorista.
                 '
-                intCodigoTipo = LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & ""
+                intCodigoTipo = Val(LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & "")
                 If intCodigoTipo >= 6 And intCodigoTipo <= 8 Then
                     If cboNumeroEmpregado.SelectedValue <> "" Then
                         lngNumeroEmpregado = CLng(cboNumeroEmpregado.SelectedValue)
@@ -173,7 +173,7 @@ Partial Public Class Movimentos
                 '
                 'Ler o campo do Tipo de material para validar se deve ou não inserir Nº motorista.
                 '
-                intCodigoTipo = LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & ""
+                intCodigoTipo = Val(LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & "")
                 If intCodigoTipo >= 6 And intCodigoTipo <= 8 Then
                     If cboNumeroEmpregado.SelectedValue <> "" Then
                         lngNumeroEmpregado = CLng(cboNumeroEmpregado.SelectedValue)
@@ -236,7 +236,7 @@ Partial Public Class Movimentos
                 '
                 'Ler o campo do Tipo de material para validar se deve ou não inserir Nº motorista.
                 '
-                intCodigoTipo = LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & ""
+                intCodigoTipo = Val(LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & "")
                 If intCodigoTipo >= 6 And intCodigoTipo <= 8 Then
                     If cboNumeroEmpregado.SelectedValue <> "" Then
                         lngNumeroEmpregado = CLng(cboNumeroEmpregado.SelectedValue)
@@ -271,7 +271,7 @@ Partial Public Class Movimentos
                 '
                 'Ler o campo do Tipo de material para validar se deve ou não inserir Nº motorista.
                 '
-                intCodigoTipo = LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & ""
+                intCodigoTipo = Val(LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" & strCodigoMaterial & "'") & "")
                 If intCodigoTipo >= 6 And intCodigoTipo <= 8 Then
                     If cboNumeroEmpregado.SelectedValue <> "" Then
                         lngNumeroEmpregado = CLng(cboNumeroEmpregado.SelectedValue)

@@ -155,8 +155,8 @@ Partial Public Class RelatorioAnual
         If txtPagamentosAnual.Visible = True Then
             nNumeroMovimento = ProximoNumero("Entrada", "MeiosMateriaisEntradas", 1, "", 0, 1)
             sCodigoMaterial = cboCodigoMaterialDescricao.SelectedValue
-            nCodigoTipo = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" &
-                              sCodigoMaterial.Replace("'", "''") & "'") & ""
+            nCodigoTipo = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" &
+                              sCodigoMaterial.Replace("'", "''") & "'") & "")
             sSQL = "Insert Into MeiosMateriaisEntradas" &
                   "(Entrada, Armazem, TipoEntrada, Data, NumeroEmpregado) " &
                   "Values(" & nNumeroMovimento & ", '" & sCodigoArmazem & "', " & nNaturezaMovimento & ", '" & Format(dtData, "yyyy-MM-dd") & "', " & nNumeroEmpregado & ")"
@@ -173,8 +173,8 @@ Partial Public Class RelatorioAnual
                 'Entrada
                 nNumeroMovimento = ProximoNumero("Entrada", "MeiosMateriaisEntradas", 1, "", 0, 1)
                 sCodigoMaterial = cboCodigoMaterialDescricao.SelectedValue
-                nCodigoTipo = LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" &
-                                  sCodigoMaterial.Replace("'", "''") & "'") & ""
+                nCodigoTipo = Val(LordaVex.DAL.OLEDB.LigacaoFastOLEDB.FastExecScalar("Select MeiosMateriais.CodigoTipo From MeiosMateriais Where MeiosMateriais.codigoMaterial='" &
+                                  sCodigoMaterial.Replace("'", "''") & "'") & "")
                 'Apenas para tipo Formadores (F) ou Sessoes (S)
                 If (nCodigoTipo = 6 Or nCodigoTipo = 7) And cboNumeroEmpregado.SelectedValue <> "" Then
                     nNumeroEmpregado = cboNumeroEmpregado.SelectedValue
