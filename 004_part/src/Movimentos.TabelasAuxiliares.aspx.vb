@@ -252,6 +252,9 @@ Partial Public Class Movimentos
         End If
         Exit Sub
 TrataErro:
+        lblMsg.ForeColor = Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
     End Sub
 
 
@@ -375,6 +378,9 @@ TrataErro:
         grdDadosOpcoesFiltros.DataBind()
         Exit Sub
 TrataErro:
+        lblMsg.ForeColor = Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
     End Sub
 
     Protected Sub grdDadosOpcoesFiltros_RowDeleting(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewDeleteEventArgs) Handles grdDadosOpcoesFiltros.RowDeleting

@@ -356,6 +356,9 @@ Partial Public Class Controlo1CentroCustoCategoria
         grdDadosCores.DataBind()
         Exit Sub
 erro:
+        lblMsg.ForeColor = System.Drawing.Color.Red
+        lblMsg.Text = "Erro: " & Err.Description
+        lblMsg.Visible = True
 
     End Sub
 
