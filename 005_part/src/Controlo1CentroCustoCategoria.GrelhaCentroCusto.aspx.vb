@@ -151,7 +151,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
             strIntervaloPesquisa = Replace(strIntervaloPesquisa, "'", "''")
             strSqlCCusto = "Select IsNull(qryHorasNormaisMinutosTotalDia.CentroCusto,'') + ' - ' + CentroCusto.Descricao As CentroCusto, Null As Categoria, Null As Empregado, " & _
-                          "dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & strIntervaloPesquisa & "', '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "') As HorasTeoricas," & _
+                          IIf(datainicio <> #12:00:00 AM#, "dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & strIntervaloPesquisa & "', '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "')", "Null") & " As HorasTeoricas," & _
                           " (Right('" & ChrW(160) & "' + RTrim(Cast(" & _
                           "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)/60" & _
                           " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)%60" & _
@@ -160,14 +160,14 @@ Partial Public Class Controlo1CentroCustoCategoria
                           "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)/60" & _
                           " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)%60" & _
                           " As Char)),2)) ) As HorasEfectuadas," & _
-                          " dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & strIntervaloPesquisa & "', '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "') As TurnosTeoricos," & _
+                          " " & IIf(datainicio <> #12:00:00 AM#, "dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & strIntervaloPesquisa & "', '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "')", "Null") & " As TurnosTeoricos," & _
                           " Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosTurno>0 Then qryHorasNormaisMinutosTotalDia.NumeroHorarios-(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End) Else Null End) As TurnosPrevistos," & _
                           " (Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno)) As TurnosEfectuados," & _
                         " Max(qryHorasNormaisMinutosTotalDia.Validado) As Validado," & _
                         " 0 As Tipo, qryHorasNormaisMinutosTotalDia.CentroCusto As CentroCusto1, Null As Categoria1, Null As NumeroEmpregado1" & _
                         " From CentroCusto INNER JOIN (" & strSqlOrder & ") As qryHorasNormaisMinutosTotalDia ON CentroCusto.CentroCusto = qryHorasNormaisMinutosTotalDia.CentroCusto" & IIf(strSqlFiltro <> "", " Where", "") & strSqlFiltro & " Group By qryHorasNormaisMinutosTotalDia.CentroCusto, CentroCusto.Descricao"
             strSqlCategoria = "Select Null As CentroCusto, qryHorasNormaisMinutosTotalDia.Categoria + ' - ' + Categorias.Descricao As Categoria, Null As Empregado, " & _
-                          "dbo.HorarioTeoricoCategoria(qryHorasNormaisMinutosTotalDia.CentroCusto, qryHorasNormaisMinutosTotalDia.Categoria, '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "') As HorasTeoricas," & _
+                          IIf(datainicio <> #12:00:00 AM#, "dbo.HorarioTeoricoCategoria(qryHorasNormaisMinutosTotalDia.CentroCusto, qryHorasNormaisMinutosTotalDia.Categoria, '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "')", "Null") & " As HorasTeoricas," & _
                           " (Right('" & ChrW(160) & "' + RTrim(Cast(" & _
                           "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)/60" & _
                           " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)%60" & _
@@ -176,7 +176,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                           "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)/60" & _
                           " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)%60" & _
                           " As Char)),2)) ) As HorasEfectuadas," & _
-                          " dbo.HorarioTeoricoCategoria(qryHorasNormaisMinutosTotalDia.CentroCusto, qryHorasNormaisMinutosTotalDia.Categoria, '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "') As TurnosTeoricos," & _
+                          " " & IIf(datainicio <> #12:00:00 AM#, "dbo.HorarioTeoricoCategoria(qryHorasNormaisMinutosTotalDia.CentroCusto, qryHorasNormaisMinutosTotalDia.Categoria, '" & Format(datainicio, "yyyy-MM-dd") & "', '" & Format(datafim, "yyyy-MM-dd") & "')", "Null") & " As TurnosTeoricos," & _
                           " Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosTurno>0 Then qryHorasNormaisMinutosTotalDia.NumeroHorarios-(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End) Else Null End) As TurnosPrevistos," & _
                           " (Sum((IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno)) As TurnosEfectuados," & _
                         " Max(qryHorasNormaisMinutosTotalDia.Validado) As Validado," & _

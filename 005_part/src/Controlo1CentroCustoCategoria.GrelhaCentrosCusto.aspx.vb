@@ -129,7 +129,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             strSqlFiltro = StrTran(strSqlFiltro, " NumeroEmpregado ", " qryHorasNormaisMinutosTotalDia.NumeroEmpregado ", 0, 0)
 
             Dim strSql As String = "Select IsNull(qryHorasNormaisMinutosTotalDia.CentroCusto,'') + ' - ' + CentroCusto.Descricao As CentroCusto, Null As Categoria, Null As Empregado," & _
-                " dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & Replace(strSqlFiltroEx, "'", "''") & "', '" & Format(dtmInicio, "yyyy-MM-dd") & "', '" & Format(dtmFim, "yyyy-MM-dd") & "') As HorasTeoricas," & _
+                " " & IIf(dtmInicio <> Date.MinValue, "dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & Replace(strSqlFiltroEx, "'", "''") & "', '" & Format(dtmInicio, "yyyy-MM-dd") & "', '" & Format(dtmFim, "yyyy-MM-dd") & "')", "Null") & " As HorasTeoricas," & _
                 " (Right('" & ChrW(160) & "' + RTrim(Cast(" & _
                 "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)/60" & _
                 " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosPrevistos-Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias End),0)%60" & _
@@ -138,7 +138,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 "IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)/60" & _
                 " As Char)),4) + ':' + Right('0' + RTrim(Cast(IsNull(Sum(qryHorasNormaisMinutosTotalDia.MinutosEfectuados+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0)),0)%60" & _
                 " As Char)),2)) ) As HorasEfectuadas," & _
-                " dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & Replace(strSqlFiltroEx, "'", "''") & "', '" & Format(dtmInicio, "yyyy-MM-dd") & "', '" & Format(dtmFim, "yyyy-MM-dd") & "') As TurnosTeoricos," & _
+                " " & IIf(dtmInicio <> Date.MinValue, "dbo.HorarioTeoricoCentroCusto(qryHorasNormaisMinutosTotalDia.CentroCusto, '" & Replace(strSqlFiltroEx, "'", "''") & "', '" & Format(dtmInicio, "yyyy-MM-dd") & "', '" & Format(dtmFim, "yyyy-MM-dd") & "')", "Null") & " As TurnosTeoricos," & _
                 " (Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosTurno>0 Then qryHorasNormaisMinutosTotalDia.NumeroHorarios-(Case When qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias Is Null Then 0 Else qryHorasNormaisMinutosTotalDia.MinutosBaixaFerias/qryHorasNormaisMinutosTotalDia.MinutosTurno End) Else Null End) ) As TurnosPrevistos," & _
                 " (Sum(Case When qryHorasNormaisMinutosTotalDia.MinutosTurno>0 Then (IsNull(qryHorasNormaisMinutosTotalDia.MinutosEfectuados,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosToleranciaDia,0)+IsNull(qryHorasNormaisMinutosTotalDia.MinutosServicoExterno,0))/qryHorasNormaisMinutosTotalDia.MinutosTurno End)) As TurnosEfectuados," & _
                 " Max(qryHorasNormaisMinutosTotalDia.Validado) As Validado," & _
