@@ -177,9 +177,8 @@ Partial Public Class Controlo1CentroCustoCategoria
                 End If
 
                 FastExecNonQuery(strsqlAux)
-                ' Removes this employee's rows whose Ano is at least this year and whose Mes is
-                ' greater than this month.
-                FastExecNonQuery("Delete From HorasEmpregadoMesPrevisto  WHERE HorasEmpregadoMesPrevisto.NumeroEmpregado = " & dtpessoal.Rows(i)("NumeroEmpregado1") & " And HorasEmpregadoMesPrevisto.Ano >= " & intAno & " And HorasEmpregadoMesPrevisto.Mes > " & intMes)
+                ' Removes this employee's rows of the months after this one.
+                FastExecNonQuery("Delete From HorasEmpregadoMesPrevisto  WHERE HorasEmpregadoMesPrevisto.NumeroEmpregado = " & dtpessoal.Rows(i)("NumeroEmpregado1") & " And (HorasEmpregadoMesPrevisto.Ano > " & intAno & " Or (HorasEmpregadoMesPrevisto.Ano = " & intAno & " And HorasEmpregadoMesPrevisto.Mes > " & intMes & "))")
             Next
 
         End If
