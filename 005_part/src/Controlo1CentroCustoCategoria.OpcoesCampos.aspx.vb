@@ -337,14 +337,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("UPDATE OpcoesCampos SET Ocultar=" & IIf(booValor, -1, 0) & " WHERE OpcoesCampos.Opcao =" & intOpcao & " And OpcoesCampos.Campo='" & Replace(strCampo, "'", "''") & "'")
         ElseIf objControlGrid.Cells(7).Text.Replace("&nbsp;", "") <> "" Then
 
-            If ViewState("OpcaoCamposCategoria") IsNot Nothing Then
-                intOpcao = CInt(ViewState("OpcaoCamposCategoria"))
-            ElseIf lblNumeroEmpregado.Text <> "" Then
-                intOpcao = 110 + IIf(cboVisualizacao.SelectedValue = "1" Or cboVisualizacao.SelectedValue = "2", 1, IIf(cboVisualizacao.SelectedValue = "3" Or cboVisualizacao.SelectedValue = "4", 2, 3))
-
-            Else
-                intOpcao = 110
-            End If
+            intOpcao = CInt(ViewState("OpcaoCamposCategoria"))
             DAL.OLEDB.LigacaoFastOLEDB.FastExecNonQuery("UPDATE OpcoesCamposCategoria SET Ocultar=" & IIf(booValor, -1, 0) & " WHERE OpcoesCamposCategoria.Opcao =" & intOpcao & " And OpcoesCamposCategoria.Categoria='" & Replace(lblCategoria.Text, "'", "''") & "'" & " And OpcoesCamposCategoria.Campo='" & Replace(strCampo, "'", "''") & "'")
 
         End If
