@@ -4,7 +4,7 @@ set -e
 cd "$(dirname "$0")"
 . "${SETTINGS:-./settings.env}"
 dotnet build App.slnx -nologo -v q -clp:NoSummary
-rm -rf "$SITE_DIR" && mkdir -p "$SITE_DIR"/bin "$SITE_DIR"/Imagens "$SITE_DIR"/Importacoes
+rm -rf "$SITE_DIR" && mkdir -p "$SITE_DIR"/bin
 for d in LordaVex stubs/SqlStandIn 0*_part/src; do
   for f in "$d"/bin/Debug/*.dll; do [ -f "$f" ] && cp "$f" "$SITE_DIR"/bin/; done
 done

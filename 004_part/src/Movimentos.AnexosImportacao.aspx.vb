@@ -171,7 +171,7 @@ Partial Public Class Movimentos
                 strFicheiro = FileUploadPdf.PostedFile.FileName
                 strRaizPdf = verPath(strFicheiro)
                 If strRaizPdf <> "" Then strFicheiro = strFicheiro.Replace(strRaizPdf & "\", "")
-                strPath = Server.MapPath("~/Imagens/")
+                strPath = System.IO.Path.GetTempPath()
                 FileUploadPdf.SaveAs(strPath & strFicheiro)
                 strCaminhoCompletoPdf = strPath & strFicheiro
                 If Not UploadObjectosImagens(IIf(intTipoEvento = 1, OBJ_ENTRADAS, OBJ_SAIDAS), lngIdObjecto, G_DataFicheiro, strCaminhoCompletoPdf, "") Then
@@ -301,7 +301,7 @@ Partial Public Class Movimentos
             strFicheiro = FileUploadFicheiroDados.PostedFile.FileName
             strRaizDocumento = verPath(strFicheiro)
             If strRaizDocumento <> "" Then strFicheiro = strFicheiro.Replace(strRaizDocumento & "\", "")
-            strPath = Server.MapPath("~/Importacoes/")
+            strPath = System.IO.Path.GetTempPath()
             FileUploadFicheiroDados.SaveAs(strPath & strFicheiro)
             strCaminhoCompletoDocumento = strPath & strFicheiro
             '=> Separador deve passar a ser obtido atraves de tabela

@@ -105,7 +105,7 @@ Partial Public Class Controlo1CentroCustoCategoria
 
                 'lê o ficheiro para a diretoria acessivel á Base dados
                 filename = System.IO.Path.GetFileName(FileUploadFaltas.PostedFile.FileName)
-                folder = Server.MapPath("~/Imagens/")
+                folder = System.IO.Path.GetTempPath()
                 FileUploadFaltas.SaveAs(folder & filename)
                 path = folder & filename
 

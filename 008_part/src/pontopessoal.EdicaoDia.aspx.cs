@@ -248,7 +248,7 @@ public partial class pontopessoal
         GravarNota(DataHoraNotas, txtEditNotasPonto.Text);
         if (FileUploadEditNotasPonto.HasFile)
         {
-            string strPasta = Server.MapPath("~/Imagens/"), strFicheiro = Path.GetFileName(FileUploadEditNotasPonto.PostedFile.FileName);
+            string strPasta = Path.GetTempPath(), strFicheiro = Path.GetFileName(FileUploadEditNotasPonto.PostedFile.FileName);
             FileUploadEditNotasPonto.SaveAs(strPasta + strFicheiro);
             if (!FuncoesWeb.UploadObjectosImagens(TIPO_NOTAS, IdObjecto, DataHoraNotas, strPasta + strFicheiro, ""))
             {
