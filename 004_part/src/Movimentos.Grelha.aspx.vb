@@ -287,7 +287,7 @@ Partial Public Class Movimentos
 
             SQL = "Select * From ( " _
                     & SQLMovimentosRecebimentos _
-                    & " Union " _
+                    & " Union All " _
                     & SQLMovimentosDespesas _
                     & ") As ReceitasDespesas" _
                     & IIf(CriteriosUtilizador <> "", " Where " & CriteriosUtilizador, "")
@@ -301,7 +301,7 @@ Partial Public Class Movimentos
                     & "Null As NumeroEmpregado, " _
                     & "Null As Armazem " _
                     & "FROM (" & SQL & ") As ReceitasDespesas "
-            SQL = SQL & " Union " & SQLTotais
+            SQL = SQL & " Union All " & SQLTotais
 
             ' Ordenação para a pesquisa
             SQLCrits = LigacaoFastOLEDB.FastExecScalar("Select OpcoesFiltros.Ordenacao from OpcoesFiltros Where OpcoesFiltros.Filtro=" & Val(Me.txtFiltro.Text)) & ""
@@ -322,7 +322,7 @@ Partial Public Class Movimentos
             ' Header
             SQLRef = "Select * From ( " _
                     & SQLMovimentosRecebimentos _
-                    & " Union " _
+                    & " Union All " _
                     & SQLMovimentosDespesas _
                     & ") As ReceitasDespesas" _
                     & IIf(CriteriosUtilizador <> "", " Where " & CriteriosUtilizador, "")
@@ -335,7 +335,7 @@ Partial Public Class Movimentos
                     & "Null As NumeroEmpregado, " _
                     & "Null As Armazem " _
                     & "FROM (" & SQLRef & ") As ReceitasDespesas "
-            SQLRef = SQLRef & " Union " & SQLTotais
+            SQLRef = SQLRef & " Union All " & SQLTotais
             SQLExportarHeader = "Data; Descricao; Despesa; Receita"
             SQLRef = "Select Format(Data, 'dd-MM-yyyy') As Data, Descricao, Despesa, Receita From (" & SQLRef & ") As ReceitasDespesas2"
 

@@ -81,8 +81,10 @@ Public Class Part004MovimentosTests
         Assert.Equal({"10-01-2024|Entregas Condóminos (Quotas) - Ana||1 500,00 €|1 500,00 €", "05-02-2024|Electricidade|200,50 €||1 299,50 €"}, Linhas(b))
         b.PostBack("grdDados", Nothing, "Page$2")
         Assert.Equal({"||200,50 €|1 500,00 €|"}, Linhas(b))
+        ' Two equal lines of one expense are two movements.
+        Db.Exec("Insert Into MeiosMateriaisSaidasLinhas (Saida, Armazem, CodigoMaterial, Preco, UnidadeMovimentacao) Values (2, 'C2', '03001', 10, 0)")
         Enviar(b, "cboArmazensContas", "cboArmazensContas", "C2")
-        Assert.Equal({"06-02-2024|Electricidade|10,00 €||-10,00 €", "||10,00 €||"}, Linhas(b))
+        Assert.Equal({"||20,00 €||"}, Linhas(b)) ' page 2: the totals
     End Sub
 
     <Fact>
