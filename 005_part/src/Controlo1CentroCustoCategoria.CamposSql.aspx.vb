@@ -176,7 +176,7 @@ Partial Public Class Controlo1CentroCustoCategoria
             StrCamposTotais = StrCamposTotais & ", Null As DiadeSemana, qryTotaisRefCruzada.NumeroEmpregado As NumeroEmpregado2, GetDate() As Data2, 1 As Tipo"
         End If
 
-        If strFiltroRelogio <> "" Then strFiltroRelogio = " qryPontoRefCruzada.NumeroEmpregado IN (Select Ponto.NumeroEmpregado From Ponto Where " & strFiltroRelogio & " And " & StrWhereload_data & " Group By NumeroEmpregado)"
+        If strFiltroRelogio <> "" Then strFiltroRelogio = " qryPontoRefCruzada.NumeroEmpregado IN (Select Ponto.NumeroEmpregado From Ponto Where " & strFiltroRelogio & IIf(StrWhereload_data = "", "", " And ") & StrWhereload_data & " Group By NumeroEmpregado)"
         lercamposSql = StrSqlCampos
 
         Exit Function
