@@ -190,7 +190,7 @@ Partial Public Class Movimentos
                         strSQL = strSQL & ", Ordenacao='" & cboCampo1Ordenacao.SelectedValue & IIf(cboCampo1OrdenacaoTipo.SelectedValue = 1, " Desc", "") & "'"
                     End If
 
-                    strSQL = strSQL & " Where " & strCampoCodigo & " = " & IIf(strTabela = "Localizacoes", "'" & strValorCampoCodigoOriginal.Replace("'", "''") & "'", strValorCampoCodigoOriginal)
+                    strSQL = strSQL & " Where " & strCampoCodigo & " = " & IIf(strTabela = "Localizacoes" Or strTabela = "CodigosPostais", "'" & strValorCampoCodigoOriginal.Replace("'", "''") & "'", strValorCampoCodigoOriginal)
 
                     '------------------------//----------------------------------
                 ElseIf strTabela <> "FixaSubsidios" Then
