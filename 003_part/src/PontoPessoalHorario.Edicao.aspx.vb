@@ -101,7 +101,7 @@ Partial Public Class PontoPessoalHorario
             curDatah = FormataStrData(Left(txtDataVigor.Text, 10), "#")
 
 
-            If cboNumeroEmpregado.SelectedValue > 0 Then
+            If Val(cboNumeroEmpregado.SelectedValue) > 0 Then
                 InserirNovoEvento(33, 15, login.NumeroEmpregado, Now, Nothing, Nothing, cboNumeroEmpregado.SelectedValue, cboNumeroEmpregado.SelectedValue, CDate(curDatah), dtDataFimFiltro, Nothing, Nothing, True, strSql)
             End If
 

@@ -415,7 +415,7 @@ Partial Public Class Movimentos
             intFiltro = Val(txtCodigoTabelaAuxiliar.Text.Replace("&nbsp;", ""))
         End If
 
-        If intFiltro > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" Then
+        If intFiltro > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" And Not grdDadosOpcoesFiltrosCampos.SelectedRow Is Nothing Then
 
             intNovoNumero = Val(lblAccao.Text)
             If txtContador.Text.Replace("&nbsp;", "") <> "" Then
@@ -427,7 +427,7 @@ Partial Public Class Movimentos
 
             strSQL = "Update OpcoesFiltrosLinhas Set OpcoesFiltrosLinhas.Parenteses1=" & IIf(txtParenteses1.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses1.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
                      ", OpcoesFiltrosLinhas.Valor='" & txtValorOpcoesFiltros.Text.Replace("&nbsp;", "").Replace("'", "''") & "'" & ", OpcoesFiltrosLinhas.Parenteses2=" & IIf(txtParenteses2.Text.Replace("&nbsp;", "") <> "", "'" & txtParenteses2.Text.Replace("&nbsp;", "").Replace("'", "''") & "'", "Null") & _
-                     " Where OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Campo='" & strCampo.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intAntigoNumero & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
+                     " Where OpcoesFiltrosLinhas.Filtro=" & intFiltro & " And OpcoesFiltrosLinhas.Campo='" & strCampo.Replace("'", "''") & "' And OpcoesFiltrosLinhas.Contador=" & intNovoNumero & " And OpcoesFiltrosLinhas.Opcao=" & intEsta_Opcao
             LigacaoFastOLEDB.FastExecNonQuery(strSQL)
 
             If intNovoNumero <> intAntigoNumero Then

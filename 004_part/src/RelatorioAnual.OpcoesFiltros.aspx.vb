@@ -327,7 +327,7 @@ Partial Public Class RelatorioAnual
         Dim strCampoDB, strSQL As String
         '**************************************************************************************************
         If txtTabelaAuxiliarCodigo.Text.Replace("&nbsp;", "") <> "" Then intFiltro = Val(txtTabelaAuxiliarCodigo.Text.Replace("&nbsp;", ""))
-        If intFiltro > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" Then
+        If intFiltro > 0 And txtValorOpcoesFiltros.Text.Replace("&nbsp;", "") <> "" And Not grdDadosOpcoesFiltrosCampos.SelectedRow Is Nothing Then
             '*********************************************************************************
             'Obtem o número de linha antigo - "Val(lblAccao.Text)"
             'Obtem o próximo número de linha de filtro (contador), e guarda na variável "intNovoContador"  - (Próximo numero de linha de filtro)

@@ -53,7 +53,7 @@ Partial Class Controlo1CentroCustoCategoria
                     csql = "Update " & strTabela & " Set Descricao = '" & Replace(txtDescricaoTabelaAuxiliar.Text, "'", "''") & "'"
 
                     If strTabela = "Categorias" Then
-                        csql &= ", HorasTurnosMes=" & Val(txtTurnosMesTabelaAuxiliar.Text) & ", HorasTurnosSemana=" & Val(txtTurnosSemanaTabelaAuxiliar.Text)
+                        csql &= ", HorasTurnosMes=" & Val(txtTurnosMesTabelaAuxiliar.Text.Replace(",", ".")).ToString(Globalization.CultureInfo.InvariantCulture) & ", HorasTurnosSemana=" & Val(txtTurnosSemanaTabelaAuxiliar.Text.Replace(",", ".")).ToString(Globalization.CultureInfo.InvariantCulture)
                     End If
                     If strTabela = "CoresGrelha" Then
                         csql &= ", Cor=" & Val(txtCorTabelaAuxiliar.Text)
@@ -64,11 +64,15 @@ Partial Class Controlo1CentroCustoCategoria
                     csql = "Insert Into " & strTabela & "(" & strCampoCodigo & ", Descricao"
                     If strTabela = "Categorias" Then
                         csql &= ", HorasTurnosMes, HorasTurnosSemana"
+                    ElseIf strTabela = "CoresGrelha" Then
+                        csql &= ", Cor"
                     End If
                     csql &= ")"
                     csql &= " Values('" & Replace(txtCodigoTabelaAuxiliar.Text, "'", "''") & "', '" & Replace(txtDescricaoTabelaAuxiliar.Text, "'", "''") & "'"
                     If strTabela = "Categorias" Then
-                        csql &= ", " & Val(txtTurnosMesTabelaAuxiliar.Text) & ", " & Val(txtTurnosSemanaTabelaAuxiliar.Text)
+                        csql &= ", " & Val(txtTurnosMesTabelaAuxiliar.Text.Replace(",", ".")).ToString(Globalization.CultureInfo.InvariantCulture) & ", " & Val(txtTurnosSemanaTabelaAuxiliar.Text.Replace(",", ".")).ToString(Globalization.CultureInfo.InvariantCulture)
+                    ElseIf strTabela = "CoresGrelha" Then
+                        csql &= ", " & Val(txtCorTabelaAuxiliar.Text)
                     End If
                     csql &= ")"
                 End If

@@ -96,7 +96,7 @@ Partial Public Class Controlo1CentroCustoCategoria
                 If Filtro.Split(";")(3) <> "" Then
                     dtDataFim = Filtro.Split(";")(3)
                 Else
-                    dtDataFim = #12:00:00 AM#
+                    dtDataFim = Now
                 End If
             End If
 

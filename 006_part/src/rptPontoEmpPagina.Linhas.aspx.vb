@@ -185,10 +185,10 @@ Partial Class relatorios_rptPontoEmpPagina
                                 ' The time is compared as a decimal by turning ":" into ".". For
                                 ' example, "12:30" becomes 12.3, which exceeds a limit of "10", so
                                 ' the value becomes "10:00".
-                                If Val(sacAux.Replace(":", ".")) > Val(strMaximoBHMes) Then
+                                If Val(sacAux.Replace(":", ".")) > Val(strMaximoBHMes.Replace(",", ".")) Then
                                     sacAux = strMaximoBHMes.Replace(",", ":")
                                     If InStr(sacAux, ":") = 0 Then sacAux = sacAux + ":00"
-                                    If Len(sacAux) < 5 Then sacAux = sacAux + "0"
+                                    If InStr(sacAux, ":") = Len(sacAux) - 1 Then sacAux = sacAux + "0"
                                 End If
                             End If
                         End If

@@ -166,6 +166,12 @@ Public Class Part003Tests
         b.PostBack("lnkSair")
         Assert.DoesNotContain("id=""pnlEdit""", b.Html)
         Assert.Equal("12|2|2||2024-01-15 15|2|2|2024-01-15|2024-01-31", Eventos())
+        ' Leaving with no employee picked closes the edit and asks for no processing.
+        b.Get(Pagina & Edicao)
+        b.PostBack("lnkSair", Campos("cboNumeroEmpregado", ""))
+        Assert.Null(b.Text("lblMsg"))
+        Assert.DoesNotContain("id=""pnlEdit""", b.Html)
+        Assert.Equal("12|2|2||2024-01-15 15|2|2|2024-01-15|2024-01-31", Eventos())
     End Sub
 
     <Fact>

@@ -312,10 +312,17 @@ Public Class Part004MovimentosTests
         Enviar(b, Linha & "DropConjuncao", Linha & "DropConjuncao", "1")
         b.PostBack("grdDadosOpcoesFiltrosCampos", Nothing, "Select$2")
         Assert.Equal("03001", b.FormFields()("txtValorOpcoesFiltros"))
-        Clicar(b, "btnAlterarCampo", "txtValorOpcoesFiltros", "2", "txtParenteses2", ")")
-        Assert.Equal("1 Descricao 6 ? 2, 2 NumeroEmpregado 6 2) 1", Db.Scalar("Select string_agg(Contador || ' ' || Campo || ' ' || Condicao || ' ' || Valor || Coalesce(Parenteses2, '') || ' ' || Conjuncao, ', ' Order By Contador) From OpcoesFiltrosLinhas Where Filtro=2"))
+        ' Line 2 is changed and moved to 1.
+        Clicar(b, "btnAlterarCampo", "txtContador", "1", "txtValorOpcoesFiltros", "2", "txtParenteses2", ")")
+        Assert.Equal("1 NumeroEmpregado 6 2) 1, 2 Descricao 6 ? 2", Db.Scalar("Select string_agg(Contador || ' ' || Campo || ' ' || Condicao || ' ' || Valor || Coalesce(Parenteses2, '') || ' ' || Conjuncao, ', ' Order By Contador) From OpcoesFiltrosLinhas Where Filtro=2"))
+        ' With line 2 selected, line 1 is deleted: the change button stays, and with its line gone it changes nothing.
+        b.PostBack("grdDadosOpcoesFiltrosCampos", Nothing, "Select$2")
         b.PostBack("grdDadosOpcoesFiltrosCampos", Nothing, "Delete$1")
-        Assert.Equal("1 NumeroEmpregado", Db.Scalar("Select string_agg(Contador || ' ' || Campo, ', ') From OpcoesFiltrosLinhas Where Filtro=2"))
+        Assert.Equal("1 Descricao", Db.Scalar("Select string_agg(Contador || ' ' || Campo, ', ') From OpcoesFiltrosLinhas Where Filtro=2"))
+        Assert.Contains("name=""btnAlterarCampo""", b.Html)
+        Clicar(b, "btnAlterarCampo", "txtValorOpcoesFiltros", "3")
+        Assert.Equal(200, b.Status)
+        Assert.Equal("?", Db.Scalar("Select Valor From OpcoesFiltrosLinhas Where Filtro=2"))
     End Sub
 
     <Fact>

@@ -251,7 +251,13 @@ Public Class Part004RelatorioAnualTests
         Assert.Equal("Nome|?", Db.Scalar("Select Campo || '|' || Valor From OpcoesFiltrosLinhas Where Filtro=2 And Contador=2"))
         b.PostBack("grdDadosOpcoesFiltrosCampos$ctl04$DropOperacao", New Dictionary(Of String, String) From {{"grdDadosOpcoesFiltrosCampos$ctl04$DropOperacao", "3"}})
         Assert.Equal(3, Db.Scalar("Select Condicao From OpcoesFiltrosLinhas Where Filtro=2 And Contador=2"))
+        ' With line 2 selected, line 1 is deleted: the change button stays, and with its line gone it changes nothing.
+        b.PostBack("grdDadosOpcoesFiltrosCampos", eventArgument:="Select$2")
         b.PostBack("grdDadosOpcoesFiltrosCampos", eventArgument:="Delete$1")
         Assert.Equal("Nome", Db.Scalar("Select String_Agg(Campo, ',') From OpcoesFiltrosLinhas Where Filtro=2"))
+        Assert.Contains("name=""btnAlterarCampo""", b.Html)
+        Clicar(b, "btnAlterarCampo", "txtValorOpcoesFiltros", "3")
+        Assert.Equal(200, b.Status)
+        Assert.Equal("?", Db.Scalar("Select Valor From OpcoesFiltrosLinhas Where Filtro=2"))
     End Sub
 End Class

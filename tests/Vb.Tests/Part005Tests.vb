@@ -278,6 +278,11 @@ Public Class Part005Tests
         b.PostBack("grdDadosCores", Nothing, "Select$0")
         b.PostBack("lnkGravarHorarios", Campos("txtHorariosHorarioDesc", "Diurno"))
         Assert.Equal("Diurno|65280", Valor("SELECT concat_ws('|', Descricao, CorTexto) FROM Horarios WHERE Horario = 1"))
+        ' With the end date cleared the period runs to today, so every weekday's periods show.
+        b = Empregado()
+        Imagem(b, "lnkHorarios", "txtFiltroValor5", "")
+        b.PostBack("grdDadosHorarios", Nothing, "Select$0")
+        Assert.Equal(7, b.Rows("grdDadosHorariosPeriodos").Count)
     End Sub
 
     <Fact>
@@ -290,15 +295,16 @@ Public Class Part005Tests
         Assert.Equal("22|5", Valor("SELECT concat_ws('|', HorasTurnosMes, HorasTurnosSemana) FROM Categorias WHERE Categoria = 'CAT1'"))
         b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtDescricaoTabelaAuxiliar", ""))
         Assert.Equal("É necessário indicar uma descrição.", b.Text("lblMsg2"))
-        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "CAT9", "txtDescricaoTabelaAuxiliar", "Nova", "txtTurnosMesTabelaAuxiliar", "20", "txtTurnosSemanaTabelaAuxiliar", "5"))
-        Assert.Equal("Nova|20|5", Valor("SELECT concat_ws('|', Descricao, HorasTurnosMes, HorasTurnosSemana) FROM Categorias WHERE Categoria = 'CAT9'"))
+        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "CAT9", "txtDescricaoTabelaAuxiliar", "Nova", "txtTurnosMesTabelaAuxiliar", "20,5", "txtTurnosSemanaTabelaAuxiliar", "5"))
+        Assert.Equal("Nova|20.5|5", Valor("SELECT concat_ws('|', Descricao, HorasTurnosMes, HorasTurnosSemana) FROM Categorias WHERE Categoria = 'CAT9'"))
         b.PostBack("grdDadosTabelaAuxiliar", Nothing, "Delete$1")
         Assert.Equal("0", Valor("SELECT count(*) FROM Categorias WHERE Categoria = 'CAT9'"))
         Mudar(b, "cboTabela", "CentroCusto")
         Assert.Equal("CC1", b.Rows("grdDadosTabelaAuxiliar")(1)(1))
-        ' A colour row is inserted without its colour; the page keeps opening and a second save stores the colour.
+        ' A colour row is inserted with its colour, and a second save changes it.
         Mudar(b, "cboTabela", "CoresGrelha")
-        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "-33", "txtDescricaoTabelaAuxiliar", "Rejeitada", "txtCorTabelaAuxiliar", "255"))
+        b.PostBack("lnkTabelaAuxiliarGravar", Campos("txtCodigoTabelaAuxiliar", "-33", "txtDescricaoTabelaAuxiliar", "Rejeitada", "txtCorTabelaAuxiliar", "65280"))
+        Assert.Equal("Rejeitada|65280", Valor("SELECT concat_ws('|', Descricao, Cor) FROM CoresGrelha WHERE Codigo = -33"))
         b = Abrir()
         Imagem(b, "lnkTabelasAuxiliares")
         Mudar(b, "cboTabela", "CoresGrelha")

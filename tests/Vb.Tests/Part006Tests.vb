@@ -83,5 +83,14 @@ Public Class Part006Tests
         Assert.Equal(98, Regex.Matches(b.Html, "<font color='#FF0000'>08:30</font>").Count)
         Assert.Equal("Empregado 2", b.Rows("grdDados2")(1)(1))
         Assert.Equal("Empregado 98", b.Rows("grdDados98")(1)(1))
+        ' With the daily bank hidden, the total shows the bank of the year, capped by the transfer limit (5,45 reads 5:45).
+        Db.Exec("Insert Into OpcoesCampos (Opcao, Campo, Ocultar) Values (1, 'AcumuladoDiarioBH', -1);
+            Insert Into EspecialidadesEscaloes (Escalao, CodigoBancoHoras, LimiteHorasTransferirMesSeguinte) Values (1, 1, 5.45);
+            Insert Into HorasEmpregado (TipoHora, NumeroEmpregado, DataInicio, Data, Horas) Values (6, 1, '2024-03-09', '2024-03-09', '1899-12-30 05:30')")
+        b = AbrirRelatorio("relatorios/rptPontoEmpPagina.aspx", sql, "Ponto Diário")
+        Assert.Equal("5:30", b.Rows("grdDados1")(3).Last())
+        Db.Exec("Update EspecialidadesEscaloes Set LimiteHorasTransferirMesSeguinte=5.25")
+        b = AbrirRelatorio("relatorios/rptPontoEmpPagina.aspx", sql, "Ponto Diário")
+        Assert.Equal("5:25", b.Rows("grdDados1")(3).Last())
     End Sub
 End Class
